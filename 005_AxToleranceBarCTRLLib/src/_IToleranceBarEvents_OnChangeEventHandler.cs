@@ -1,0 +1,7 @@
+namespace AxToleranceBarCTRLLib
+{
+    /// <summary>
+    /// Sender is the AxToleranceBar wrapper, not the COM control.
+    /// </summary>
+    public delegate void _IToleranceBarEvents_OnChangeEventHandler(object sender, _IToleranceBarEvents_OnChangeEvent e);
+}

@@ -1,0 +1,24 @@
+namespace VXelementsApi.VXshot
+{
+    public interface IVXshot
+    {
+        VXevent ShootingStartedEvent
+        {
+            get;
+        }
+
+        VXevent ShootingStoppedEvent
+        {
+            get;
+        }
+
+        VXevent ModelChangedEvent
+        {
+            get;
+        }
+
+        VXelementsApi.Types.Point3dFloat[] GetTargets();
+
+        void ShowShootingWindow();
+    }
+}
