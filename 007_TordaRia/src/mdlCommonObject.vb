@@ -2,7 +2,7 @@ Module mdlCommonObject
     'description of the parrent assembly
     Friend oParrentAssemblyInfo As Microsoft.VisualBasic.ApplicationServices.AssemblyInfo
 
-    Friend oDSPLicenses As New LicenseManagement.DSPLicenses
+    Friend oJALRENORLicenses As New LicenseManagement.JALRENORLicenses
     ''' <summary>
     ''' Path: application folder\Lang\&lt;current language&gt;\TordaRia.po.
     ''' </summary>

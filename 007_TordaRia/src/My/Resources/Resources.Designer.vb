@@ -47,9 +47,9 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend ReadOnly Property AboutDSP() As System.Drawing.Bitmap
+        Friend ReadOnly Property AboutJALRENOR() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("AboutDSP", resourceCulture)
+                Dim obj As Object = ResourceManager.GetObject("AboutJALRENOR", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
