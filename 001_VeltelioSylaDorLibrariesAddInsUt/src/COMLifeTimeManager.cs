@@ -81,6 +81,8 @@ namespace Veltelio.SylaDor.Libraries.AddInsUtils
 				try
 				{
 					int cnt = 0;
+					// A managed object (the host stand-in's) holds no COM reference to give back.
+					if(System.Runtime.InteropServices.Marshal.IsComObject(m_o))
 					do
 					{
 						// Repeats until the runtime wrapper's count reaches 0, so no extra

@@ -69,7 +69,7 @@ namespace Veltelio.SylaDor.Libraries.AddInsUtils
 
 		public static void Remove(object o)
 		{
-			if(g_bRemove && ComObjects.ContainsKey(o))
+			if(g_bRemove && o!=null && ComObjects.ContainsKey(o))
 			{
 				ComObjects.Remove(o);
 			}
@@ -97,8 +97,8 @@ namespace Veltelio.SylaDor.Libraries.AddInsUtils
 		public COMObject(object o)
 		{			
 			m_lifeManager = GetOrCreate(o);
-			// Each wrapper adds the handler again. Remove checks the key first, so repeated calls
-			// do no harm.
+			// Each wrapper adds the handler again. Remove checks the object (cleared by the first call) and
+			// the key first, so repeated calls do no harm.
 			m_lifeManager.OnBeforeDisposing+=new COMObjectBeforeDisposedEventHandler(COMLifeTimeManager_OnBeforeDisposing);
 			// Reading Object adds one to the shared count. Dispose(true) takes it off again.
 			m_o = m_lifeManager.Object;			

@@ -11,7 +11,7 @@ namespace SylaDor
     /// Embedded COM type for a sequence entry; the Guid and every DispId must match the host's type
     /// library exactly, because calls are dispatched by these numbers and not by member name.
     /// </summary>
-    [ComImport, Guid("1609CF6E-4A50-11D2-8410-C0FD0D000000"), TypeIdentifier]
+    [ComImport, Guid("1609CF6E-4A50-11D2-8410-C0FD0D000000")]
     public interface ISequenceItem
     {
         /// <summary>
@@ -49,13 +49,32 @@ namespace SylaDor
         Document Document { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60020028)] [return: MarshalAs(UnmanagedType.Interface)] get; }
         [DispId(0x60020029)]
         int UniqueID { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60020029)] get; }
+        // Merged from 009's copy of this interface (objects.vb): members only that copy held.
+        [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6002000b)]
+        PWI_MeasureState MeasureState([In, MarshalAs(UnmanagedType.Struct)] object measure);
+        [DispId(0x6002000f)]
+        PWI_SequenceItemInterfaceType InterfaceType { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6002000f)] get; }
+        [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60020027)]
+        DateTime MeasureDate([In, MarshalAs(UnmanagedType.Struct)] object measure);
+        [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60020022)]
+        void Move([In] int newPos, [In, Optional, MarshalAs(UnmanagedType.Struct)] object newparentgroup, [In, Optional, MarshalAs(UnmanagedType.Struct)] object measure);
+        [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60020024)]
+        void Refresh();
+        [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60020034)]
+        void SetupNominalsFromMeasure([In, MarshalAs(UnmanagedType.Struct)] object measure);
+        // Position in its group and the parameters, as 008 calls them on ISequenceItem.
+        int Index { get; }
+        object Parameters { get; }
+        // 018 deletes items through ISequenceItem; 008 reads their probe path.
+        void Delete();
+        object CNCProbePath { get; }
     }
 
     /// <summary>
     /// Collection of sequence items; inheriting IEnumerable lets foreach walk it through the COM
     /// enumerator.
     /// </summary>
-    [ComImport, Guid("1609CF6D-4A50-11D2-8410-C0FD0D000000"), TypeIdentifier]
+    [ComImport, Guid("1609CF6D-4A50-11D2-8410-C0FD0D000000")]
     public interface ISequenceItems : IEnumerable
     {
         /// <summary>
@@ -79,7 +98,7 @@ namespace SylaDor
     /// <summary>
     /// Redeclares Name and Document with the same DispIds so both resolve on this interface.
     /// </summary>
-    [ComImport, Guid("1609CF79-4A50-11D2-8410-C0FD0D000000"), TypeIdentifier]
+    [ComImport, Guid("1609CF79-4A50-11D2-8410-C0FD0D000000")]
     public interface ISurfaceGroup : ISequenceGroup
     {
         [DispId(0x60020000)]
@@ -96,20 +115,29 @@ namespace SylaDor
         /// </summary>
         [IndexerName("SequenceItemsForMeasure"), DispId(0x101)]
         SequenceItems this[[In, MarshalAs(UnmanagedType.Struct)] object measure] { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x101)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+        // The CNC probe-path members 008 and 010 call on ISurfaceGroup.
+        object CNCProbePath { get; }
+        object CopyAndAttachProbePath(object probePath);
+        Feature LocalCoordinateSystem { get; set; }
+        double SurfaceOffset { get; set; }
+        void UpdateProbePath(object measure = null);
+        void RefreshCNCProbePath();
     }
 
-    [Guid("1609CFD4-4A50-11D2-8410-C0FD0D000000"), ComImport, TypeIdentifier]
+    [Guid("1609CFD4-4A50-11D2-8410-C0FD0D000000"), ComImport]
     public interface ISurfacePoint
     {
         [DispId(0x60020000)]
         pwiCOMGeometry.IPoint3D Point { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60020000)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+        // The surface normal at the point (008 reads it).
+        PWIMATHBOXLib.UnitVector3D Normal { get; }
     }
 
     /// <summary>
     /// A surface point inherits ISequenceItem, so its DispIds start at 0x6003xxxx to stay clear of
     /// the base range 0x6002xxxx.
     /// </summary>
-    [ComImport, Guid("1609CFD2-4A50-11D2-8410-C0FD0D000000"), TypeIdentifier]
+    [ComImport, Guid("1609CFD2-4A50-11D2-8410-C0FD0D000000")]
     public interface ISurfacePointItem : ISequenceItem
     {
         /// <summary>
@@ -134,7 +162,7 @@ namespace SylaDor
     /// <summary>
     /// The result for one measured surface point; Deviation is a plain double read from the host.
     /// </summary>
-    [TypeIdentifier, Guid("1609CFD6-4A50-11D2-8410-C0FD0D000000"), ComImport]
+    [Guid("1609CFD6-4A50-11D2-8410-C0FD0D000000"), ComImport]
     public interface ISurfacePointResult : ISequenceResult
     {
         [DispId(0x60030004)]
@@ -150,7 +178,7 @@ namespace SylaDor
     /// adding or renumbering a member breaks the mapping. Zero is pwi_InvalidEntityItemType, which
     /// is also the default of an uninitialised field.
     /// </summary>
-    [TypeIdentifier("ae1ad1b4-74bb-4af4-811b-81c1fba99848", "SylaDor.PWI_EntityItemType")]
+    
     public enum PWI_EntityItemType
     {
         pwi_alg_3Circles_ = 0x8cac,
@@ -344,7 +372,7 @@ namespace SylaDor
     /// Members are listed alphabetically, so declaration order does not follow the numeric values;
     /// compare by value, never by ordinal position.
     /// </summary>
-    [TypeIdentifier("ae1ad1b4-74bb-4af4-811b-81c1fba99848", "SylaDor.PWI_PropertyType")]
+    
     public enum PWI_PropertyType
     {
         pwi_property_Angle = 2,
@@ -365,7 +393,7 @@ namespace SylaDor
     /// Each value includes bit 1, and derived kinds add bits on top of their base. For example
     /// ISurfaceGroup 7 = ISequenceGroup 3 | 4, and ISurfaceSectionGroup 0x4007 = 7 | 0x4000.
     /// </summary>
-    [TypeIdentifier("ae1ad1b4-74bb-4af4-811b-81c1fba99848", "SylaDor.PWI_SequenceItemInterfaceType")]
+    
     public enum PWI_SequenceItemInterfaceType
     {
         pwi_sq_IAlignmentFromFile = 0xc01,
@@ -395,14 +423,15 @@ namespace SylaDor
         pwi_sq_ActiveAlignment = 0x20001,
         pwi_sq_6DegreesFreedom = 0x100009,
         pwi_sq_Repeatability = 0x80001,
-        pwi_sq_CollisionFreeLink = 0x2000001
+        pwi_sq_CollisionFreeLink = 0x2000001,
+        pwi_sq_IOrientationPointItem = 0x10000001
     }
 
     /// <summary>
     /// Zero means on-the-fly points, so a result that was never set reads as pos_PointsOnTheFly
     /// rather than guided.
     /// </summary>
-    [TypeIdentifier("ae1ad1b4-74bb-4af4-811b-81c1fba99848", "SylaDor.PWI_SurfaceGroupType")]
+    
     public enum PWI_SurfaceGroupType
     {
         pos_GuidedPoints = 1,
@@ -413,6 +442,6 @@ namespace SylaDor
     /// The delegate receives the Document being closed, and its parameter is marshalled as a COM
     /// interface.
     /// </summary>
-    [TypeIdentifier("ae1ad1b4-74bb-4af4-811b-81c1fba99848", "SylaDor._IApplicationEvents_DocumentCloseEventHandler")]
+    
     public delegate void _IApplicationEvents_DocumentCloseEventHandler([In, MarshalAs(UnmanagedType.Interface)] Document pdoc);
 }

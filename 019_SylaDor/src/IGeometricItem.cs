@@ -8,7 +8,7 @@ namespace SylaDor
   /// COM interop view of a sequence item that has a name and a property list. Guid and DispIds must
   /// match the type library exactly, or calls bind to the wrong member.
   /// </summary>
-  [ComImport, TypeIdentifier, Guid("1609CF72-4A50-11D2-8410-C0FD0D000000")]
+  [ComImport, Guid("1609CF72-4A50-11D2-8410-C0FD0D000000")]
   public interface IGeometricItem : ISequenceItem
   {
     [DispId(0x60020000)]
@@ -20,5 +20,11 @@ namespace SylaDor
     /// </summary>
     [DispId(0x60020006)]
     Properties Properties { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60020006)] [return: MarshalAs(UnmanagedType.Interface)] get; }
+
+    // From the DispId ranges of 009's item interfaces (objects.vb): these two belong to IGeometricItem.
+    [DispId(0x60030002)]
+    Feature LocalCoordinateSystem { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030002)] [return: MarshalAs(UnmanagedType.Interface)] get; [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030002)] set; }
+    [DispId(0x60030005)]
+    bool UseNominals { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030005)] get; [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60030005)] set; }
   }
 }

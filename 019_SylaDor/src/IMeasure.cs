@@ -9,7 +9,7 @@ namespace SylaDor
   /// DefaultMember makes Name the default member, so late-bound access to a measure without a
   /// member name resolves to Name.
   /// </summary>
-  [DefaultMember("Name"), ComImport, TypeIdentifier, Guid("1609CF6C-4A50-11D2-8410-C0FD0D000000")]
+  [DefaultMember("Name"), ComImport, Guid("1609CF6C-4A50-11D2-8410-C0FD0D000000")]
   public interface IMeasure
   {
     [DispId(0)]

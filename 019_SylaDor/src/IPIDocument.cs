@@ -9,7 +9,7 @@ namespace SylaDor
   /// Interop view of the open document. Every member is dispatched by DispId, so reordering members
   /// here is harmless but changing a DispId is not.
   /// </summary>
-  [ComImport, Guid("1609CF68-4A50-11D2-8410-C0FD0D000000"), TypeIdentifier]
+  [ComImport, Guid("1609CF68-4A50-11D2-8410-C0FD0D000000")]
   public interface IPIDocument
   {
     [DispId(0x60020000)]
@@ -45,6 +45,10 @@ namespace SylaDor
     /// </summary>
     [DispId(0x60020019), MethodImpl(MethodImplOptions.InternalCall)]
     void Save();
+
+    CADFiles CADFiles { get; }
+
+    bool ConnectedState { get; set; }
 
     /// <summary>
     /// Writable, so clearing or setting it changes whether the host treats the document as

@@ -8,7 +8,7 @@ namespace SylaDor
   /// Base of every property kind; cast to a derived interface to reach nominals, tolerances and
   /// measured values.
   /// </summary>
-  [ComImport, TypeIdentifier, Guid("1609CF7C-4A50-11D2-8410-C0FD0D000000")]
+  [ComImport, Guid("1609CF7C-4A50-11D2-8410-C0FD0D000000")]
   public interface IProperty
   {
     [DispId(0x60020000)]

@@ -7,7 +7,7 @@ namespace SylaDor
   /// <summary>
   /// Scalar property with one nominal and a tolerance band.
   /// </summary>
-  [ComImport, TypeIdentifier, Guid("1609CF80-4A50-11D2-8410-C0FD0D000000")]
+  [ComImport, Guid("1609CF80-4A50-11D2-8410-C0FD0D000000")]
   public interface IProperty1 : IProperty
   {
     [DispId(0x60030000)]

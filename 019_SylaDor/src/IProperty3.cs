@@ -8,7 +8,7 @@ namespace SylaDor
   /// Multi-coordinate property; every value takes a coordinate Index, so there is no scalar Nominal
   /// here.
   /// </summary>
-  [ComImport, Guid("1609CF7F-4A50-11D2-8410-C0FD0D000000"), TypeIdentifier]
+  [ComImport, Guid("1609CF7F-4A50-11D2-8410-C0FD0D000000")]
   public interface IProperty3 : IProperty
   {
     /// <summary>

@@ -7,7 +7,7 @@ namespace SylaDor
   /// <summary>
   /// Measured angle for a given measure, passed as a VARIANT.
   /// </summary>
-  [ComImport, Guid("1609CF81-4A50-11D2-8410-C0FD0D000000"), TypeIdentifier]
+  [ComImport, Guid("1609CF81-4A50-11D2-8410-C0FD0D000000")]
   public interface IPropertyAngle : IProperty1
   {
     /// <summary>

@@ -7,7 +7,7 @@ namespace SylaDor
   /// <summary>
   /// Carries no nominal or tolerance, only a measured value per measure.
   /// </summary>
-  [ComImport, TypeIdentifier, Guid("1609CF82-4A50-11D2-8410-C0FD0D000000")]
+  [ComImport, Guid("1609CF82-4A50-11D2-8410-C0FD0D000000")]
   public interface IPropertyGeometricTolerance : IProperty
   {
     /// <summary>

@@ -7,7 +7,7 @@ namespace SylaDor
   /// <summary>
   /// Scalar linear dimension with a measured value per measure.
   /// </summary>
-  [ComImport, Guid("1609CFE7-4A50-11D2-8410-C0FD0D000000"), TypeIdentifier]
+  [ComImport, Guid("1609CFE7-4A50-11D2-8410-C0FD0D000000")]
   public interface IPropertyLinearDimension : IProperty1
   {
     /// <summary>

@@ -7,7 +7,7 @@ namespace SylaDor
   /// <summary>
   /// Separate interface from the plain linear dimension, so a cast to one fails for the other.
   /// </summary>
-  [ComImport, Guid("73D0E83E-1345-4FC1-B316-2753BD303390"), TypeIdentifier]
+  [ComImport, Guid("73D0E83E-1345-4FC1-B316-2753BD303390")]
   public interface IPropertyLinearSlotDimension : IProperty1
   {
     /// <summary>

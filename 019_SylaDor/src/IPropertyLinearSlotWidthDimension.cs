@@ -7,7 +7,7 @@ namespace SylaDor
   /// <summary>
   /// Separate interface from the slot dimension, so a cast to one fails for the other.
   /// </summary>
-  [Guid("80C517AA-1161-4D72-9EB5-82ECD587AC5D"), TypeIdentifier, ComImport]
+  [Guid("80C517AA-1161-4D72-9EB5-82ECD587AC5D"), ComImport]
   public interface IPropertyLinearSlotWidthDimension : IProperty1
   {
     /// <summary>

@@ -7,7 +7,7 @@ namespace SylaDor
   /// <summary>
   /// Derives straight from IProperty, so it has no nominal or tolerance.
   /// </summary>
-  [Guid("85CC98B8-999F-467A-88D0-583AC45882E1"), ComImport, TypeIdentifier]
+  [Guid("85CC98B8-999F-467A-88D0-583AC45882E1"), ComImport]
   public interface IPropertyMaxDeviation : IProperty
   {
     /// <summary>

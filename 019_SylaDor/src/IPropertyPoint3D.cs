@@ -8,7 +8,7 @@ namespace SylaDor
   /// <summary>
   /// Point with coordinate values addressed by Index through IProperty3.
   /// </summary>
-  [TypeIdentifier, Guid("1609CF94-4A50-11D2-8410-C0FD0D000000"), ComImport]
+  [Guid("1609CF94-4A50-11D2-8410-C0FD0D000000"), ComImport]
   public interface IPropertyPoint3D : IProperty3
   {
     /// <summary>

@@ -7,7 +7,7 @@ namespace SylaDor
   /// <summary>
   /// Radial dimension with one nominal and a tolerance band.
   /// </summary>
-  [ComImport, Guid("1609CF88-4A50-11D2-8410-C0FD0D000000"), TypeIdentifier]
+  [ComImport, Guid("1609CF88-4A50-11D2-8410-C0FD0D000000")]
   public interface IPropertyRadialDimension : IProperty1
   {
     /// <summary>

@@ -8,7 +8,7 @@ namespace SylaDor
   /// <summary>
   /// Unit vector with the same Index and measure layout as the point.
   /// </summary>
-  [ComImport, Guid("1609CF95-4A50-11D2-8410-C0FD0D000000"), TypeIdentifier]
+  [ComImport, Guid("1609CF95-4A50-11D2-8410-C0FD0D000000")]
   public interface IPropertyUnitVector3D : IProperty3
   {
     /// <summary>

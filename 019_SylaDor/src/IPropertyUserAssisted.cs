@@ -7,7 +7,7 @@ namespace SylaDor
   /// <summary>
   /// Value entered for a measure rather than computed; it has no nominal or tolerance.
   /// </summary>
-  [ComImport, Guid("42B0C932-39E8-4D09-8469-329B707DAB4B"), TypeIdentifier]
+  [ComImport, Guid("42B0C932-39E8-4D09-8469-329B707DAB4B")]
   public interface IPropertyUserAssisted : IProperty
   {
     /// <summary>

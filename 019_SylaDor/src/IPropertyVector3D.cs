@@ -8,7 +8,7 @@ namespace SylaDor
   /// <summary>
   /// Vector that is not forced to unit length, with indexed coordinate values.
   /// </summary>
-  [ComImport, TypeIdentifier, Guid("1609CF96-4A50-11D2-8410-C0FD0D000000")]
+  [ComImport, Guid("1609CF96-4A50-11D2-8410-C0FD0D000000")]
   public interface IPropertyVector3D : IProperty3
   {
     /// <summary>

@@ -7,7 +7,7 @@ namespace SylaDor
   /// <summary>
   /// Group of sequence items; a group can itself be an item inside another group.
   /// </summary>
-  [Guid("1609CF71-4A50-11D2-8410-C0FD0D000000"), TypeIdentifier, ComImport]
+  [Guid("1609CF71-4A50-11D2-8410-C0FD0D000000"), ComImport]
   public interface ISequenceGroup : ISequenceItem
   {
     [DispId(0x60020000)]
@@ -25,5 +25,9 @@ namespace SylaDor
     /// </summary>
     [DispId(0x6002001F)]
     bool OutputToReport { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6002001F)] get; [MethodImpl(MethodImplOptions.InternalCall), DispId(0x6002001F)] set; }
+
+    // Merged from 009's copy of this interface (objects.vb).
+    [DispId(0x100)]
+    SequenceItems SequenceItems { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x100)] [return: MarshalAs(UnmanagedType.Interface)] get; }
   }
 }

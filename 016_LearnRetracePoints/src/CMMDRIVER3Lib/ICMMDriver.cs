@@ -10,7 +10,7 @@ namespace CMMDRIVER3Lib
     /// </summary>
     [ComImport]
     [Guid("B8511C55-5188-11D4-8226-0010B50A8A38")]
-    [TypeIdentifier]
+    
     public interface ICMMDriver
     {
 

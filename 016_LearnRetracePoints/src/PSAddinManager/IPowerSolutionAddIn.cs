@@ -6,7 +6,7 @@ namespace PSAddinManager
     [ComImport]
     [InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     [Guid("010A4F98-B6F6-11D4-97C9-0010B50AA7D5")]
-    [TypeIdentifier]
+    
     public interface IPowerSolutionAddIn
     {
         /// <summary>

@@ -7,7 +7,7 @@ namespace PWICOMMANDBARSLib
 {
     [ComImport]
     [Guid("E86D7291-7816-11D4-97AF-0010B50AA7D5")]
-    [TypeIdentifier]
+    
     public interface ICommandBarControl
     {
 
@@ -21,7 +21,7 @@ namespace PWICOMMANDBARSLib
     }
     [ComImport]
     [Guid("E86D72A3-7816-11D4-97AF-0010B50AA7D5")]
-    [TypeIdentifier]
+    
     public interface ICommandBarControls : IEnumerable
     {
 
@@ -52,7 +52,7 @@ namespace PWICOMMANDBARSLib
     }
     [ComImport]
     [Guid("E86D72A0-7816-11D4-97AF-0010B50AA7D5")]
-    [TypeIdentifier]
+    
     public interface ICommandBar
     {
 
@@ -71,7 +71,7 @@ namespace PWICOMMANDBARSLib
     }
     [ComImport]
     [Guid("E86D729D-7816-11D4-97AF-0010B50AA7D5")]
-    [TypeIdentifier]
+    
     public interface ICommandBars : IEnumerable
     {
 
@@ -94,7 +94,7 @@ namespace PWICOMMANDBARSLib
     /// Styles combine bit flags. For example, caption 16 OR icon 1 gives 17, 17 + 256 gives 273 for
     /// caption below, and 16 + 4096 gives 4112 for wrapping.
     /// </summary>
-    [TypeIdentifier("e86d7290-7816-11d4-97af-0010b50aa7d5", "PWICOMMANDBARSLib.PWICommandBarButtonStyle")]
+    
     public enum PWICommandBarButtonStyle
     {
         pwiButtonAutomatic = 0,
@@ -107,7 +107,7 @@ namespace PWICOMMANDBARSLib
         pwiButtonWrapCaption = 4112
     }
 
-    [TypeIdentifier("e86d7290-7816-11d4-97af-0010b50aa7d5", "PWICOMMANDBARSLib.PWICommandControlType")]
+    
     public enum PWICommandControlType
     {
         pwictrlBUTTON = 1,
@@ -119,6 +119,6 @@ namespace PWICOMMANDBARSLib
     /// bCanceled is passed by reference, so a handler can set it to report cancellation back to the
     /// host.
     /// </summary>
-    [TypeIdentifier("e86d7290-7816-11d4-97af-0010b50aa7d5", "PWICOMMANDBARSLib._ICommandBarButtonEvents_ClickEventHandler")]
+    
     public delegate void _ICommandBarButtonEvents_ClickEventHandler([In] [MarshalAs(UnmanagedType.Interface)] CommandBarButton ctrl, [In] [Out] ref bool bCanceled);
 }

@@ -10,7 +10,7 @@ namespace pwiCOMGeometry
     /// The coordinate-format interfaces live in the pwiCOMGeometry type library, which uses a
     /// separate Guid family from the SylaDor types.
     /// </summary>
-    [ComImport, Guid("9937CE35-F9A0-11D3-A054-0060B057490A"), TypeIdentifier]
+    [ComImport, Guid("9937CE35-F9A0-11D3-A054-0060B057490A")]
     public interface ICoordFormat
     {
         /// <summary>
@@ -20,7 +20,7 @@ namespace pwiCOMGeometry
         string this[[In] int Index] { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60020000)] [return: MarshalAs(UnmanagedType.BStr)] get; }
     }
 
-    [ComImport, TypeIdentifier, Guid("9937CE32-F9A0-11D3-A054-0060B057490A")]
+    [ComImport, Guid("9937CE32-F9A0-11D3-A054-0060B057490A")]
     public interface ICoordFormatPoint3D : ICoordFormat
     {
         /// <summary>
@@ -37,7 +37,7 @@ namespace pwiCOMGeometry
         int NumberOfValue { [MethodImpl(MethodImplOptions.InternalCall), DispId(0x60020002)] get; }
     }
 
-    [ComImport, TypeIdentifier, Guid("9937CE34-F9A0-11D3-A054-0060B057490A")]
+    [ComImport, Guid("9937CE34-F9A0-11D3-A054-0060B057490A")]
     public interface ICoordFormatUnitVector3D : ICoordFormat
     {
         [DispId(0x60020000), IndexerName("Prefix")]
