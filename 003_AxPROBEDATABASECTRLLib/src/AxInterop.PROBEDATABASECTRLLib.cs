@@ -11,15 +11,15 @@ namespace AxPROBEDATABASECTRLLib
 	/// </summary>
 	[  
 	    System.ComponentModel.DesignTimeVisible(true),
-	    System.Windows.Forms.AxHost.ClsidAttribute("{56ee6106-8bc0-4e7e-a357-d281d6d9c07d}"),
+	    AxHost.ClsidAttribute("{56ee6106-8bc0-4e7e-a357-d281d6d9c07d}"),
 	 
 	    System.ComponentModel.DefaultEvent("OnCalibrationComplete"),
 	]
-	public class AxpdcTipCalib : System.Windows.Forms.AxHost
+	public class AxpdcTipCalib : AxHost
 	{
 	    private PROBEDATABASECTRLLib.IpdcTipCalib ocx ; 
 	    private AxpdcTipCalibEventMulticaster eventMulticaster ; 
-	    private System.Windows.Forms.AxHost.ConnectionPointCookie cookie ; 
+	    private AxHost.ConnectionPointCookie cookie ; 
 	    public AxpdcTipCalib() : base("56ee6106-8bc0-4e7e-a357-d281d6d9c07d")
 	    {  
 	    }
@@ -67,7 +67,7 @@ namespace AxPROBEDATABASECTRLLib
 	            // Throws rather than returning a default while no control is attached.
 	            if( this.ocx == null) 
 	            {
-	                throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ErrorReason", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
+	                throw new AxHost.InvalidActiveXStateException("ErrorReason", AxHost.ActiveXInvokeKind.PropertyGet);
 	            }
 	            return this.ocx.ErrorReason ;
 	        }
@@ -79,7 +79,7 @@ namespace AxPROBEDATABASECTRLLib
 	    {
 	        if( this.ocx == null) 
 	        {
-	            throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Calibrate", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
+	            throw new AxHost.InvalidActiveXStateException("Calibrate", AxHost.ActiveXInvokeKind.MethodInvoke);
 	        }
 	        // The control's result is passed through unchanged.
 	        bool rtnVal = this.ocx.Calibrate(a_tip, a_check_calib, a_entity) ;
@@ -91,7 +91,7 @@ namespace AxPROBEDATABASECTRLLib
 	    {
 	        if( this.ocx == null) 
 	        {
-	            throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalibrateWithController", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
+	            throw new AxHost.InvalidActiveXStateException("CalibrateWithController", AxHost.ActiveXInvokeKind.MethodInvoke);
 	        }
 	        bool rtnVal = this.ocx.CalibrateWithController(a_controller, a_tip, a_check_calib, a_ent) ;
 	        return rtnVal;
@@ -100,7 +100,7 @@ namespace AxPROBEDATABASECTRLLib
 	    {
 	        if( this.ocx == null) 
 	        {
-	            throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("StopCalibration", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
+	            throw new AxHost.InvalidActiveXStateException("StopCalibration", AxHost.ActiveXInvokeKind.MethodInvoke);
 	        }
 	        this.ocx.StopCalibration();
 	    }
@@ -116,7 +116,7 @@ namespace AxPROBEDATABASECTRLLib
 	            this.eventMulticaster = new AxpdcTipCalibEventMulticaster(this);
 	            // Create a connection point, advise the object of our sink, and retrieve a cookie
 	            // to identify the connection.
-	            this.cookie = new System.Windows.Forms.AxHost.ConnectionPointCookie(this.ocx, this.eventMulticaster, typeof(PROBEDATABASECTRLLib._IpdcTipCalibEvents));
+	            this.cookie = new AxHost.ConnectionPointCookie(this.ocx, this.eventMulticaster, typeof(PROBEDATABASECTRLLib._IpdcTipCalibEvents));
 	        }
 	        catch(System.Exception ) 
 	        {
@@ -195,9 +195,9 @@ namespace AxPROBEDATABASECTRLLib
 	}
 	[  
 	    System.ComponentModel.DesignTimeVisible(true),
-	    System.Windows.Forms.AxHost.ClsidAttribute("{81740007-bb7e-4b06-bccd-cd43aa405256}"),
+	    AxHost.ClsidAttribute("{81740007-bb7e-4b06-bccd-cd43aa405256}"),
 	] 
-	public class AxMachineCtrl2ComDlg : System.Windows.Forms.AxHost
+	public class AxMachineCtrl2ComDlg : AxHost
 	{
 	    /// <summary>
 	    /// This wrapper connects no event sink, so the control's events are not surfaced.
@@ -216,7 +216,7 @@ namespace AxPROBEDATABASECTRLLib
 	        {
 	            if( this.ocx == null) 
 	            {
-	                throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ManageLiveDatabase", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
+	                throw new AxHost.InvalidActiveXStateException("ManageLiveDatabase", AxHost.ActiveXInvokeKind.PropertyGet);
 	            }
 	            return this.ocx.ManageLiveDatabase ;
 	        }
@@ -224,7 +224,7 @@ namespace AxPROBEDATABASECTRLLib
 	        {
 	            if( this.ocx == null) 
 	            {
-	                throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ManageLiveDatabase", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
+	                throw new AxHost.InvalidActiveXStateException("ManageLiveDatabase", AxHost.ActiveXInvokeKind.PropertySet);
 	            }
 	            this.ocx.ManageLiveDatabase = value;
 	        }
@@ -242,7 +242,7 @@ namespace AxPROBEDATABASECTRLLib
 	        {
 	            if( this.ocx == null) 
 	            {
-	                throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("VisualAppearance", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
+	                throw new AxHost.InvalidActiveXStateException("VisualAppearance", AxHost.ActiveXInvokeKind.PropertySet);
 	            }
 	            this.ocx.VisualAppearance = value;
 	        }
@@ -251,7 +251,7 @@ namespace AxPROBEDATABASECTRLLib
 	    {
 	        if( this.ocx == null) 
 	        {
-	            throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Show", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
+	            throw new AxHost.InvalidActiveXStateException("Show", AxHost.ActiveXInvokeKind.MethodInvoke);
 	        }
 	        this.ocx.Show(pProtocol);
 	    }
@@ -270,9 +270,9 @@ namespace AxPROBEDATABASECTRLLib
 	}
 	[  
 	    System.ComponentModel.DesignTimeVisible(true),
-	    System.Windows.Forms.AxHost.ClsidAttribute("{93f1a083-7197-42c1-9f49-4628d5a34046}"),
+	    AxHost.ClsidAttribute("{93f1a083-7197-42c1-9f49-4628d5a34046}"),
 	]
-	public class AxChangeProbeItemDlg : System.Windows.Forms.AxHost
+	public class AxChangeProbeItemDlg : AxHost
 	{
 	    private PROBEDATABASELib.IChangeProbeItemDlg ocx ; 
 	    public AxChangeProbeItemDlg() : base("93f1a083-7197-42c1-9f49-4628d5a34046")
@@ -286,7 +286,7 @@ namespace AxPROBEDATABASECTRLLib
 	    {
 	        if( this.ocx == null) 
 	        {
-	            throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Show", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
+	            throw new AxHost.InvalidActiveXStateException("Show", AxHost.ActiveXInvokeKind.MethodInvoke);
 	        }
 	        this.ocx.Show(a_database, ref a_vcard);
 	    }

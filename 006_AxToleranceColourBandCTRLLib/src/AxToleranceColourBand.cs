@@ -15,7 +15,7 @@ namespace AxToleranceColourBandCTRLLib
     [ClsidAttribute("{ee6576d2-9b76-46bc-8b12-552e1c09efe2}")]
     [DesignTimeVisibleAttribute(true)]
     [DefaultEventAttribute("OnRequestColour")]
-    public class AxToleranceColourBand : System.Windows.Forms.AxHost
+    public class AxToleranceColourBand : AxHost
     {
         
         /// <summary>
@@ -29,7 +29,7 @@ namespace AxToleranceColourBandCTRLLib
         /// <summary>
         /// Set only by CreateSink; DetachSink uses it to end the event connection.
         /// </summary>
-        private System.Windows.Forms.AxHost.ConnectionPointCookie cookie;
+        private AxHost.ConnectionPointCookie cookie;
         public AxToleranceColourBand() : 
                 base("ee6576d2-9b76-46bc-8b12-552e1c09efe2")
         {

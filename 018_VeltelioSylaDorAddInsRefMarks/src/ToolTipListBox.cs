@@ -45,13 +45,10 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
             {
                 // The mouse is over an item.
                 string s = Items[index].ToString();
-                // The device context from GetDC must be released on the same window handle
-                // straight after use.
-                System.IntPtr hDc = GetDC(this.Handle);
+                // Measured in managed code: user32/gdi32 are not there on every system.
+                System.Drawing.Size extent = TextRenderer.MeasureText(s, Font);
                 SIZE size;
-                size.cx = 0; size.cy = 0;
-                GetTextExtentPoint32(hDc, s, s.Length, ref size);
-                ReleaseDC(this.Handle, hDc);
+                size.cx = extent.Width; size.cy = extent.Height;
                 switch (m_tooltipType)
                 {
                     case 0:
