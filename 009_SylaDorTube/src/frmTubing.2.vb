@@ -6,14 +6,6 @@ Imports TordaRia
 Partial Public Class frmTubing
     Inherits System.Windows.Forms.Form
 
-    Private Lang_Msg_CheckInputData As String
-    Private Lang_PWI_CreateNewProject As String
-    Private Lang_PWI_BestFit As String
-    Private Lang_PWI_End As String
-    Private Lang_PWI_GroupProbing As String
-    Private Lang_PWI_BestFitName As String
-    Private Lang_PWI_GroupResult As String
-
 #Region "Context Menu"
 
     Private Sub oContextMenuStrip_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles oContextMenuStrip.ItemClicked

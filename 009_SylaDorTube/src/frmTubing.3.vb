@@ -7,7 +7,6 @@ Partial Public Class frmTubing
 #Region " Windows Form Designer generated code "
 
 #End Region
-    Private Lang_Msg_Error2 As String
 
 
 

@@ -2,8 +2,6 @@ Imports TordaRia
 Imports TordaRia.ApplicationTools
 Imports SylaDor
 Imports PWIMATHBOXLib
-Imports SylaDor.IParameter
-Imports SylaDor.IGeometricGroup
 Imports SylaDor.Loops
 Imports SylaDor.References
 Imports clsPWIObjects
@@ -12,19 +10,6 @@ Imports System.IO
 
 Partial Public Class frmTubing
     Inherits System.Windows.Forms.Form
-
-    Dim Lang_Msg_LicenceErrorMsg As String
-    Dim Lang_Msg_LicenceError As String
-    Dim Lang_Msg_InputDataError As String
-    Dim Lang_PWI_PlaneStart As String
-    Dim Lang_PWI_PlaneEnd As String
-    Dim Lang_PWI_CreatePlaneEnd As String
-    Dim Lang_PWI_CreatePoint As String
-    Dim Lang_PWI_CreatePosition As String
-    Dim Lang_PWI_PointN As String
-    Dim Lang_PWI_PositionN As String
-    Dim Lang_PWI_CreateCylindreNN As String
-    Dim Lang_PWI_CylindreNN As String
 
     ' Scanned
 
@@ -495,7 +480,7 @@ Partial Public Class frmTubing
     Private Sub LoadDataFromFile()
 
         Try
-            OpenFileDialog.InitialDirectory = Application.StartupPath & "\Sample"
+            OpenFileDialog.InitialDirectory = System.Windows.Forms.Application.StartupPath & "\Sample"
 
             If OpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Dim sFilePath As String = OpenFileDialog.FileName
@@ -666,7 +651,10 @@ Partial Public Class frmTubing
                     li.SubItems.Add(sCut(3))
                     li.SubItems.Add("")
                     li.SubItems.Add("")
+                    li.SubItems.Add("")
                     li.SubItems.Add(sCut(4))
+                    li.SubItems.Add("")
+                    li.SubItems.Add("")
             End Select
         Loop
 

@@ -146,8 +146,8 @@ Partial Public Class frmTubing
         oNomPt1.Name = oCyl1.Name & "_BasePoint"
         oNomPt1.ParameterPoint.Point = oCyl1.ParameterBasePoint.Point
         oNomPt2 = CType(oAuxiliaryGroup.SequenceItems.AddItem(SylaDor.PWI_EntityItemType.pwi_ent_NominalPoint_), SylaDor.NominalPoint)
-        oNomPt1.Name = oCyl1.Name & "_BasePoint"
-        oNomPt1.ParameterPoint.Point.SetCoordinates(oCyl1.ParameterBasePoint.Point.X + oCyl1.ParameterHeight.Value * oCyl1.PropertyDirection.Measured(0, DOC.ActiveMeasure), oCyl1.ParameterBasePoint.Point.Y + oCyl1.ParameterHeight.Value * oCyl1.PropertyDirection.Measured(0, DOC.ActiveMeasure), oCyl1.ParameterBasePoint.Point.Z + oCyl1.ParameterHeight.Value * oCyl1.PropertyDirection.Measured(0, DOC.ActiveMeasure))
+        oNomPt2.Name = oCyl1.Name & "_TopPoint"
+        oNomPt2.ParameterPoint.Point.SetCoordinates(oCyl1.ParameterBasePoint.Point.X + oCyl1.ParameterHeight.Value * oCyl1.PropertyDirection.Measured(0, DOC.ActiveMeasure), oCyl1.ParameterBasePoint.Point.Y + oCyl1.ParameterHeight.Value * oCyl1.PropertyDirection.Measured(1, DOC.ActiveMeasure), oCyl1.ParameterBasePoint.Point.Z + oCyl1.ParameterHeight.Value * oCyl1.PropertyDirection.Measured(2, DOC.ActiveMeasure))
 
         ' One Y, B and C item is created per pair, all numbered k + 1.
         oMetYDist = CType(oYBC.SequenceItems.AddItem(SylaDor.PWI_EntityItemType.pwi_ent_Meas_Distance2Points_), SylaDor.Meas_Distance2Points)
@@ -226,6 +226,16 @@ Partial Public Class frmTubing
         ' These are ByVal parameters, so clearing them does not touch the caller's references.
         oCyl1 = Nothing
         oCyl2 = Nothing
+    End Sub
+    ''' <summary>
+    ''' Probed cylinders (and the plane or patch Button1 passes at the ends) get the same Y, B and C
+    ''' items as scanned ones: the work is CreateYBCItems2Sc's.
+    ''' </summary>
+    Sub CreateYBCItems2(oCyl1 As SylaDor.Feat_Cylinder, oCyl2 As SylaDor.Feat_Cylinder, ByVal k As Integer)
+        CreateYBCItems2Sc(oCyl1, oCyl2, k)
+    End Sub
+    Sub CreateYBCItems1Sc(oCyl1 As SylaDor.LaserScannedCylinder, oCyl2 As SylaDor.LaserScannedCylinder, ByVal k As Integer)
+        CreateYBCItems2Sc(oCyl1, oCyl2, k)
     End Sub
     Function NumberOfCylinders(oGeometricGroup As SylaDor.GeometricGroup) As Integer
         NumberOfCylinders = 0

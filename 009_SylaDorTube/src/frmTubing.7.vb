@@ -225,7 +225,7 @@ Partial Public Class frmTubing
 
         ' blnScanned always mirrors the checkbox, and the tree button's icon changes to match.
         If chkScan.Checked = True Then
-            ButCreateSylaDorTree.Image = My.Resources.Resources.CylScan
+            ButCreateSylaDorTree.Image = My.Resources.Images.CylScan
             blnScanned = True
         Else
             ButCreateSylaDorTree.Image = My.Resources.Images.CylProb32

@@ -654,7 +654,7 @@ Partial Class frmTubing
         '
         'chkScan
         '
-        Me.chkScan.Image = My.Resources.Resources.CylScan
+        Me.chkScan.Image = My.Resources.Images.CylScan
         Me.chkScan.Location = New System.Drawing.Point(221, 345)
         Me.chkScan.Margin = New System.Windows.Forms.Padding(2)
         Me.chkScan.Name = "chkScan"
@@ -894,7 +894,7 @@ Partial Class frmTubing
         '
         'ImageListIco16
         '
-        Me.ImageListIco16.ImageStream = CType(resources.GetObject("ImageListIco16.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.ImageListIco16.Images.AddRange({My.Resources.Images.CylProb32, My.Resources.Images.Save32, My.Resources.Images.New32, My.Resources.Images.CylProbValid32})
         Me.ImageListIco16.TransparentColor = System.Drawing.Color.Transparent
         Me.ImageListIco16.Images.SetKeyName(0, "CylProb32.ico")
         Me.ImageListIco16.Images.SetKeyName(1, "Save32.png")

@@ -1,13 +1,13 @@
 ' Stand-in for the Windows kernel32 ini-file calls (GetPrivateProfileString/WritePrivateProfileString),
 ' which Mono cannot call: the same signatures, reading and writing the ini file as plain text.
-' Sections and keys match without regard to case, as on Windows.
+' Sections and keys match without regard to case or surrounding blanks, as on Windows.
 Friend Module PrivateProfile
 
     Private Function FindSection(ByVal lines As List(Of String), ByVal section As String) As Integer
         For i As Integer = 0 To lines.Count - 1
             Dim line As String = lines(i).Trim()
             If line.StartsWith("[") AndAlso line.EndsWith("]") AndAlso
-               String.Equals(line.Substring(1, line.Length - 2).Trim(), section, StringComparison.OrdinalIgnoreCase) Then Return i
+               String.Equals(line.Substring(1, line.Length - 2).Trim(), section.Trim(), StringComparison.OrdinalIgnoreCase) Then Return i
         Next
         Return -1
     End Function
@@ -18,7 +18,7 @@ Friend Module PrivateProfile
         sectionEnd = sectionLine + 1
         While sectionEnd < lines.Count AndAlso Not lines(sectionEnd).Trim().StartsWith("[")
             Dim equal As Integer = lines(sectionEnd).IndexOf("="c)
-            If found = -1 AndAlso equal > 0 AndAlso String.Equals(lines(sectionEnd).Substring(0, equal).Trim(), key, StringComparison.OrdinalIgnoreCase) Then found = sectionEnd
+            If found = -1 AndAlso equal > 0 AndAlso String.Equals(lines(sectionEnd).Substring(0, equal).Trim(), key.Trim(), StringComparison.OrdinalIgnoreCase) Then found = sectionEnd
             sectionEnd += 1
         End While
         Return found
