@@ -292,7 +292,7 @@ Public Class CopyItems
                                 Dim oNewGp As SylaDor.ISurfaceGroup = CreateATransformedCopyOfACNCgroup(oCNCGroupExtrusion, mat)
                                 SetCloneName(oSeqItem, i, oNewGp)
                                 Try
-                                    TransformOrientPoint(oActItemToCopy, mat)
+                                    TransformOrientPoint(oNewGp, mat)
                                 Catch ex As System.Exception
                                     ' not concerned with not being able to transform an orientation point with no entities
                                 End Try

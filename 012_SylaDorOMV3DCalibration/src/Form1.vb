@@ -437,7 +437,7 @@ Public Class Form1
 
         'Check that the selected sphere has been measured in the active document
 
-        Dim oCurrMeas As SylaDor.ISequenceItem
+        Dim oCurrMeas As SylaDor.measure
 
         doc = pi.ActiveDocument
         oCurrMeas = doc.ActiveMeasure
@@ -789,7 +789,7 @@ Public Class Form1
 
         For Each sDir In IO.Directory.GetDirectories(sTemplatePath)
 
-            sDir = sDir.Replace(sTemplatePath & "\", "")
+            sDir = IO.Path.GetFileName(sDir)
             ControllerComboBox.Items.Add(sDir)
 
         Next
@@ -1248,7 +1248,7 @@ Public Class Form1
         'no version specified                        Version 13.1 and below                                     unsupported
 
         Dim oFSO As Object = CreateObject("Scripting.FileSystemObject")
-        Dim sSystemDriveLetter As String = Environment.SystemDirectory.Substring(0, 3)
+        Dim sSystemDriveLetter As String = Mid(Environment.SystemDirectory, 1, 3)
         Dim pi As SylaDor.Application
 
         ' sSylaDorCOM is converted to a number for this comparison. "19" gives 19 >= 12.2, so

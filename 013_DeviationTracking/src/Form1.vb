@@ -600,6 +600,12 @@ Public Class Form1
     End Sub
 
     Private Sub doc_OnUnitChange(ByVal newUnits As pwiMathbox.PWI_Units) Handles doc.OnUnitChange
+        ' InitialisePIDeviation scales only towards inches, so going back to millimetres scales back here.
+        If newUnits <> pwiMathbox.PWI_Units.PWI_UNIT_INCH Then
+            dProximity = dProximity / dInches
+            dHighTol = dHighTol / dInches
+            dLowTol = dLowTol / dInches
+        End If
         InitialisePIDeviation()
     End Sub
 
