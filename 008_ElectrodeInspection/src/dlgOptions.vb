@@ -335,7 +335,7 @@ Public Class dlgOptions
             If CheckFileExists(txtJobDetailsInputFileName) Then
                 strLines(i) = "InputFromFile = " & txtJobDetailsInputFileName.Text
                 frmElectrodeInspection.ImportJobDetailsFrom = "File"
-                frmElectrodeInspection.ImportJobDetailsFrom = txtJobDetailsInputFileName.Text
+                frmElectrodeInspection.InputFileName = txtJobDetailsInputFileName.Text
             Else
                 strLines(i) = "InputFromFile = "
             End If

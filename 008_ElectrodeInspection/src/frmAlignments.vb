@@ -108,7 +108,7 @@ Public Class frmAlignments
             Exit Sub
         End If
         For Each sFile In sFiles
-            sFile = sFile.Replace(IO.Directory.GetParent(sFile).ToString, "")
+            sFile = IO.Path.GetFileName(sFile)
             sFile = sFile.Replace("\", "")
             oCombo.Items.Add(sFile.ToString)
         Next
@@ -189,7 +189,7 @@ Public Class frmAlignments
         If sFiles.Length = 0 Then
         Else
             For Each sFile In sFiles
-                sFile = sFile.Replace(IO.Directory.GetParent(sFile).ToString, "")
+                sFile = IO.Path.GetFileName(sFile)
                 sFile = sFile.Replace("\", "")
                 sFile = sFile.Replace(".mat", "")
                 oCombo.Items.Add(sFile.ToString)

@@ -38,7 +38,7 @@ Public Class frmElectrodeInspection
     Public Shared BFItems As String = ""
     Public Shared CADFilesFolder_temp As String = "C:\temp"
     Public Shared sPILang As String = "English"
-    Dim sConfigPath As String = "C:\ProgramData\Autodesk\SylaDor\InspectionWizard_config.dat"
+    Dim sConfigPath As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Autodesk", "SylaDor", "InspectionWizard_config.dat")
     Public Shared PartFilesFolder As String = ""
     Public App_path As String = Application.StartupPath.ToString ' filepath for resource files
     Public Shared strAlignmentFile As String = ""
@@ -473,6 +473,7 @@ Public Class frmElectrodeInspection
     End Sub
 
     Public Sub CreateConfigDat(ByVal contents1 As String())
+        Directory.CreateDirectory(Path.GetDirectoryName(sConfigPath))
         File.WriteAllLines(sConfigPath, contents1)
     End Sub
 

@@ -42,8 +42,8 @@ Public Class frmMain_PWIOnly
     Dim sPTSFile As String
     Public dictConfig As New System.Collections.Generic.Dictionary(Of String, String)
     Public App_path As String = System.Windows.Forms.Application.StartupPath.ToString
-    Dim sBFLimitsFile As String = "C:\ProgramData\Autodesk\SylaDor\electrode_settings.xml"
-    Dim sBFLimitsFileConfig As String = "C:\ProgramData\Autodesk\SylaDor\electrode_settings.xml"
+    Dim sBFLimitsFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Autodesk", "SylaDor", "electrode_settings.xml")
+    Dim sBFLimitsFileConfig As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Autodesk", "SylaDor", "electrode_settings.xml")
     ''' <summary>
     ''' Twelve slots, as low/high pairs for X, Y, Z, A, B, C: index 0 is X low, 1 is X high, up to
     ''' 11 is C high. Text box txtN shows slot N-1.
@@ -187,7 +187,7 @@ Public Class frmMain_PWIOnly
             Safe_Z = sAllStrings(15)
             Probe_tool = sAllStrings(16)
             sWPCS = sAllStrings(17)
-            have_you_run_the_probepaths = sAllStrings(16)
+            have_you_run_the_probepaths = sAllStrings(18)
             Do_you_want_to_perform_Further_inspection = sAllStrings(19)
             Select_region_to_inspect = sAllStrings(20)
             warning_correct_alignment = sAllStrings(21)
@@ -449,7 +449,7 @@ Public Class frmMain_PWIOnly
         BFAuto = frmElectrodeInspection.BFAuto
         BFItems = frmElectrodeInspection.BFItems
 
-        sTempDrive = "C:\"
+        sTempDrive = Path.GetTempPath()
         CHUCKAlignmentsFolder = frmElectrodeInspection.CHUCKAlignmentsFolder
         If frmElectrodeInspection.gIsElectrode Then
             strAlignmentFile = frmElectrodeInspection.E_Alignment
@@ -735,8 +735,8 @@ Public Class frmMain_PWIOnly
 
 
         ' Must match the folder unzip uses: the archive's file name, extension included, under
-        ' C:\temp\CNCElectrode.
-        Dim sAllFilesInExtractedFolder As String = sTempDrive & "temp\CNCelectrode\" & Path.GetFileName(sFileName)
+        ' the temp folder's temp\CNCElectrode.
+        Dim sAllFilesInExtractedFolder As String = sTempDrive & "temp\CNCElectrode\" & Path.GetFileName(sFileName)
 
         Dim aFiles() As String
         Dim str As String = ""
@@ -871,7 +871,7 @@ Public Class frmMain_PWIOnly
                     flgFile = False
                     If CheckedListBox1.SelectedItem Is Nothing Then Exit Sub
                     strSelectedElectrodeDirectory = CheckedListBox1.SelectedItem.ToString
-                    sSelectedCADFilePath = CADFilesFolder_temp & "\" & strSelectedElectrodeDirectory
+                    sSelectedCADFilePath = Path.GetFullPath(CADFilesFolder_temp & "\" & strSelectedElectrodeDirectory)
 
                     Cursor = Cursors.WaitCursor : Me.Refresh()
                     dgkFiles = IO.Directory.GetFiles(sSelectedCADFilePath, "*.DGK")
@@ -907,7 +907,7 @@ Public Class frmMain_PWIOnly
                     If Directory.Exists(inspectionFolder) Then
                         sNewDGKFile = Replace(sDGKFile, dgkFilesFolder, inspectionFolder)
                         IO.File.Copy(sDGKFile, sNewDGKFile, True)
-                        sDGKFile = sNewDGKFile
+                        sDGKFile = Path.GetFullPath(sNewDGKFile)
                     End If
                     Try
                         piObject.LoadCAD_DGK(sDGKFile)
@@ -1458,14 +1458,14 @@ HereWeAre:
         End If
     End Sub
     ''' <summary>
-    ''' Recreates C:\temp and its CNCElectrode folder, then deletes CNCElectrode recursively. The
-    ''' current directory is moved to C:\temp first, because other methods set it inside the
+    ''' Recreates temp under the temp folder with its CNCElectrode folder, then deletes CNCElectrode recursively. The
+    ''' current directory is moved to that temp folder first, because other methods set it inside the
     ''' extracted folders, and Windows will not delete a process's current directory. Every error is
     ''' swallowed.
     ''' </summary>
     Sub CleanTempFolder()
         Try
-            sTempDrive = "C:\"
+            sTempDrive = Path.GetTempPath()
             If Not Directory.Exists(sTempDrive & "temp\") Then Directory.CreateDirectory(sTempDrive & "temp\")
             Directory.SetCurrentDirectory(sTempDrive & "temp\")
             If Not Directory.Exists(sTempDrive & "temp\CNCElectrode\") Then Directory.CreateDirectory(sTempDrive & "temp\CNCElectrode\")
@@ -1480,8 +1480,8 @@ HereWeAre:
         End Try
     End Sub
     ''' <summary>
-    ''' Extracts the archive into C:\temp\CNCElectrode\&lt;archive file name&gt;, for example
-    ''' D:\jobs\E01.trode goes to C:\temp\CNCElectrode\E01.trode. It returns True only when
+    ''' Extracts the archive into &lt;temp folder&gt;\temp\CNCElectrode\&lt;archive file name&gt;, for example
+    ''' D:\jobs\E01.trode goes to &lt;temp folder&gt;\temp\CNCElectrode\E01.trode. It returns True only when
     ''' contents.txt ends up at the top of that folder. Any exception gives False.
     ''' </summary>
     Private Function unzip(ByRef sFile As String) As Boolean

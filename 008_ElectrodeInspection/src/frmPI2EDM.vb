@@ -48,7 +48,7 @@ Public Class frmPI2EDM
         Dim nRc As Integer
         Dim sTemp As String
         If Directory.Exists(sPath) Then
-            sFiles = Directory.GetFiles(sPath)
+            sFiles = Directory.GetFiles(sPath.Replace("\", Path.DirectorySeparatorChar))
         Else
             sFiles = New String() {}
         End If
@@ -357,7 +357,7 @@ Form_Resize_Error:
         For Each itm As String In listdirs
             ' Strips the parent path and the slashes, leaving the bare folder name. For example,
             ' "C:\App\pwi\Copper" becomes "Copper".
-            itm = itm.Replace(Directory.GetParent(itm).ToString(), "")
+            itm = Path.GetFileName(itm)
             itm = itm.Replace("\", "")
             Combo1.Items.Add(itm.ToString())
         Next

@@ -152,7 +152,7 @@ Public Class CopyItems
         End Function
 
         ' ------------
-        Private Function CreateATransformedCopyOfACNCgroup(ByVal oCNCGroup As SylaDor.ISurfaceGroup, ByVal oMatrix As pwiCOMGeometry.ITransform) As SylaDor.ISurfaceGroup
+        Public Shared Function CreateATransformedCopyOfACNCgroup(ByVal doc As SylaDor.Document, ByVal oCNCGroup As SylaDor.ISurfaceGroup, ByVal oMatrix As pwiCOMGeometry.ITransform) As SylaDor.ISurfaceGroup
             Dim oPcSolidHollow As New PROBEPATHLIB.ProbePath
             oPcSolidHollow = oCNCGroup.CNCProbePath()
             Dim oCNCGp As SylaDor.ISurfaceGroup
@@ -289,7 +289,7 @@ Public Class CopyItems
 
 
                                 oCNCGroupExtrusion = oSeqItem
-                                Dim oNewGp As SylaDor.ISurfaceGroup = CreateATransformedCopyOfACNCgroup(oCNCGroupExtrusion, mat)
+                                Dim oNewGp As SylaDor.ISurfaceGroup = CreateATransformedCopyOfACNCgroup(doc, oCNCGroupExtrusion, mat)
                                 SetCloneName(oSeqItem, i, oNewGp)
                                 Try
                                     TransformOrientPoint(oNewGp, mat)

@@ -21,7 +21,7 @@ Partial Public Class RealSparkGap
     Dim ExportFileTemplate As String = ""
     Dim mMathBox As New MathToolbox
     Dim sChuckAlignment As String = ""
-    Private Const ConfigPath = "C:\ProgramData\Autodesk\SylaDor\InspectionWizard_config.dat"
+    Private Shared ReadOnly ConfigPath As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Autodesk", "SylaDor", "InspectionWizard_config.dat")
     ''' <summary>
     ''' The surface group is found by the linked feature's name, so both must share the same name.
     ''' </summary>

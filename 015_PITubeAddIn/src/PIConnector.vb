@@ -305,4 +305,21 @@ Public Class PIConnector
         form.ShowDialog()
     End Sub
 
+    ' The host calls the commands registered with AddCommand back by name, as it calls SVSwitch.
+    Sub RoundTube()
+        control1_Click(control1, False)
+    End Sub
+
+    Sub SquareTube()
+        control2_Click(control2, False)
+    End Sub
+
+    Sub TubeRoute()
+        control3_Click(control3, False)
+    End Sub
+
+    Sub FeatGen()
+        control4_Click(control4, False)
+    End Sub
+
 End Class

@@ -248,6 +248,8 @@ GetOut:
                                 Result = Result & FormatNumber(CDbl(txtBendRad.Text), 8)
                                 Result = Result & vbCrLf
                             End If
+                            ' The nominal row stands for the point; no measured row follows.
+                            Continue For
                         End If
                     End If
                     Dim mPt As PropertyPoint3D = CType(gp1.Properties.Item(1), PropertyPoint3D)
@@ -355,17 +357,17 @@ GetOut:
     End Sub
 
 
-    Private Sub Form_Unload(ByVal Cancel As Integer)
+    Private Sub Form_Unload(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
         SaveSetting("TubeRouteTool", "PartPath", "Path", SavePath)
     End Sub
 
     ''' <summary>
-    ''' Only txtPath changes here. The part file is written under SavePath, which is set when the
-    ''' form loads.
+    ''' The part file is written under the folder chosen here.
     ''' </summary>
     Private Sub cmdBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click
         FolderBrowserDialog1.ShowDialog()
         txtPath.Text = FolderBrowserDialog1.SelectedPath
+        SavePath = txtPath.Text
     End Sub
 
 End Class

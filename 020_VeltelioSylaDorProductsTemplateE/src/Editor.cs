@@ -20,6 +20,10 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
             TemplateInfo info = new TemplateInfo(a_path);
             window.Template = info;
 
+            // The floating panels are held by the main window, so the template opens inside one.
+            EditorMain holder = new EditorMain();
+            window.MdiParent = holder;
+            holder.Show();
             window.Show();
         }
     }

@@ -4,7 +4,6 @@ using System.Data;
 using System.Windows.Forms;
 using System.IO;
 using System.Xml;
-using Veltelio.Utils.Localization;
 using mshtml;
 using Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace;
 
@@ -573,8 +572,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
                                                             r[m_name_col_header_c].ToString(),
                                                             r[m_value_col_header_c].ToString(),
                                                            varIsValue
-                                                           ? PIVariable.VariableCaptionType.DisplayValue
-                                                           : PIVariable.VariableCaptionType.DisplayTitle);
+                                                           ? PIVariable.VariableCaptionType.Value
+                                                           : PIVariable.VariableCaptionType.Title);
                             // Any exception in this pass is swallowed, leaving the remaining
                             // variables unrecorded.
                             RecordVariable(ve, var);
@@ -622,7 +621,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
 
             // Fill it with a "correct" variable view
             string variable_string;
-            if (var.Type == PIVariable.VariableCaptionType.DisplayValue)
+            if (var.Type == PIVariable.VariableCaptionType.Value)
             {                
                 // The UID and value are inserted as they are, without HTML escaping, so markup
                 // characters in them become part of the cell.

@@ -3,7 +3,6 @@ using System.Windows.Forms;
 using System.IO;
 using System.Web;
 using System.Reflection;
-using Veltelio.Utils.Localization;
 using mshtml;
 using AxSHDocVw;
 
@@ -146,7 +145,9 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
 
         public static void HideCaret(IntPtr hWnd)
         {
-            HideCaretSystem(hWnd);
+            // The caret call exists only in the Windows user32 library.
+            if (Environment.OSVersion.Platform == PlatformID.Win32NT)
+                HideCaretSystem(hWnd);
         }
     }
 }

@@ -284,7 +284,7 @@ namespace VXelementsApi
 
                 mpChannel = new IpcChannel(properties, pIClientSinkProvider, pIServerSinkProvider);
 
-                ChannelServices.RegisterChannel(mpChannel, true);
+                ChannelServices.RegisterChannel(mpChannel, false);
                 
                 // Version checking
                 try

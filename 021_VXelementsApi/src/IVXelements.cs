@@ -9,6 +9,12 @@ namespace VXelementsApi
     /// </summary>
     public interface IVXelements
     {
+        /// <summary>
+        /// The API version of this client. A running VXelements serves it when its
+        /// ExecutingApiVersion is at least this value.
+        /// </summary>
+        const int ApiVersion = 1;
+
         int ExecutingApiVersion
         {
             get;

@@ -177,15 +177,15 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 
 		/// <summary>
 		/// The flag is cleared even when the API is no longer connected, so a later StartVx
-		/// attaches again.
+		/// attaches again; the Disconnected handler goes too, so a later attach adds it only once.
 		/// </summary>
 		private void detach_from_vxelements_events()
 		{
+			ApiManager.Disconnected -=
+				new ApiManager.EventHandler(api_disconnected);
+
 			if (ApiManager.IsConnected && m_attached)
 			{
-				ApiManager.Disconnected -=
-					new ApiManager.EventHandler(api_disconnected);
-				
 				ApiManager.VXelements.VXscan.ScanStartedEvent.RemoveEvent(
 					m_scan_started_event_invoker);
 
@@ -428,8 +428,13 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 
 			m_bin_reader = new BinaryReader(m_net_stream, Encoding.Unicode);
 
-			// A fresh stopwatch per connection gives filter its time base.
+			// A fresh stopwatch per connection gives filter its time base; the marks of the last
+			// connection go with the old one.
 			m_stop_watch = new Stopwatch();
+
+			m_position_ticks = 0L;
+
+			m_measure_ticks = 0L;
 
 			m_stop_watch.Start();
 

@@ -1,5 +1,4 @@
 using System;
-using System.ErrorDB;
 
 namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit
 {

@@ -1,7 +1,6 @@
 using mshtml;
 using System;
 using System.Collections;
-using System.ErrorDB;
 using System.IO;
 using System.Windows.Forms;
 using Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit;

@@ -36,7 +36,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit
             a_path = "";
 
             return get_path(out string file_path)
-                && HeaderAndFooter.rteLogo.find_relative_path(a_base_path, file_path, 
+                && Customizers.HeaderAndFooter.rteLogo.find_relative_path(a_base_path, file_path, 
                                               out a_path);
         }
         
@@ -55,7 +55,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit
         }
         
         /// <summary>
-        /// Returns "" for an empty path, a located file that is not a drive-rooted path or does not
+        /// Returns "" for an empty path, a located file that is not a rooted path or does not
         /// exist, or a declined overwrite. A file already under the template folder is used in
         /// place. Any other file is copied into that folder under its file name. The result is
         /// HTML-encoded.
@@ -74,7 +74,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit
             
             string   norm_src;
                 
-            if(image_src.IndexOf(@":\") != -1)
+            if(Path.IsPathRooted(image_src))
             {
                 norm_src = Path.GetFullPath(image_src);
             

@@ -1,6 +1,7 @@
 // Host stand-in: the probe-path library (PROBEPATHLIB) and the OMV importer (OMVLINKLIBLib) of the host.
 // A probe path is a plain list of moves (positional moves and measure moves) that can be copied and
-// transformed; the OMV importer is set up and run by 008 and reports its state.
+// transformed; the OMV importer is set up and run by 008, reads the measured points of its input file
+// into the document and reports its state.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -68,6 +69,21 @@ namespace PROBEPATHLIB
         public ProbePositionalCoordType CoordType { get; set; }
 
         internal ProbePathItemClass Copy() => (ProbePathItemClass)MemberwiseClone();
+
+        /// What the item measures with: Definition.SensorDefinition is the active probe tip of the active document.
+        public ProbePathItemDefinitionClass Definition { get; } = new ProbePathItemDefinitionClass();
+    }
+
+    public class ProbePathItemDefinitionClass
+    {
+        public object SensorDefinition
+        {
+            get
+            {
+                var sim = SylaDor.ApplicationClass.Instance.ActiveDocument?.Simulator as SylaDor.SimulatorClass;
+                return sim == null ? new SylaDor.TipClass() : ((SylaDor.CarriageClass)((SylaDor.ProbeDatabaseClass)sim.ProbeDatabase).Carriage).ActiveTip;
+            }
+        }
     }
 
     public class ProbingParametersClass : ProbingParameters
@@ -136,6 +152,9 @@ namespace PROBEPATHLIB
             }
         }
 
+        /// The items in path order, 0-based (Items(0) is the first).
+        public IList Items => m_items.ToArray();
+
         public IEnumerator GetEnumerator() => m_items.ToArray().GetEnumerator();
     }
 
@@ -184,12 +203,36 @@ namespace OMVLINKLIBLib
 
         public void Setup(string readerFile, OMVDataSourceType source) { ReaderFile = readerFile; }
 
-        /// Fails as the host's importer does when the input file cannot be read.
+        /// Fails as the host's importer does when the input file cannot be read. Otherwise the measured
+        /// points of the file ("X Y Z" a line, blank-separated; other lines skipped) become, in order, the
+        /// measured points of the document's surface points in the importer's measure.
         public void Run()
         {
             string input = Configuration.InputFileName;
             if (string.IsNullOrEmpty(input) || !System.IO.File.Exists(input.Replace('\\', System.IO.Path.DirectorySeparatorChar)))
                 throw new COMException("OMV input file not found: " + input);
+            State = OMVState.OMV_RUNNING;
+            var points = new List<double[]>();
+            foreach (string line in System.IO.File.ReadAllLines(input.Replace('\\', System.IO.Path.DirectorySeparatorChar)))
+            {
+                string[] w = line.Split(new[] { ' ', '\t', ',', ';' }, StringSplitOptions.RemoveEmptyEntries);
+                double x = 0, y = 0, z = 0;
+                var inv = System.Globalization.CultureInfo.InvariantCulture;
+                if (w.Length >= 3 && double.TryParse(w[w.Length - 3], System.Globalization.NumberStyles.Float, inv, out x) &&
+                    double.TryParse(w[w.Length - 2], System.Globalization.NumberStyles.Float, inv, out y) &&
+                    double.TryParse(w[w.Length - 1], System.Globalization.NumberStyles.Float, inv, out z))
+                    points.Add(new[] { x, y, z });
+            }
+            var doc = (SylaDor.DocumentClass)Document;
+            var measure = Measure ?? doc.ActiveMeasure;
+            int n = 0;
+            foreach (var item in doc.AllItems())
+            {
+                if (n >= points.Count) break;
+                if (!item.IsA(SylaDor.PWI_SequenceItemInterfaceType.pwi_sq_ISurfacePointItem)) continue;
+                item.GetProperty("Point").SetMeasured(measure, points[n++]);
+                item.MarkMeasured(measure, DateTime.Now);
+            }
             State = OMVState.OMV_NOT_RUNNING;
         }
     }

@@ -335,7 +335,13 @@ namespace SylaDor
         public Document Document => m_doc;
         public int UniqueID { get; }
         public bool IsSimulated => false;
-        public object ActiveAlignment { get; set; }
+        private object m_activeAlignment;
+        /// The alignment set active in this measure; until one is set, the document's last top-level alignment.
+        public object ActiveAlignment
+        {
+            get => m_activeAlignment ?? m_doc.Items.List.LastOrDefault(i => i.IsA(PWI_SequenceItemInterfaceType.pwi_sq_IAlignmentItem));
+            set => m_activeAlignment = value;
+        }
         public ReportVariables ReportVariables { get; } = new ReportVariablesClass();
         public PWI_MeasureState MeasureState { get; set; } = PWI_MeasureState.pwi_ms_NOT_MEASURED;
 
@@ -414,16 +420,21 @@ namespace SylaDor
         public object BoundingBox { get; } = new BoundingBoxClass();
     }
 
-    /// A datum (coordinate frame): its Transform, loaded from a transform file by Load.
-    public class DatumClass
+    /// A datum (coordinate frame): its Transform, loaded from a transform file by Load. It is a feature
+    /// too, so an item's LocalCoordinateSystem can be set to it.
+    public class DatumClass : Feature
     {
+        public string Name { get; set; } = "Datum";
+        public object Parent => null;
         public Transform Transform { get; set; } = new TransformClass();
         public object FeatureDatum => this;
 
         /// Loads the transform from a file of 12 numbers (3 rotation rows, then the origin) or 16 (a 4x4 matrix).
+        /// A CAD file (.dgk, .ddz, IGES) gives its own datum, which the stand-in takes as the world frame.
         public void Load(string fileName)
         {
-            Transform = DocumentFile.ReadTransform(fileName);
+            string ext = Path.GetExtension(DocumentFile.LocalPath(fileName)).ToLowerInvariant();
+            Transform = ext == ".dgk" || ext == ".ddz" || ext.StartsWith(".ig") ? new TransformClass() : DocumentFile.ReadTransform(fileName);
         }
     }
 
@@ -470,6 +481,10 @@ namespace SylaDor
     public class TipClass
     {
         public string SmartName { get; set; } = "T1";
+        /// The tip diameter in millimetres.
+        public double Diameter { get; set; } = 6.0;
+        /// The tip's identity card, as the probe database gives it.
+        public string IdentityCard => "<sensor><name>" + SmartName + "</name><diameter>" + Diameter.ToString(System.Globalization.CultureInfo.InvariantCulture) + "</diameter></sensor>";
     }
 
     public class FeatureTabClass : FeatureTab

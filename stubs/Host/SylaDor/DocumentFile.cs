@@ -15,6 +15,9 @@
 //     tolerance <Property> lower upper   tolerances of a property
 //     parameter <Parameter> v [v v]      a parameter (Height = 1 value; Point, Orientation = 3 values)
 //     link <Link> "Item name"            a link to another item's feature (ReferencePlane1, Link#1 ...)
+//     usenominals                        the item uses its own nominals (UseNominals = True)
+//     move x y z [i j k]                 a move of the item's CNC probe path: positional, or a measure move
+//                                        towards the surface along the probing direction i j k
 //
 // The item types are the member names of PWI_EntityItemType (e.g. pwi_ent_Feat_Cylinder_). Property,
 // parameter and link names are those of the item members without their Property/Parameter prefix:
@@ -114,6 +117,13 @@ namespace SylaDor
                             else par.Point.SetCoordinates(v[0], v[1], v[2]);
                             break;
                         case "link": links.Add(Tuple.Create(last, w[1], w[2])); break;
+                        case "usenominals": last.UseNominals = true; break;
+                        case "move":
+                            var mv = w.Skip(1).Select(Parse).ToArray();
+                            var pp = (PROBEPATHLIB.ProbePath)last.CNCProbePath;
+                            if (mv.Length == 6) pp.InsertCompositeMeasureMove(mv[0], mv[1], mv[2], mv[3], mv[4], mv[5]);
+                            else pp.InsertPositionalItem(mv[0], mv[1], mv[2], PROBEPATHLIB.ProbePositionalItemType.ppit_MOVE_TO, PROBEPATHLIB.ProbePositionalCoordType.ppct_ABSOLUTE);
+                            break;
                         default: throw new FormatException("unknown statement " + w[0]);
                     }
                 }
@@ -159,6 +169,7 @@ namespace SylaDor
                 sb.AppendLine(indent + (item.Children != null ? "group " : "item ") + item.ItemType + " " + Q(item.Name));
                 string i2 = indent + "  ";
                 sb.AppendLine(i2 + "id " + item.UniqueID);
+                if (item.UseNominals) sb.AppendLine(i2 + "usenominals");
                 foreach (var p in item.PropertyList)
                 {
                     sb.AppendLine(i2 + "nominal " + p.Name + " " + string.Join(" ", p.NominalValues.Select(Num)));
@@ -177,6 +188,8 @@ namespace SylaDor
                     if ((par.Name == "Orientation" || par.Name == "Vector") && (par.Vector.I != 0 || par.Vector.J != 0 || par.Vector.K != 0))
                         sb.AppendLine(i2 + "parameter " + par.Name + " " + Num(par.Vector.I) + " " + Num(par.Vector.J) + " " + Num(par.Vector.K));
                 }
+                foreach (PROBEPATHLIB.ProbePathItemClass m in (PROBEPATHLIB.ProbePath)item.CNCProbePath)
+                    sb.AppendLine(i2 + "move " + Num(m.X) + " " + Num(m.Y) + " " + Num(m.Z) + (m.IsMeasure ? " " + Num(m.I) + " " + Num(m.J) + " " + Num(m.K) : ""));
                 foreach (var l in item.LinkList)
                     if (l.Value.Feature != null) sb.AppendLine(i2 + "link " + l.Key + " " + Q(l.Value.Feature.Name));
                 if (item.Children != null)

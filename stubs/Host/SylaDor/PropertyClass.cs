@@ -105,20 +105,17 @@ namespace SylaDor
         [System.Runtime.CompilerServices.IndexerName("Measured")]
         public double this[object measure] => MeasuredAt(0, measure);
 
-        /// The measured value in the document's active measure.
-        public double MeasuredValue => MeasuredAt(0, null);
+        /// The measured value in a measure (MeasuredValue(m)), by default the document's active measure.
+        public double MeasuredValue(object measure = null) => MeasuredAt(0, measure);
 
-        /// The value of a form tolerance (cylindricity, planarity ...) in the active measure.
-        public double Value => MeasuredAt(0, null);
+        /// The value of a form tolerance (cylindricity, planarity ...) in a measure, by default the active one.
+        public double Value(object measure = null) => MeasuredAt(0, measure);
 
-        /// How far the measured value lies outside its tolerance band (0 inside).
-        public double OverRun
+        /// How far the measured value lies outside its tolerance band (0 inside), in a measure (default: active).
+        public double OverRun(object measure = null)
         {
-            get
-            {
-                double dev = MeasuredValue - Nominal;
-                return dev > UpperTol ? dev - UpperTol : dev < LowerTol ? dev - LowerTol : 0.0;
-            }
+            double dev = MeasuredValue(measure) - Nominal;
+            return dev > UpperTol ? dev - UpperTol : dev < LowerTol ? dev - LowerTol : 0.0;
         }
 
         bool IProperty.this[object a_measure] => HasMeasured(a_measure);
@@ -166,25 +163,24 @@ namespace SylaDor
         /// The nominal as a point (Point3D) or a unit vector (UnitVector3D).
         public object NominalCoord => ToGeometry(NominalValues);
 
-        /// The measured value in the active measure as a point or a unit vector; null when not measured.
-        public object MeasuredCoord
+        /// The measured value in a measure (MeasuredCoord(m), default: the active measure) as a point or a
+        /// unit vector; null when not measured.
+        public object MeasuredCoord(object measure = null)
         {
-            get
-            {
-                var v = MeasuredValues(Item.Document.ActiveMeasure);
-                return v == null ? null : ToGeometry(v);
-            }
+            var v = MeasuredValues(measure ?? Item.Document.ActiveMeasure);
+            return v == null ? null : ToGeometry(v);
         }
 
-        /// The distance of the measured point from the nominal in the active measure.
-        public double OverRun
+        /// OverRun(i, m): how far measured coordinate i lies outside its tolerance band in measure m (0 inside).
+        /// Without an index: the distance of the measured point from the nominal in the active measure.
+        public double OverRun(int index = -1, object measure = null)
         {
-            get
-            {
-                var v = MeasuredValues(Item.Document.ActiveMeasure);
-                if (v == null) return 0.0;
+            var v = MeasuredValues(measure ?? Item.Document.ActiveMeasure);
+            if (v == null) return 0.0;
+            if (index < 0)
                 return Math.Sqrt(Enumerable.Range(0, 3).Sum(i => (v[i] - NominalValues[i]) * (v[i] - NominalValues[i])));
-            }
+            double dev = v[index] - NominalValues[index];
+            return dev > UpperTols[index] ? dev - UpperTols[index] : dev < LowerTols[index] ? dev - LowerTols[index] : 0.0;
         }
 
         private object ToGeometry(double[] v)

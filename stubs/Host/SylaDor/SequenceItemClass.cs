@@ -105,6 +105,8 @@ namespace SylaDor
             if (IsA(PWI_SequenceItemInterfaceType.pwi_sq_ISequenceGroup))
                 Children = new SequenceItemsClass(doc, this);
             foreach (string p in DefaultProperties(type)) GetProperty(p);
+            // A nominal vector's first parameter is its vector: Parameters(1).Value.I/J/K/SetCoordinates.
+            if (type == PWI_EntityItemType.pwi_ent_NominalVector_) { var v = GetParameter("Vector"); v.Value = v.Vector; }
             Visible = true;
         }
 
@@ -231,6 +233,7 @@ namespace SylaDor
             foreach (var p in m_props) copy.m_props.Add(p.CopyFor(copy));
             foreach (var kv in m_params) copy.m_params[kv.Key] = kv.Value.Copy();
             foreach (var kv in m_links) copy.m_links[kv.Key] = new SimpleLinkClass { Feature = kv.Value.Feature };
+            if (m_probePath != null) m_probePath.CopyTo(copy.m_probePath = new PROBEPATHLIB.ProbePathClass(), true);
             owner?.Insert(copy, position);
             if (Children != null)
                 foreach (var c in Children.List.ToArray()) c.CopyInto(copy.Children, -1);
@@ -315,7 +318,11 @@ namespace SylaDor
         public object Features => new FeaturesClass(this);
         public object LinkElements => new LinkListClass(this, "Element");
         public object FixedPlaneAxis => GetParameter("FixedPlaneAxis");
-        public object DefinitionDatumItem => Children?.List.FirstOrDefault(i => i.InterfaceType == PWI_SequenceItemInterfaceType.pwi_sq_IAlignmentItem);
+        /// The alignment that defines the group's coordinate system: the last one before the group in the
+        /// document's order, else the first one inside it.
+        public object DefinitionDatumItem =>
+            m_doc.AllItems().TakeWhile(i => i != this).LastOrDefault(i => i.InterfaceType == PWI_SequenceItemInterfaceType.pwi_sq_IAlignmentItem)
+            ?? Children?.List.FirstOrDefault(i => i.InterfaceType == PWI_SequenceItemInterfaceType.pwi_sq_IAlignmentItem);
 
         // ----- alignments, best fits -----
         /// Loads the alignment's transformation from a transform file (see DocumentFile.ReadTransform).
@@ -481,6 +488,17 @@ namespace SylaDor
 
         public void Add(object feature) => this[Count + 1] = feature;
 
+        /// LinkElements.Features(i): the feature that link i points at.
+        public LinkedFeaturesClass Features => new LinkedFeaturesClass(this);
+
+        public class LinkedFeaturesClass
+        {
+            private readonly LinkListClass m_links;
+            internal LinkedFeaturesClass(LinkListClass links) { m_links = links; }
+            public int Count => m_links.Count;
+            public object this[int index] => m_links.m_item.GetLink(m_links.m_prefix + "#" + index).Feature;
+        }
+
         public IEnumerator GetEnumerator()
         {
             var list = new ArrayList();
@@ -534,7 +552,9 @@ namespace SylaDor
 
         public string Name { get; }
         public object Value { get; set; } = 0.0;
-        public Point3D Point { get; } = new Point3DClass();
+        private readonly Point3D m_point = new Point3DClass();
+        /// Point = p takes p's coordinates.
+        public Point3D Point { get => m_point; set => m_point.SetCoordinates(value.X, value.Y, value.Z); }
         public UnitVector3D Vector { get; } = new UnitVector3DClass();
         public double StartAngle { get; set; }
         public double EndAngle { get; set; }
@@ -619,6 +639,8 @@ namespace SylaDor
     {
         public PWI_StrategyType Strategy { get; private set; }
         public PWI_MethodTemplate Method { get; private set; }
+        /// The safe height of a Z-axis-safe strategy.
+        public double SafeZ { get; set; }
         public void SetStrategyMethod(PWI_StrategyType strategy, PWI_MethodTemplate method) { Strategy = strategy; Method = method; }
     }
 

@@ -3,11 +3,9 @@ using System.Drawing.Text;
 
 using Veltelio.SylaDor;
 using ReportBrowser;
-using Veltelio.SylaDor.Products.TemplateEditor.ActionRecording;
 using Veltelio.SylaDor.Products.TemplateEditor.TemplateFormatters;
 using System.Windows.Forms.Design;
 using Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit;
-using Veltelio.SylaDor.Products.TemplateEditor.TemplateFormatters.Elements;
 
 namespace Veltelio.SylaDor.Products.TemplateEditor.Customizers.HeaderAndFooter
 {

@@ -3,8 +3,6 @@ using System.Drawing;
 using System.ComponentModel;
 using System.Windows.Forms;
 
-using Veltelio.SylaDor.AdditProp;
-using Veltelio.SylaDor.DialogRuler;
 
 namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 {

@@ -256,7 +256,10 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         /// </summary>
         private bool BeginEdit(DataGridColumnStyle gridColumn, int rowNumber)
         {
-            bool begin_edit = variablesGrid.BeginEdit(gridColumn, rowNumber);
+            bool begin_edit;
+            // A row the grid has not laid out yet cannot be edited: Mono's grid throws where .NET's returns false.
+            try { begin_edit = variablesGrid.BeginEdit(gridColumn, rowNumber); }
+            catch (IndexOutOfRangeException) { begin_edit = false; }
             if (begin_edit)
             {
                 DataGridTextBox tb = null;

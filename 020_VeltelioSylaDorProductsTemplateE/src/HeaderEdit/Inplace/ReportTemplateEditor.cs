@@ -93,6 +93,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         public ReportTemplateEditor()
         {
             InitializeComponent();
+            // The template is assigned before the control is shown, so what it needs is made here, not on Load.
+            ReportTemplateEditor_Load(this, EventArgs.Empty);
         }
 
         protected override void Dispose( bool disposing )
@@ -221,7 +223,6 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             this.Controls.Add(this.m_reporter);
             this.Name = "ReportTemplateEditor";
             this.Size = new System.Drawing.Size(336, 224);
-            this.Load += new System.EventHandler(this.ReportTemplateEditor_Load);
             ((System.ComponentModel.ISupportInitialize)(this.m_reporter)).EndInit();
             this.ResumeLayout(false);
         }
@@ -843,7 +844,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                                     Color color = CssColorEditor.StringToColor((string) cell.style.color, Color.Black );
 
                                     if(null == cell.style || cell.style.color == null )
-                                        defined_parts &= ~FontControl.FontPart.Color;
+                                        defined_parts &= ~FontControl.FontPart.ForeColor;
                                     else
                                     {
                                         if(! forecolor_enabled)
@@ -852,11 +853,11 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                                             forecolor_enabled = true;
                                         }
                                         else if( forecolor != color)
-                                            defined_parts &= ~FontControl.FontPart.Color;
+                                            defined_parts &= ~FontControl.FontPart.ForeColor;
                                     }
 
                                     if(null == cell.style || cell.style.backgroundColor == null )
-                                        defined_parts &= ~FontControl.FontPart.Background;
+                                        defined_parts &= ~FontControl.FontPart.BackColor;
                                     else
                                     {
                                         color = CssColorEditor.StringToColor((string) cell.style.backgroundColor, Color.White );
@@ -867,12 +868,12 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                                             backcolor_enabled = true;
                                         }
                                         else if( backcolor != color )
-                                            defined_parts &= ~FontControl.FontPart.Background;
+                                            defined_parts &= ~FontControl.FontPart.BackColor;
                                     }
 
                                     if(null == cell.style || 
                                         CssMshtml.GetStyleAttr( cell, CssStatement.AttrPair.Align, m_styles ) == null )
-                                        defined_parts &= ~FontControl.FontPart.Align;
+                                        defined_parts &= ~FontControl.FontPart.Alignment;
                                     else
                                     {
                                         AlignmentControl.AlignmentType alig = AlignmentControl.GetAlignmentType( cell, m_styles );
@@ -882,7 +883,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                                             alignment_enabled = true;
                                         }
                                         else if( alignment != alig)
-                                            defined_parts &= ~FontControl.FontPart.Align;
+                                            defined_parts &= ~FontControl.FontPart.Alignment;
                                     }
                                 
                                     if(null == cell.style || 

@@ -4,8 +4,6 @@ using System.Windows.Forms;
 using System.Collections;
 using mshtml;
 using MSXML2;
-using DOM_TableStrucure;
-using DOM_Support;
 
 namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 {
@@ -295,7 +293,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                     if (l_selection.Count == 0)
                     {
                         l_next_row_start = 0;
-                        l_row_idx = l_tr.rowIndex + l_cell_to_split.rowSpan;
+                        l_row_idx = l_tr.rowIndex + l_cell_to_split.rowSpan - l_height;
                     }
                     else
                     {
