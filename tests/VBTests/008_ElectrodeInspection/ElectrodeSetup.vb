@@ -48,23 +48,7 @@ Friend Module ElectrodeSetup
 
     ''' <summary>Closes every message box (and input box) that opens while action runs; returns how many there were.</summary>
     Friend Function ClosingMessageBoxes(ByVal action As Action) As Integer
-        Dim iClosed As Integer = 0
-        Dim oTimer As New Timer With {.Interval = 100}
-        AddHandler oTimer.Tick, Sub()
-                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                        If f.Modal Then
-                                            f.Close()
-                                            iClosed += 1
-                                        End If
-                                    Next
-                                End Sub
-        oTimer.Start()
-        Try
-            action()
-        Finally
-            oTimer.Stop()
-        End Try
-        Return iClosed
+        Return SmallHost.ClosingDialogs(action).Count
     End Function
 
     ''' <summary>A new empty folder under the temp folder.</summary>
