@@ -64,16 +64,16 @@ Public Class frmAlignments
         txRootFolder.Text = strAlignmentFolder
 
         ' This only finds a file because setting txRootFolder.Text above fires the cascade that
-        ' fills both combos and sets sSelectedMatFile; moving that assignment below here leaves
+        ' fills both combos and sets txAlignment.Text; moving that assignment below here leaves
         ' the name empty.
-        sCHUCKAlignmentSessionFile = Replace(sSelectedMatFile, ".mat", ".pwi")
+        sCHUCKAlignmentSessionFile = Replace(txAlignment.Text, ".mat", ".pwi")
         If IO.File.Exists(sCHUCKAlignmentSessionFile) Then
             g_pi_Start.Documents.Open(sCHUCKAlignmentSessionFile)
         End If
 
         If frmElectrodeInspection.RecalibrateAfterDays Then
             If sSelectedMatFile <> "" Then
-                If AlignmentFileCalibrationOverdue(sSelectedMatFile) Then
+                If AlignmentFileCalibrationOverdue(txAlignment.Text) Then
                     chkCalibrateChuck.Checked = True
                 Else
                     chkCalibrateChuck.Checked = False

@@ -156,7 +156,7 @@ Public Class frmElectrodeInspection
             g_optionSelected = AVAILABLE_OPTIONS.CALIBRATE_CHUCK
             ' Replace changes every ".mat" and is case-sensitive; the .pwi file must sit beside
             ' the alignment file with the same name.
-            sCHUCKAlignmentSessionFile = Replace(sSelectedMatFile, ".mat", ".pwi")
+            sCHUCKAlignmentSessionFile = Replace(txAlignment.Text, ".mat", ".pwi")
             If File.Exists(sCHUCKAlignmentSessionFile) Then
                 g_pi_Start.Documents.Open(sCHUCKAlignmentSessionFile)
             End If

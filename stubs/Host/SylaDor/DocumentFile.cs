@@ -16,6 +16,8 @@
 //     parameter <Parameter> v [v v]      a parameter (Height = 1 value; Point, Orientation = 3 values)
 //     link <Link> "Item name"            a link to another item's feature (ReferencePlane1, Link#1 ...)
 //     usenominals                        the item uses its own nominals (UseNominals = True)
+//     customaction "macro://Lib.dll.M"   the custom action of a custom-action item
+//     surfaceoffset v                    the surface offset of a surface group
 //     move x y z [i j k]                 a move of the item's CNC probe path: positional, or a measure move
 //                                        towards the surface along the probing direction i j k
 //
@@ -118,6 +120,8 @@ namespace SylaDor
                             break;
                         case "link": links.Add(Tuple.Create(last, w[1], w[2])); break;
                         case "usenominals": last.UseNominals = true; break;
+                        case "customaction": last.CustomAction = w[1]; break;
+                        case "surfaceoffset": last.SurfaceOffset = Parse(w[1]); break;
                         case "move":
                             var mv = w.Skip(1).Select(Parse).ToArray();
                             var pp = (PROBEPATHLIB.ProbePath)last.CNCProbePath;
@@ -170,6 +174,8 @@ namespace SylaDor
                 string i2 = indent + "  ";
                 sb.AppendLine(i2 + "id " + item.UniqueID);
                 if (item.UseNominals) sb.AppendLine(i2 + "usenominals");
+                if (item.CustomAction != null) sb.AppendLine(i2 + "customaction " + Q(item.CustomAction));
+                if (item.SurfaceOffset != 0) sb.AppendLine(i2 + "surfaceoffset " + Num(item.SurfaceOffset));
                 foreach (var p in item.PropertyList)
                 {
                     sb.AppendLine(i2 + "nominal " + p.Name + " " + string.Join(" ", p.NominalValues.Select(Num)));
@@ -179,7 +185,7 @@ namespace SylaDor
                 }
                 foreach (var par in item.ParameterList.Values)
                 {
-                    if (par.Value is double d && d != 0) sb.AppendLine(i2 + "parameter " + par.Name + " " + Num(d));
+                    if (par.Value is IConvertible c && c.GetTypeCode() >= TypeCode.SByte && c.GetTypeCode() <= TypeCode.Decimal && Convert.ToDouble(c) != 0) sb.AppendLine(i2 + "parameter " + par.Name + " " + Num(Convert.ToDouble(c)));
                     var tm = (TransformClass)par.matrix.Transform;
                     if (tm.T.Any(x => x != 0) || Enumerable.Range(0, 9).Any(k => tm.R[k / 3, k % 3] != (k / 3 == k % 3 ? 1 : 0)))
                         sb.AppendLine(i2 + "parameter " + par.Name + " " + string.Join(" ", Enumerable.Range(0, 9).Select(k => Num(tm.R[k / 3, k % 3])).Concat(tm.T.Select(Num))));

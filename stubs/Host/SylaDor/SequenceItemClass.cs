@@ -409,7 +409,7 @@ namespace SylaDor
                 return PWI_SequenceItemInterfaceType.pwi_sq_ISequenceGroup;
             }
             if (s.StartsWith("pwi_alg_"))
-                return s.Contains("FromFile") ? PWI_SequenceItemInterfaceType.pwi_sq_IAlignmentFromFile : PWI_SequenceItemInterfaceType.pwi_sq_IAlignmentItem;
+                return PWI_SequenceItemInterfaceType.pwi_sq_IAlignmentItem;
             if (s.StartsWith("pwi_srf_"))
                 return s.Contains("Edge") ? PWI_SequenceItemInterfaceType.pwi_sq_IEdgePointItem : PWI_SequenceItemInterfaceType.pwi_sq_ISurfacePointItem;
             switch (t)
