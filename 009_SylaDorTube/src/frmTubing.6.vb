@@ -258,6 +258,7 @@ Partial Public Class frmTubing
             If DOC.SequenceItems.Count = 2 Then
                 MessageBox.Show("Load a measured document")
                 NewForm()
+                Exit Sub
             End If
             TxtNomTube.Text = DOC.Name
             TxtCodeArticle.Text = DOC.ActiveMeasure.Name

@@ -201,7 +201,7 @@ Public Class frmSquare
 
                 Dim S2_CL1_Off_Plane As Plane_OffsetDistance
                 S2_CL1_Off_Plane = SGrp.SequenceItems.AddGeometricItem(pwi_ent_Plane_OffsetDistance)
-                S2_CL1_Off_Plane.ParameterDistance.Value = SmDim
+                S2_CL1_Off_Plane.ParameterDistance.Value = LgDim
                 S2_CL1_Off_Plane.ReferencePlane.Feature = S2_Sm_Probed_Plane.FeaturePlane
                 S2_CL1_Off_Plane.Name = "S" & i & " -CL1"
 
@@ -211,7 +211,7 @@ Public Class frmSquare
 
                 Dim S2_CL2_Off_Plane As Plane_OffsetDistance
                 S2_CL2_Off_Plane = SGrp.SequenceItems.AddGeometricItem(pwi_ent_Plane_OffsetDistance)
-                S2_CL2_Off_Plane.ParameterDistance.Value = LgDim
+                S2_CL2_Off_Plane.ParameterDistance.Value = SmDim
                 S2_CL2_Off_Plane.ReferencePlane.Feature = S2_Lg_Probed_Plane.FeaturePlane
                 S2_CL2_Off_Plane.Name = "S" & i & " -CL2"
 

@@ -197,8 +197,8 @@ GetOut:
 
         For Each s In gp.SequenceItems
 
-            ' Each point adds one "X Y Z R" row with 8 decimals. FormatNumber also applies the
-            ' current culture's digit grouping, so 1234.5 becomes "1,234.50000000" under en-US.
+            ' Each point adds one "X Y Z R" row with 8 decimals and no digit grouping, so 1234.5
+            ' becomes "1234.50000000".
             gp1 = s
             If (IsPoint(gp1)) Then
                 PtCnt += 1
@@ -214,16 +214,16 @@ GetOut:
                         uPt.SetCoordinates(mp(0), mp(1), mp(2))
                     End If
                     If PtCnt = 1 Then
-                        Result = Result & FormatNumber(uPt.X, 8) & " "
-                        Result = Result & FormatNumber(uPt.Y, 8) & " "
-                        Result = Result & FormatNumber(uPt.Z, 8) & " "
+                        Result = Result & FormatNumber(uPt.X, 8, , , TriState.False) & " "
+                        Result = Result & FormatNumber(uPt.Y, 8, , , TriState.False) & " "
+                        Result = Result & FormatNumber(uPt.Z, 8, , , TriState.False) & " "
                         Result = Result & "0.00000000"
                         Result = Result & vbCrLf
                     Else
-                        Result = Result & FormatNumber(uPt.X, 8) & " "
-                        Result = Result & FormatNumber(uPt.Y, 8) & " "
-                        Result = Result & FormatNumber(uPt.Z, 8) & " "
-                        Result = Result & FormatNumber(CDbl(txtBendRad.Text), 8)
+                        Result = Result & FormatNumber(uPt.X, 8, , , TriState.False) & " "
+                        Result = Result & FormatNumber(uPt.Y, 8, , , TriState.False) & " "
+                        Result = Result & FormatNumber(uPt.Z, 8, , , TriState.False) & " "
+                        Result = Result & FormatNumber(CDbl(txtBendRad.Text), 8, , , TriState.False)
                         Result = Result & vbCrLf
                     End If
 
@@ -236,16 +236,16 @@ GetOut:
                             mp = gp1.Properties.Item(1)
                             uPt.SetCoordinates(mp(0), mp(1), mp(2))
                             If PtCnt = 1 Then
-                                Result = Result & FormatNumber(uPt.X, 8) & " "
-                                Result = Result & FormatNumber(uPt.Y, 8) & " "
-                                Result = Result & FormatNumber(uPt.Z, 8) & " "
+                                Result = Result & FormatNumber(uPt.X, 8, , , TriState.False) & " "
+                                Result = Result & FormatNumber(uPt.Y, 8, , , TriState.False) & " "
+                                Result = Result & FormatNumber(uPt.Z, 8, , , TriState.False) & " "
                                 Result = Result & "0.00000000"
                                 Result = Result & vbCrLf
                             Else
-                                Result = Result & FormatNumber(uPt.X, 8) & " "
-                                Result = Result & FormatNumber(uPt.Y, 8) & " "
-                                Result = Result & FormatNumber(uPt.Z, 8) & " "
-                                Result = Result & FormatNumber(CDbl(txtBendRad.Text), 8)
+                                Result = Result & FormatNumber(uPt.X, 8, , , TriState.False) & " "
+                                Result = Result & FormatNumber(uPt.Y, 8, , , TriState.False) & " "
+                                Result = Result & FormatNumber(uPt.Z, 8, , , TriState.False) & " "
+                                Result = Result & FormatNumber(CDbl(txtBendRad.Text), 8, , , TriState.False)
                                 Result = Result & vbCrLf
                             End If
                             ' The nominal row stands for the point; no measured row follows.
@@ -254,16 +254,16 @@ GetOut:
                     End If
                     Dim mPt As PropertyPoint3D = CType(gp1.Properties.Item(1), PropertyPoint3D)
                     If PtCnt = 1 Then
-                        Result = Result & FormatNumber(mPt.Measured(0, MW), 8) & " "
-                        Result = Result & FormatNumber(mPt.Measured(1, MW), 8) & " "
-                        Result = Result & FormatNumber(mPt.Measured(2, MW), 8) & " "
+                        Result = Result & FormatNumber(mPt.Measured(0, MW), 8, , , TriState.False) & " "
+                        Result = Result & FormatNumber(mPt.Measured(1, MW), 8, , , TriState.False) & " "
+                        Result = Result & FormatNumber(mPt.Measured(2, MW), 8, , , TriState.False) & " "
                         Result = Result & "0.00000000"
                         Result = Result & vbCrLf
                     Else
-                        Result = Result & FormatNumber(mPt.Measured(0, MW), 8) & " "
-                        Result = Result & FormatNumber(mPt.Measured(1, MW), 8) & " "
-                        Result = Result & FormatNumber(mPt.Measured(2, MW), 8) & " "
-                        Result = Result & FormatNumber(CDbl(txtBendRad.Text), 8)
+                        Result = Result & FormatNumber(mPt.Measured(0, MW), 8, , , TriState.False) & " "
+                        Result = Result & FormatNumber(mPt.Measured(1, MW), 8, , , TriState.False) & " "
+                        Result = Result & FormatNumber(mPt.Measured(2, MW), 8, , , TriState.False) & " "
+                        Result = Result & FormatNumber(CDbl(txtBendRad.Text), 8, , , TriState.False)
                         Result = Result & vbCrLf
                     End If
                 End If
