@@ -489,13 +489,23 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
         }
 
         /// <summary>
-        /// Moves a nominal point to where the CAD file placed by the marks now is.
+        /// Moves a nominal point to where the CAD file placed by the marks now is: the CAD file
+        /// whose link holds the mark at that nominal, else the one placed last.
         /// </summary>
         public void TransformFrom(ref Point3D point)
         {
             Transform current;
-            if (m_currentTransforms.TryGetValue(m_nCurrentCadFileIndex, out current))
+            if (m_currentTransforms.TryGetValue(CadFileIndexOf(point), out current))
                 current.TransformFrom(point);
+        }
+
+        private int CadFileIndexOf(Point3D nominal)
+        {
+            foreach (FeaturePoint fp in m_lastRefMarks)
+                foreach (TransformationInfo ti in m_transformationInfos)
+                    if (ti.m_RefMarksNames.Contains(fp.name) && fp.nominalPosition.X == nominal.X && fp.nominalPosition.Y == nominal.Y && fp.nominalPosition.Z == nominal.Z)
+                        return ti.NCadFileIndex;
+            return m_nCurrentCadFileIndex;
         }
 
         public void ResetAllLinks()
@@ -559,7 +569,7 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
                 return;
             }
             Point3D current = ItemPoint(datum);
-            RelativeTransform(m_nCurrentCadFileIndex).TransformFrom(current);
+            RelativeTransform(CadFileIndexOf(current)).TransformFrom(current);
             if (m_bRepeatability && m_workingDatums.getCount() > 0)
             {
                 m_workingDatums.appendToNames("_" + (++m_nWorkingDatumsSets), m_pwiApplication);
@@ -636,7 +646,7 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
             if (initial == null || target == null)
                 return;
             Point3D from = ItemPoint(initial);
-            RelativeTransform(m_nCurrentCadFileIndex).TransformFrom(from);
+            RelativeTransform(CadFileIndexOf(from)).TransformFrom(from);
             Point3D to = ItemPoint(target);
             m_lastDistance = new double[] { to.X - from.X, to.Y - from.Y, to.Z - from.Z };
             double dTolerance = (double)numericUpDownTolerance.Value;

@@ -155,7 +155,7 @@ namespace AxControls
         protected static uint GetOleColorFromColor(Color color) { return (uint)ColorTranslator.ToOle(color); }
 
         protected static object GetIFontFromFont(Font font) { return font == null ? null : new FontDisp(font); }
-        protected static Font GetFontFromIFont(object font) { return (font as FontDisp)?.Font; }
+        protected static Font GetFontFromIFont(object font) { return (Font)(font as FontDisp)?.Font.Clone(); }
         protected static object GetIPictureFromPicture(Image image) { return image == null ? null : new PictureDisp(image); }
         protected static Image GetPictureFromIPicture(object picture) { return (picture as PictureDisp)?.Picture; }
     }

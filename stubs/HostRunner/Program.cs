@@ -2,6 +2,7 @@
 //   mono HostRunner.exe <addin.dll> <Namespace.ConnectorClass> [<addin2.dll> <Class2> ...]
 // creates each connector class, calls OnConnect(addInManager, True, cookie), shows the command bars'
 // buttons in a window, raises a button's Click when it is pressed and calls OnDisconnect(True) on exit.
+// Its item tree lists the active document's items; the item selected there is the document's ActiveItem.
 // SYLADOR_DOCUMENT names a document (stubs/Host/SylaDor/DocumentFile.cs) that is open at start.
 using System;
 using System.Collections.Generic;
@@ -45,12 +46,35 @@ namespace HostRunner
             }
             var doc = app.ActiveDocument;
             status.Text += doc == null ? "No document open." : "Document: " + doc.Name;
-            var form = new Form { Text = "SylaDor add-in host", ClientSize = new Size(800, 300) };
+            var tree = new TreeView { Dock = DockStyle.Left, Width = 220, HideSelection = false };
+            tree.Enter += (s, e) => ShowItems(tree, app.ActiveDocument);
+            tree.AfterSelect += (s, e) => app.ActiveDocument.ActiveItem = (SylaDor.ISequenceItem)e.Node.Tag;
+            ShowItems(tree, doc);
+            var form = new Form { Text = "SylaDor add-in host", ClientSize = new Size(1020, 300) };
             form.Controls.Add(panel);
+            form.Controls.Add(tree);
             form.Controls.Add(status);
             form.FormClosed += (s, e) => { foreach (var h in hosts) h.Disconnect(); app.Quit(); };
             System.Windows.Forms.Application.Run(form);
             return 0;
+        }
+
+        /// Lists the document's items, groups with their items, as the host's item tree does.
+        private static void ShowItems(TreeView tree, SylaDor.Document doc)
+        {
+            tree.Nodes.Clear();
+            if (doc != null) AddItems(tree.Nodes, doc.SequenceItems);
+            tree.ExpandAll();
+        }
+
+        private static void AddItems(TreeNodeCollection nodes, System.Collections.IEnumerable items)
+        {
+            foreach (SylaDor.SequenceItem item in items)
+            {
+                TreeNode node = nodes.Add(item.Name);
+                node.Tag = item;
+                if (item.SequenceItems != null) AddItems(node.Nodes, item.SequenceItems);
+            }
         }
     }
 }
