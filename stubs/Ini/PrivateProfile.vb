@@ -50,7 +50,11 @@ Friend Module PrivateProfile
                 lines.Insert(sectionEnd, lpKeyName & "=" & lpString)
             End If
         End If
-        IO.File.WriteAllLines(lpFileName, lines.ToArray())
+        Try
+            IO.File.WriteAllLines(lpFileName, lines.ToArray())
+        Catch ex As IO.DirectoryNotFoundException
+            Return 0
+        End Try
         Return 1
     End Function
 
