@@ -14,7 +14,7 @@ Friend Class frmPassword
     ''' Hides rather than disposes, so the caller can still read the entered password.
     ''' </summary>
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        'hide this form
-        Me.Hide()
+        'hide this form by ending the dialog (Hide alone leaves the other windows disabled under Mono)
+        Me.DialogResult = DialogResult.OK
     End Sub
 End Class
