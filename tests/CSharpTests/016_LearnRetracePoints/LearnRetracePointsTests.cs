@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using PSAddinManager;
 using PWICOMMANDBARSLib;
@@ -15,7 +16,8 @@ namespace CSharpTests.LearnRetracePointsTests
         public LearnRetracePointsTests() { ApplicationClass.ResetForTest(); }
 
         /// Runs action; each form that it shows is passed once (posted) to onShown; one still open
-        /// after 10 s is closed and fails the test, so a modal window never hangs the run.
+        /// after 10 s is closed and fails the test, so a modal window never hangs the run; a message box
+        /// that fails the step (shown in another window's place) fails it with its text.
         private static void WhileShown(Action action, Action<Form> onShown)
         {
             var seen = new Dictionary<Form, DateTime>();
@@ -29,9 +31,9 @@ namespace CSharpTests.LearnRetracePointsTests
                     if (!seen.ContainsKey(f))
                     {
                         seen[f] = DateTime.Now;
-                        f.BeginInvoke((Action)(() => { try { onShown(f); } catch (Exception ex) { failure = ex; f.Close(); } }));
+                        f.BeginInvoke((Action)(() => { try { onShown(f); } catch (Exception ex) { failure = f.GetType().Name == "MessageBoxForm" ? new Exception(Message(f), ex) : ex; f.Close(); } }));
                     }
-                    else if ((DateTime.Now - seen[f]).TotalSeconds > 10) { failure = new TimeoutException(f.Text + " stayed open"); f.Close(); }
+                    else if ((DateTime.Now - seen[f]).TotalSeconds > 10) { failure = new TimeoutException(Message(f) + " stayed open"); f.Close(); }
                 }
             };
             timer.Start();
@@ -43,6 +45,9 @@ namespace CSharpTests.LearnRetracePointsTests
             }
             if (failure != null) throw failure;
         }
+
+        /// The message of a message box (Mono keeps it in msgbox_text), else the window's caption.
+        private static string Message(Form f) => (string)f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(f) ?? f.Text;
 
         private static T Ctl<T>(Form f, string name) where T : Control => (T)f.Controls.Find(name, true)[0];
 

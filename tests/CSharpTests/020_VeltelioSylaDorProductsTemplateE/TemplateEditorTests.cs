@@ -19,6 +19,8 @@ namespace CSharpTests.TemplateEditor
         private readonly string m_dir;
         private readonly string m_pxm;
         private EditorMain m_main;
+        private Timer m_answering;
+        private string m_unexpected;
 
         /// <summary>The repository's root folder.</summary>
         private static string Root
@@ -44,8 +46,10 @@ namespace CSharpTests.TemplateEditor
 
         public void Dispose()
         {
+            m_answering?.Dispose();
             m_main?.Dispose();
             Directory.Delete(Path.GetDirectoryName(m_dir), true);
+            if (m_unexpected != null) throw new Exception("A message box in the dialog's place: " + m_unexpected);
         }
 
         internal static T Get<T>(object o, string field)
@@ -68,12 +72,15 @@ namespace CSharpTests.TemplateEditor
             }
         }
 
-        /// <summary>Answers the next modal dialog of type T from a timer.</summary>
-        internal static void Answer<T>(Action<T> answer) where T : Form
+        /// <summary>Answers the next modal dialog of type T from a timer; a message box met in its place is
+        /// closed and fails the test with its text.</summary>
+        internal void Answer<T>(Action<T> answer) where T : Form
         {
-            Timer t = new Timer { Interval = 100 };
+            Timer t = m_answering = new Timer { Interval = 100 };
             t.Tick += (s, e) =>
             {
+                Form box = Application.OpenForms.Cast<Form>().FirstOrDefault(x => x.GetType().Name == "MessageBoxForm");
+                if (box != null) { m_unexpected = Get<string>(box, "msgbox_text"); box.Close(); }
                 T f = Application.OpenForms.OfType<T>().FirstOrDefault(x => x.Visible);
                 if (f == null) return;
                 t.Stop();

@@ -19,10 +19,14 @@ Friend Module ElectrodeSetup
         Return lines
     End Function
 
-    ''' <summary>Runs body with the config file holding lines (Nothing: no file), then restores the machine's file.</summary>
+    ''' <summary>
+    ''' Runs body with the config file holding lines (Nothing: no file), then restores the machine's file and
+    ''' the current folder (the programs move it into folders they delete; Mono's file dialogs start there).
+    ''' </summary>
     Friend Sub WithConfig(ByVal lines As String(), ByVal body As Action)
         Dim sBackup As String = ConfigFile & ".testbackup"
         Dim sSettings As String = Path.Combine(Path.GetDirectoryName(ConfigFile), "electrode_settings.xml")
+        Dim sCurrent As String = Environment.CurrentDirectory
         Directory.CreateDirectory(Path.GetDirectoryName(ConfigFile))
         If File.Exists(ConfigFile) Then File.Copy(ConfigFile, sBackup, True)
         If File.Exists(sSettings) Then File.Move(sSettings, sSettings & ".testbackup")
@@ -43,6 +47,7 @@ Friend Module ElectrodeSetup
             File.Delete(sSettings)
             If File.Exists(sSettings & ".testbackup") Then File.Move(sSettings & ".testbackup", sSettings)
             SylaDor.ApplicationClass.ResetForTest()
+            Environment.CurrentDirectory = sCurrent
         End Try
     End Sub
 

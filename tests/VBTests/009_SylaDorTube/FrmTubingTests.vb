@@ -13,6 +13,7 @@ Public Class FrmTubingTests
     Private ReadOnly BinDir As String = Path.GetDirectoryName(GetType(frmTubing).Assembly.Location)
     Private ReadOnly Messages As New List(Of String)
     Private DialogFile As String
+    Private DialogFailure As String
     Private WithEvents DialogTimer As New System.Windows.Forms.Timer With {.Interval = 100}
     Private Form As frmTubing
 
@@ -29,21 +30,26 @@ Public Class FrmTubingTests
         If Form IsNot Nothing Then Form.Dispose()
         SylaDor.ApplicationClass.ResetForTest()
         Directory.Delete(Dir, True)
+        If DialogFailure IsNot Nothing Then Throw New Exception("A message box in the file dialog's place: " & DialogFailure)
     End Sub
 
-    ' Answers the program's dialogs: a file dialog gets DialogFile, a message box is noted and closed.
+    ' Answers the program's dialogs: a file dialog gets DialogFile, a message box is noted and closed. A box
+    ' over a file dialog (Mono's own, e.g. a missing folder) cancels that dialog and fails the test with its text.
     Private Sub DialogTimer_Tick(sender As Object, e As EventArgs) Handles DialogTimer.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+        Dim open As Form() = Application.OpenForms.Cast(Of Form)().ToArray()
+        For Each f As Form In open.Reverse()
             Select Case f.GetType().FullName
                 Case "System.Windows.Forms.MessageBox+MessageBoxForm"
                     Messages.Add(f.Text & ": " & CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
                     f.Close()
+                    If open.Any(Function(d) d.GetType().FullName = "System.Windows.Forms.CommonDialog+DialogForm") Then DialogFailure = Messages.Last() : DialogFile = Nothing : Return ' cancelled by the next tick
                 Case "System.Windows.Forms.CommonDialog+DialogForm"
                     If DialogFile Is Nothing Then
                         f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick()
                     Else
                         f.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = DialogFile
-                        f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                        ' Posted, so a box the dialog shows in turn is met by the next tick.
+                        f.BeginInvoke(New MethodInvoker(AddressOf f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick))
                     End If
             End Select
         Next

@@ -10,7 +10,8 @@ Friend Module AddInDriver
 
     ''' <summary>
     ''' Runs action; each form that it shows is passed once to onShown. A form still open after
-    ''' 10 s is closed and fails the test, so a modal window never hangs the run.
+    ''' 10 s is closed and fails the test, so a modal window never hangs the run; a message box
+    ''' that fails the step (shown in another window's place) fails it with its text.
     ''' </summary>
     Friend Sub WhileShown(ByVal action As Action, ByVal onShown As Action(Of Form))
         Dim seen As New Dictionary(Of Form, DateTime)
@@ -27,12 +28,12 @@ Friend Module AddInDriver
                                                               Try
                                                                   onShown(f)
                                                               Catch ex As Exception
-                                                                  failure = ex
+                                                                  failure = If(f.GetType().Name = "MessageBoxForm", New Exception(Message(f), ex), ex)
                                                                   f.Close()
                                                               End Try
                                                           End Sub)
                                         ElseIf (Now - seen(f)).TotalSeconds > 10 Then
-                                            failure = New TimeoutException(f.Text & " stayed open")
+                                            failure = New TimeoutException(Message(f) & " stayed open")
                                             f.Close()
                                         End If
                                     Next
