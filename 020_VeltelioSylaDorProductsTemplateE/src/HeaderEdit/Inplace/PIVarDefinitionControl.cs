@@ -46,7 +46,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         public PIVariable CurrentVariable(PIVariable.VariableCaptionType varType)
         {
             if (varType == PIVariable.VariableCaptionType.Undefinite ||
-                variablesGrid.CurrentRowIndex > m_report_variables.VarTable.Rows.Count)
+                variablesGrid.CurrentRowIndex >= m_report_variables.VarTable.Rows.Count)
             {
                 return null;
             }
@@ -98,13 +98,17 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 
         /// <summary>
         /// lastIdx is read before Add, so it is the new row's index. The empty Name fails
-        /// ValidateControl until the user types one.
+        /// ValidateControl until the user types one. The row is added with the grid unbound:
+        /// Mono's grid, bound, breaks for good on the first row of an empty table.
         /// </summary>
         private void addBut_Click(object sender, EventArgs e)
         {
             object[] row = { getNewID(), "", "" };
             int lastIdx = m_report_variables.VarTable.Rows.Count;
+            object source = variablesGrid.DataSource;
+            variablesGrid.DataSource = null;
             m_report_variables.VarTable.Rows.Add(row);
+            variablesGrid.DataSource = source;
             DataGridColumnStyle col_style = variablesGrid.TableStyles["VariablesTable"].GridColumnStyles["Name"];
             BeginEdit(col_style, lastIdx);
         }
@@ -256,10 +260,9 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         /// </summary>
         private bool BeginEdit(DataGridColumnStyle gridColumn, int rowNumber)
         {
-            bool begin_edit;
-            // A row the grid has not laid out yet cannot be edited: Mono's grid throws where .NET's returns false.
-            try { begin_edit = variablesGrid.BeginEdit(gridColumn, rowNumber); }
-            catch (IndexOutOfRangeException) { begin_edit = false; }
+            // A row the table has not got cannot be edited: Mono's grid breaks where .NET's returns false.
+            if (rowNumber >= m_report_variables.VarTable.Rows.Count) { return false; }
+            bool begin_edit = variablesGrid.BeginEdit(gridColumn, rowNumber);
             if (begin_edit)
             {
                 DataGridTextBox tb = null;
@@ -411,6 +414,19 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         DataGridTextBox m_data_grid_box;
 
         /// <summary>
+        /// Does what F2 does in the grid's text box: edit mode, caret at the end. SendKeys
+        /// cannot send F2 under Mono, where it types a "q".
+        /// </summary>
+        void PressF2()
+        {
+            if (m_data_grid_box != null)
+            {
+                m_data_grid_box.IsInEditOrNavigateMode = false;
+                m_data_grid_box.SelectionStart = m_data_grid_box.Text.Length;
+            }
+        }
+
+        /// <summary>
         /// Each keystroke forwards the text, and any exception is swallowed here.
         /// </summary>
         private void m_data_grid_box_TextChanged(object sender, EventArgs e)
@@ -423,7 +439,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                 {
                     Utils.HideCaret(m_data_grid_box.Handle);
                 }
-                SendKeys.Send("{F2}");
+                PressF2();
                 if (m_select_mode)
                 {
                     Utils.HideCaret(m_data_grid_box.Handle);
@@ -478,7 +494,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 
                 if (m_data_grid_box == null || (m_data_grid_box.Text.Length == m_data_grid_box.SelectionLength))
                 {
-                    System.Windows.Forms.SendKeys.Send("{F2}");
+                    BeginInvoke(new MethodInvoker(PressF2));
                 }
                 if (m_data_grid_box != null)
                 {
@@ -620,7 +636,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 
         /// <summary>
         /// The uid and row are read before the nested editor runs, because it may add or delete
-        /// rows. Afterwards the row is found again by uid, or else clamped to the last row.
+        /// rows. Afterwards the row is found again by uid, or else clamped to the last row. The
+        /// grid is unbound meanwhile, as in addBut_Click.
         /// </summary>
         private void editBut_Click(object sender, EventArgs e)
         {
@@ -634,10 +651,13 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             if (EditVariables != null)
             {
                 {
-                    string currentRowId = SelectedVariable.Uid;
+                    string currentRowId = SelectedVariable == null ? null : SelectedVariable.Uid;
                     int last_selected_row = variablesGrid.CurrentRowIndex;
                     DataGridColumnStyle current_col = CurrentCol();
+                    object source = variablesGrid.DataSource;
+                    variablesGrid.DataSource = null;
                     EditVariables(this.VariableChanged);
+                    variablesGrid.DataSource = source;
                     int row_found = ReportVariables.RowIdxByUid(m_report_variables.VarTable, currentRowId);
                     if (-1 != row_found)
                     {
