@@ -99,12 +99,14 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         /// <summary>
         /// lastIdx is read before Add, so it is the new row's index. The empty Name fails
         /// ValidateControl until the user types one. The row is added with the grid unbound:
-        /// Mono's grid, bound, breaks for good on the first row of an empty table.
+        /// Mono's grid, bound, breaks for good on the first row of an empty table. Unbinding drops
+        /// an edit still open, so the text typed so far is committed first.
         /// </summary>
         private void addBut_Click(object sender, EventArgs e)
         {
             object[] row = { getNewID(), "", "" };
             int lastIdx = m_report_variables.VarTable.Rows.Count;
+            variablesGrid.EndEdit(CurrentCol(), variablesGrid.CurrentRowIndex, false);
             object source = variablesGrid.DataSource;
             variablesGrid.DataSource = null;
             m_report_variables.VarTable.Rows.Add(row);
@@ -115,13 +117,18 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 
         /// <summary>
         /// CurrentRowIndex is -1 with no current row, and the bound check keeps RemoveAt inside the
-        /// table.
+        /// table. The row is removed with the grid unbound, as in addBut_Click: Mono's grid, bound,
+        /// keeps a removed last row as its current row.
         /// </summary>
         private void deleteBut_Click(object sender, EventArgs e)
         {
             if (variablesGrid.CurrentRowIndex != -1 && variablesGrid.CurrentRowIndex < m_report_variables.VarTable.Rows.Count)
             {
-                m_report_variables.VarTable.Rows.RemoveAt(variablesGrid.CurrentRowIndex);
+                int row_idx = variablesGrid.CurrentRowIndex;
+                object source = variablesGrid.DataSource;
+                variablesGrid.DataSource = null;
+                m_report_variables.VarTable.Rows.RemoveAt(row_idx);
+                variablesGrid.DataSource = source;
             }
         }
 
@@ -206,6 +213,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 
             variablesStyle.GridColumnStyles.Add(nameColStyle);
             variablesStyle.GridColumnStyles.Add(valCol_style);
+            nameColStyle.TextBox.KeyPress += new KeyPressEventHandler(m_data_grid_box_KeyPress);
+            valCol_style.TextBox.KeyPress += new KeyPressEventHandler(m_data_grid_box_KeyPress);
             variablesGrid.TableStyles.Add(variablesStyle);
             // Widths are set after the style is added, because SetColWidths fetches it by name.
             SetColWidths();
@@ -451,6 +460,19 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             }
         }
         public event CellChoosedEvent CellChoosed;
+
+        /// <summary>
+        /// Mono hands the character of the Tab that moved the grid on to the box just hidden, which
+        /// marks that box as edited, and the grid would later commit its text to another row.
+        /// </summary>
+        private void m_data_grid_box_KeyPress(object sender, KeyPressEventArgs e)
+        {
+            DataGridTextBox box = (DataGridTextBox)sender;
+            if (!box.Visible)
+            {
+                box.IsInEditOrNavigateMode = true;
+            }
+        }
 
 
         /// <summary>
