@@ -11,6 +11,8 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
         public FeaturePoint()
         {
             this.name = "";
+            this.actualPosition = new PWIMATHBOXLib.Point3D();
+            this.nominalPosition = new PWIMATHBOXLib.Point3D();
             ((pwiCOMGeometry.IPoint3D)this.actualPosition).SetCoordinates(0.0, 0.0, 0.0);
             ((pwiCOMGeometry.IPoint3D)this.nominalPosition).SetCoordinates(0.0, 0.0, 0.0);
             // Default tolerance band runs from -0.1 to +0.1 around nominal. The lower limit is
