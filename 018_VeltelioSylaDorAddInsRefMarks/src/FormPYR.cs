@@ -45,6 +45,8 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
             m_dPitch = 0;
             m_dYaw = 0;
             m_dRoll = 0;
+            comboBoxCADFiles.Items.Clear();
+            comboBoxCADFiles.Text = "";
             m_formPYRSettings = null;
         }
 
