@@ -360,10 +360,9 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
 				int j = 0;
 				while (nIndex < 0 && j < rgLastSavedRefMarks.Count) {
 					name = (rgLastSavedRefMarks[j] as FeaturePoint).name;
-					// Matches when the checked name starts with the saved mark's name, so "P1"
-					// also matches "P10". A saved name longer than the checked name makes
-					// Substring throw.
-					if (name.Equals(nameToSearch.Substring(0, name.Length))) {
+					// Matches when the checked name equals the saved mark's name, so "P1"
+					// does not match "P10".
+					if (name.Equals(nameToSearch)) {
 						nIndex = j;
 					} else {
 						j++;
