@@ -74,6 +74,11 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.Customizers.HeaderAndFooter
             a_report_formatter.connect_formatter(m_formatter);
 
             // initialize ui object
+            if (!string.IsNullOrEmpty(m_formatter.location))
+            {
+                m_properties.m_path = m_formatter.location;
+                m_properties.m_path_type = Path.IsPathRooted(m_properties.m_path) ? rtePathType.rteABSOLUTE : rtePathType.rteRELATIVE;
+            }
             update_location(false/*don't notify parent*/);
             // Copies the formatter's fit_width into the properties field directly, skipping the
             // FitWidth setter so the template is not marked modified.
