@@ -172,7 +172,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit
 
             foreach (IHTMLDOMNode child in (IHTMLDOMChildrenCollection)a_node.childNodes)
             {
-                string klass = ((IHTMLElement)a_node).className;
+                string klass = child is IHTMLElement ? ((IHTMLElement)child).className : null;
                 string style = get_style(child);
 
                 // The first sighting stores 1 and each later one adds 1, so values are occurrence
