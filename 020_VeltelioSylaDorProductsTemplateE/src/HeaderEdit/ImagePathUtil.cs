@@ -1,3 +1,4 @@
+using System;
 using System.Windows.Forms;
 using System.IO;
 using System.Web;
@@ -88,7 +89,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit
                 return "";
             }
 
-            if(norm_src.StartsWith(a_template_manager.Info.base_path))
+            if(norm_src.StartsWith(a_template_manager.Info.base_path, 
+                                   StringComparison.OrdinalIgnoreCase))
             {
                 return HttpUtility.HtmlEncode(norm_src);
             }
