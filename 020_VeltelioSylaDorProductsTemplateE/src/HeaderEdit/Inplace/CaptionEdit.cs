@@ -24,6 +24,9 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         private int m_two_line_widths_c = 2;
         private TextBox m_text_box = new TextBox();
         private Rectangle m_old_borders = Rectangle.Empty;
+        private string m_original_html;
+        private string m_original_css;
+        private string m_original_table_css;
 
         private static string m_crlf = '\r'.ToString() + '\n'.ToString();
 
@@ -73,6 +76,9 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             // The panel stays hidden while it is added to the host controls and filled in, so it
             // is never seen half set up. It is made visible again at the end.
             this.Visible = false;
+            m_original_html = m_html_text_box.innerHTML;
+            m_original_css = m_html_text_box.style.cssText;
+            m_original_table_css = ReportObject.GetTableParent(m_html_text_box).style.cssText;
             m_text_box.ForeColor = CssColorEditor.StringToColor((string)m_html_text_box.style.color,
                                                                 Color.Black);
             // The background colour is read from the parent table rather than from the caption
@@ -152,6 +158,12 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             if (!a_cancel)
             {
                 set_text_of_component(m_text_box.Text);
+            }
+            else
+            {
+                m_html_text_box.innerHTML = m_original_html;
+                m_html_text_box.style.cssText = m_original_css;
+                ReportObject.GetTableParent(m_html_text_box).style.cssText = m_original_table_css;
             }
             m_controls.Remove(this);
             // Pumps pending messages so the removal of this panel is processed before the caller
