@@ -47,6 +47,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 		{
 			m_preliminary_selected_cell = preliminarySelectedCell;
 			m_elem_table.Clear();
+			m_cell_list.Items.Clear();
 			for( int i = 0; i < selectedCells.Length; i++ )
 			{
 				if( i < selRanges.Length )
