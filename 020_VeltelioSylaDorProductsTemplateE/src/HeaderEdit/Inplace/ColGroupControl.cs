@@ -88,7 +88,10 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 		/// </summary>
 		public void FillColsTable( mshtml.IHTMLElement colGroup )
 		{
+			m_columns_grid.DataSource		= null;
+			m_columns_grid.TableStyles.Clear();
 			m_cols_table.Clear();
+			m_cols_table.Columns.Clear();
 
 			DataColumn numColumn		= new DataColumn();
 			numColumn.DataType			= typeof(int);
