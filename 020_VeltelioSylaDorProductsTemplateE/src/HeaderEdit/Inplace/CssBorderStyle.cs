@@ -60,13 +60,13 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 			this.styleCombo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 			this.styleCombo.Items.AddRange(new object[] {
 															"none",
-															"hidden ",
+															"hidden",
 															"dotted",
 															"dashed",
 															"solid",
 															"double",
 															"groove",
-															"ridge ",
+															"ridge",
 															"inset",
 															"outset"});
 			this.styleCombo.Location = new System.Drawing.Point(0, 0);
