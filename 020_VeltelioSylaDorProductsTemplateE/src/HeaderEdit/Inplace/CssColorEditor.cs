@@ -56,10 +56,10 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 			set
 			{
 				if( value == null ) return;
-				// Values containing "#" or "RGB(" go to the text box and anything else to the name
-				// list. Setting the text box raises rgbText_TextChanged, which switches to RGB
-				// mode when the box lacks focus.
-				if( value.IndexOf("#") != -1 || value.IndexOf("RGB(") != -1 )
+				// Values containing "#" or "RGB(" in any case go to the text box and anything else
+				// to the name list. Setting the text box raises rgbText_TextChanged, which switches
+				// to RGB mode when the box lacks focus.
+				if( value.IndexOf("#") != -1 || value.IndexOf("RGB(", StringComparison.OrdinalIgnoreCase) != -1 )
 				{
 					rgbText.Text = value;
 					return;
