@@ -61,13 +61,17 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         // Setting either part raises its TextChanged handler, which also switches the radio
         // choice.
         if( descCombo.Items.Contains( value.ToLower().Trim() ) )
+        {
           descCombo.Text = value;
+          lengthRadio.Checked = false;
+          descRadio.Checked = true;
+        }
         else
         {
-          // Splits at the first non-digit, so "12pt" gives "12" and "pt". With no unit part, the
-          // unit box keeps its previous choice.
+          // Splits at the first character that is neither a digit nor a point, so "12pt" gives
+          // "12" and "pt". With no unit part, the unit box keeps its previous choice.
           int i = 0;
-          while( i < value.Length && value[i] >= '0' && value[i] <= '9' )
+          while( i < value.Length && ( ( value[i] >= '0' && value[i] <= '9' ) || value[i] == '.' ) )
             i++;
           sizeText.Text = value.Substring( 0, i );
           if( i < value.Length )
