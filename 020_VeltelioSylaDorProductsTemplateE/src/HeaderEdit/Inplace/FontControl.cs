@@ -2,6 +2,7 @@ using System;
 using System.Drawing;
 using System.ComponentModel;
 using System.Drawing.Text;
+using System.Globalization;
 using System.Windows.Forms;
 using Veltelio.SylaDor.Libraries.csharptools;
 using mshtml;
@@ -319,10 +320,10 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                 // stays 11.
                 string[] parts = a_style_desc[m_font_size_c].ToLower().Trim().Split(m_numeric_delim);
                 string units = parts[parts.Length - 1];
-                string size_str = a_style_desc[m_font_size_c].Replace(parts[parts.Length - 1], "");
+                string size_str = units == "" ? a_style_desc[m_font_size_c] : a_style_desc[m_font_size_c].Replace(parts[parts.Length - 1], "");
                 if(size_str != "")
                 {
-                    font_size = float.Parse(size_str);
+                    font_size = float.Parse(size_str, CultureInfo.InvariantCulture);
                 }
                 if(m_font_size_units.ContainsValue(units)) 
                 {
@@ -729,7 +730,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             // The multiplier turns device-relative units into inches. A Document size of 600 gives
             // 600 / 300 = "2in", a Display size of 150 gives 150 / 75 = "2in", and 12 points gives
             // "12pt".
-            return (a_font.Size * (float)m_font_size_mults[a_font.Unit]).ToString() + 
+            return (a_font.Size * (float)m_font_size_mults[a_font.Unit]).ToString(CultureInfo.InvariantCulture) + 
                                         (string)( m_font_size_units)[a_font.Unit];
         }
 
