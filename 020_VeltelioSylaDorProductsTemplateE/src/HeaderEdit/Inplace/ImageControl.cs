@@ -71,7 +71,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 			// alt
 			altText.Text=editedElement.alt==null?"":editedElement.alt;
 			// Set whenever style carries a value for the dimension, including an unsupported unit,
-			// in which case the text box and combo keep what they showed before.
+			// in which case the combo keeps what it showed before and the text box shows the raw
+			// value.
 			bool widthUnitSpecified=false;
 			bool heightUnitSpecified=false;
 			// width
@@ -93,6 +94,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 				else
 				{
 					MessageBox.Show("Only px and % units are supported now for image width. So value "+s+" is invalid. Image editing is disabled");
+					widthText.Text=s;
 				}
 				widthUnitSpecified=true;
 			}
@@ -119,6 +121,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 				else
 				{
 					MessageBox.Show("Only px and % units are supported now for image height. So value "+s+" is invalid. Image editing is disabled");
+					heightText.Text=s;
 				}
 				heightUnitSpecified=true;
 			}
