@@ -10,7 +10,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 		/// <summary>
 		/// Write-only; this form is added to value's controls.
 		/// </summary>
-		public Form ParentWin{set{value.Controls.Add(this);}}
+		public Form ParentWin{set{TopLevel=false;value.Controls.Add(this);}}
 		public IEditPanelControl PanelControl
 		{
 			set
