@@ -838,10 +838,12 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                                 {
                                     empty = false;
                                     cell = ReportObject.FindEditableElement(cell);
+                                    if (cell == null)
+                                        continue;
 
                                     CssStyle f;
                                     Font font = FontControl.FontOfHtmlElement( m_styles, cell, out f);
-                                    Color color = CssColorEditor.StringToColor((string) cell.style.color, Color.Black );
+                                    Color color = ( null == cell.style ) ? Color.Black : CssColorEditor.StringToColor((string) cell.style.color, Color.Black );
 
                                     if(null == cell.style || cell.style.color == null )
                                         defined_parts &= ~FontControl.FontPart.ForeColor;
@@ -1356,12 +1358,12 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 				if( !saved )
 				{
 					System.Windows.Forms.MessageBox.Show( this, error );
+					m_report_object.ProcessImgPathsAfterSave( m_template_manager );
 					return false;
 				}
-				// The flag is cleared after each area is saved. If a later area fails, the method
-				// returns false before ProcessImgPathsAfterSave runs.
-				m_report_object.TemplateIsModified = false;
 			}
+			// The flag is cleared only once every area has been saved.
+			m_report_object.TemplateIsModified = false;
 			m_report_object.ProcessImgPathsAfterSave( m_template_manager );
 			return true;
 		}
