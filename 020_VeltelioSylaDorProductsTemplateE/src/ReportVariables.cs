@@ -538,9 +538,13 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
                     IHTMLElement[] elements = new IHTMLElement[arrayEditableElements.Count];
                     arrayEditableElements.CopyTo(elements);
 
-                    // Null if the row was deleted or duplicated; the next use then throws, and the
-                    // catch at the end ends the whole pass.
+                    // Null if the row was deleted or duplicated; such a variable is skipped so the
+                    // rest of the pass still runs.
                     DataRow r = RowByUid(varTable, uid);
+                    if (null == r)
+                    {
+                        continue;
+                    }
 
                     // If the variable was just added during this section
                     // we should change its UID (which was just a Name var)
@@ -641,8 +645,9 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
             // Do not recreate this element
             if (tableParent.innerHTML == variable_string)
             {
-                // Nothing is rewritten when the markup already matches, so existing bindings stay
-                // in place.
+                // Nothing is rewritten when the markup already matches; the element is bound again
+                // in case the caller unbound it.
+                m_report_object.ReportVariables.BindCellToVariable(element, var.Uid);
                 return element;
             }
 
