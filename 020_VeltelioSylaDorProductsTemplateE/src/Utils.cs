@@ -58,8 +58,14 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
             Application.DoEvents();
 
             IHTMLDocument2 document = (IHTMLDocument2)a_browser.Document;
+            while (a_browser.ReadyState != SHDocVw.tagREADYSTATE.READYSTATE_COMPLETE ||
+                   document == null || document.body == null)
+            {
+                Application.DoEvents();
+                document = (IHTMLDocument2)a_browser.Document;
+            }
 
-            // Fails if about:blank has not loaded yet and body is still null.
+            // Messages are pumped until about:blank has loaded and its body exists.
             document.body.innerHTML = a_string;
             document.close();
         }

@@ -1,5 +1,5 @@
 // Stand-in for the web browser ActiveX wrapper AxSHDocVw.AxWebBrowser (outside code): Navigate loads a local page
-// (or about:blank) into the DOM of HtmlDom.cs, Document gives it, and the page is drawn with the plain layout.
+// (or about:blank) into the DOM of HtmlDom.cs, Document gives it (loaded at once, so ReadyState is then complete), and the page is drawn with the plain layout.
 using System;
 using System.ComponentModel;
 using System.IO;
@@ -16,6 +16,7 @@ namespace AxSHDocVw
         public AxHost.State OcxState { get; set; }
         public Control ContainingControl { get; set; }
         public object Document { get { return document; } }
+        public SHDocVw.tagREADYSTATE ReadyState { get { return document == null ? SHDocVw.tagREADYSTATE.READYSTATE_UNINITIALIZED : SHDocVw.tagREADYSTATE.READYSTATE_COMPLETE; } }
 
         public AxWebBrowser()
         {
@@ -42,5 +43,14 @@ namespace AxSHDocVw
             layout.Invalidate();
             layout.Paint(e.Graphics, 0);
         }
+    }
+}
+
+namespace SHDocVw
+{
+    public enum tagREADYSTATE
+    {
+        READYSTATE_UNINITIALIZED = 0,
+        READYSTATE_COMPLETE = 4
     }
 }
