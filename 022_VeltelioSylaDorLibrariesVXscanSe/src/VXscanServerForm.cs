@@ -16,8 +16,8 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 	public class VXscanServerForm : Form
 	{
 		/// <summary>
-		/// Receive chunk for the socket. Each read decodes at most 256 bytes as ASCII and appends
-		/// them to m_string_builder until a full line is present.
+		/// Receive chunk for the socket. Each read takes a single byte, so binary command arguments
+		/// stay in the stream, and appends it as ASCII to m_string_builder until a full line is present.
 		/// </summary>
 		private byte[] m_buffer = new byte[m_buffer_size];
 		private bool m_attached;
@@ -440,6 +440,10 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 
 			m_connected = true;
 
+			// The events were detached when the last client went; they come back while the
+			// scanner program is still connected.
+			attach_vxelements_events();
+
 			send_message("Connected.\n");
 
 			start_read();
@@ -449,12 +453,23 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 		{
 			if (m_net_stream.CanRead)
 			{
-				int count = m_net_stream.EndRead(iar);
+				int count;
+
+				try
+				{
+					count = m_net_stream.EndRead(iar);
+				}
+				catch (IOException)
+				{
+					count = 0;
+				}
 
 				// A zero-byte read means the peer closed the connection, so the server goes back
 				// to listening.
 				if (count == 0)
 				{
+					detach_from_vxelements_events();
+
 					m_net_stream.Dispose();
 
 					listen();
@@ -493,7 +508,7 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 
 		private void start_read()
 		{
-			m_net_stream.BeginRead(m_buffer, 0, m_buffer_size,
+			m_net_stream.BeginRead(m_buffer, 0, 1,
 				new AsyncCallback(read_handler), null);
 		}
 
@@ -611,6 +626,12 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 					}
 					else if (ApiManager.VXelements.VXscan.IsScanAvailable)
 					{
+						if (InvokeRequired)
+						{
+							Invoke(new MethodInvoker(() => process_read(str)));
+							return;
+						}
+
 						VXscan.ScanMode mode = ApiManager.VXelements.VXscan.ScanMode;
 
 						if (str.Contains("Get Mode"))
