@@ -133,7 +133,6 @@ namespace VXscanTests
     {
         readonly TcpClient tcp;
         public readonly BinaryReader Reader;
-        readonly BinaryWriter writer;
 
         public VxClient()
         {
@@ -144,7 +143,6 @@ namespace VXscanTests
             }
             tcp.ReceiveTimeout = 15000;
             Reader = new BinaryReader(tcp.GetStream(), Encoding.Unicode);
-            writer = new BinaryWriter(tcp.GetStream(), Encoding.Unicode);
             Assert.Equal("Connected.", Line());
         }
 
@@ -161,20 +159,19 @@ namespace VXscanTests
             return !tcp.Client.Poll(ms * 1000, SelectMode.SelectRead);
         }
 
-        // The arguments follow once the server has taken the command line, as its protocol needs.
+        // The command line and its binary arguments go out in one write, so they can arrive in one packet.
         public void Send(string command, params object[] args)
         {
-            byte[] b = Encoding.ASCII.GetBytes(command + "\n");
-            tcp.GetStream().Write(b, 0, b.Length);
-            if (args.Length == 0) return;
-            Thread.Sleep(500);
+            MemoryStream m = new MemoryStream();
+            BinaryWriter writer = new BinaryWriter(m, Encoding.Unicode);
+            writer.Write(Encoding.ASCII.GetBytes(command + "\n"));
             foreach (object a in args)
             {
                 if (a is string) writer.Write((string)a);
                 else if (a is float) writer.Write((float)a);
                 else writer.Write((bool)a);
             }
-            writer.Flush();
+            tcp.GetStream().Write(m.ToArray(), 0, (int)m.Length);
         }
 
         public string Probe()
