@@ -171,6 +171,13 @@ namespace RefMarks.Tests
             Assert.True(Field<Timer>(Form, "m_timerExposure").Enabled);
             AddInHost.Press("Exposure");
             Assert.False(Form.m_bRepeatExposure);
+
+            // A mark whose name begins with another mark's name has its own row.
+            AddPoint("M10", 50, 0, 0);
+            Client.SendRefMarks(Marks(0, 0, 0, 0, 0).Concat(new object[] { "M10", 50.0, 0.0, 5.0 }).ToArray());
+            rows = TrackerRows();
+            Assert.Equal("M10", rows[4].Text);
+            Assert.NotEqual(rows[0].SubItems[1].Text, rows[4].SubItems[1].Text);
         }
 
         [Fact]
