@@ -240,6 +240,13 @@ namespace CSharpTests.TemplateEditor
             Get<TextBox>(caption, "m_text_box").Text = "Approved <QC>";
             caption.end_editing(false);
             Assert.Equal("Approved <QC>", Cell(editor, "Footer", 0, 1).innerText);
+            // Escape puts back the caption that typing had already changed on the page.
+            Call(editor, "EditText", ReportObject.FindEditableElement(Cell(editor, "Footer", 0, 1)));
+            caption = Get<CaptionEdit>(editor, "m_textBox");
+            Get<TextBox>(caption, "m_text_box").Text = "Rejected";
+            Call(caption, "m_text_edit_KeyPress", null, new KeyPressEventArgs('d'));
+            Call(caption, "m_text_edit_KeyPress", null, new KeyPressEventArgs((char)27));
+            Assert.Equal("Approved <QC>", Cell(editor, "Footer", 0, 1).innerText);
 
             editor.GetType().GetMethods(BindingFlags.NonPublic | BindingFlags.Instance).First(m => m.Name == "OnFontChanged" && m.GetParameters().Length == 6).Invoke(editor, new object[] { new System.Drawing.Font("Arial", 12, System.Drawing.FontStyle.Bold), System.Drawing.Color.Red,
                  System.Drawing.Color.White, AlignmentControl.AlignmentType.Right, AlignmentControl.ValignType.Top, FontControl.FontPart.All });
@@ -350,6 +357,29 @@ namespace CSharpTests.TemplateEditor
             inline.concatenate_with(styles.class_desc("note"));
             Assert.Equal("black", inline["color"]);
             Assert.Equal("8pt", inline["font-size"]);
+        }
+
+        [Fact]
+        public void FontSizes_AreReadAndWrittenAsCssWhateverTheCulture()
+        {
+            System.Globalization.CultureInfo culture = System.Globalization.CultureInfo.CurrentCulture;
+            System.Globalization.CultureInfo.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+            try
+            {
+                CssStyle style = new CssStyle();
+                style.set_style_desc("font-size: 12");
+                Assert.Equal(12f, FontControl.StyleToFont(style).Size);
+                style.set_style_desc("font-size: 10.5pt");
+                System.Drawing.Font font = FontControl.StyleToFont(style);
+                Assert.Equal(10.5f, font.Size);
+                CssStyle written = new CssStyle();
+                FontControl.FontToStyleObject(font, written);
+                Assert.Equal("10.5pt", written["font-size"]);
+            }
+            finally
+            {
+                System.Globalization.CultureInfo.CurrentCulture = culture;
+            }
         }
 
         [Fact]
