@@ -5,7 +5,7 @@ Partial Public Class Form1
     ''' followed (behind the version and edition check of ProtocolConnected), the probe size, the
     ''' CAD state and the active alignment.
     ''' </summary>
-    Private Sub stuff()
+    Private Sub BindDocumentAndDevice()
         ' Also runs while the designer sets the mode buttons, before Load.
         doc = pi.ActiveDocument
         If doc Is Nothing Then Exit Sub

@@ -107,7 +107,7 @@ Public Class Form1
         ' COM events can arrive off the UI thread. With this set to False, touching controls from
         ' those threads does not raise the cross-thread InvalidOperationException.
         Control.CheckForIllegalCrossThreadCalls = False 'allows the application to show up first without this.
-        stuff()
+        BindDocumentAndDevice()
         ' Tracking point events arrive through this object only after it is bound to oProtocol.
         oTrackingPoints = New CMMProtocolLib.TemperedTrackingPoints
         oTrackingPoints.CMMProtocol = oProtocol
@@ -533,7 +533,7 @@ Public Class Form1
         no_value()
         Me.Refresh()
         oTransform = Nothing
-        stuff()
+        BindDocumentAndDevice()
 
         InitializeComponent()
         Me.Refresh()
@@ -543,13 +543,13 @@ Public Class Form1
     Private Sub pi_OnActiveItemChange(Item As SylaDor.ISequenceItem) Handles pi.OnActiveItemChange
         no_value()
         Me.Refresh()
-        stuff()
+        BindDocumentAndDevice()
     End Sub
 
     Private Sub doc_OnActiveItemChange(pMeasure As SylaDor.ISequenceItem) Handles doc.OnActiveItemChange
         no_value()
         Me.Refresh()
-        stuff()
+        BindDocumentAndDevice()
     End Sub
 
     ''' <summary>
@@ -575,14 +575,14 @@ Public Class Form1
         CheckBox2.Checked = True
         CheckBox2.Visible = True
 
-        stuff()
+        BindDocumentAndDevice()
         Me.Refresh()
     End Sub
 
     Private Sub rb3Ditem_CheckedChanged(sender As Object, e As EventArgs) Handles rb3Ditem.CheckedChanged
         no_value()
         iMode = 1
-        stuff()
+        BindDocumentAndDevice()
         Me.Refresh()
     End Sub
 
