@@ -14,7 +14,7 @@ Public Class frmNotFound
     ''' <summary>
     ''' The timer is stopped first so this tick runs only once.
     ''' </summary>
-    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer2.Tick
+    Private Sub Timer2_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer2.Tick
         Timer2.Stop()
         Timer2.Enabled = False
         Timer2.Dispose()
