@@ -167,19 +167,19 @@ Public Class frmMain
     ''' user and clears the part name.
     ''' </summary>
     Function CheckPath(ByVal sPath As String) As Boolean
-        Dim msBoolean As Boolean = True
+        Dim bPathValid As Boolean = True
         If sPath = "" Then
-            msBoolean = False
+            bPathValid = False
         Else
             Dim tDirinfo As System.IO.DirectoryInfo
             tDirinfo = New System.IO.DirectoryInfo(sPath)
 
             If tDirinfo.Exists = False Then
-                msBoolean = False
+                bPathValid = False
             End If
         End If
 
-        If msBoolean = False Then
+        If bPathValid = False Then
             Timer1.Stop()
             MsgBox("The Path to the Parts Directory is Invalid" & vbCrLf & "Check that the Path is Accessible or Reset the Path using Setup", MsgBoxStyle.Information, "CheckPath")
             txtPartName.Text = ""
