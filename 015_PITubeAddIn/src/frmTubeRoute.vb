@@ -271,15 +271,15 @@ GetOut:
         Next
 
 
-        Dim lslash As Integer
+        Dim iLastSpace As Integer
 
         ' Removes the last point's bend radius and puts a zero in its place. This leaves the first
         ' and last rows at 0.00000000 and only the inner rows with the radius. InStrRev is
-        ' 1-based, so Substring(0, lslash) keeps the final space. For example, "1 2 3 25.00000000"
+        ' 1-based, so Substring(0, iLastSpace) keeps the final space. For example, "1 2 3 25.00000000"
         ' plus CrLf becomes "1 2 3 0.00000000" plus CrLf.
-        lslash = InStrRev(Result, " ")
+        iLastSpace = InStrRev(Result, " ")
 
-        Result = Result.Substring(0, lslash)
+        Result = Result.Substring(0, iLastSpace)
         Result = Result & "0.00000000"
         Result = Result & vbCrLf
         ' FileMode.Create truncates any existing file with this name, so the seek to the end lands
