@@ -534,7 +534,7 @@ Public Class Form1
         Dim sUser As String
         Dim sContent As String
         Dim VoutputFile As Object
-        Dim oFSO, outputFile As Object
+        Dim oFSO, inputFile As Object
         Dim sUserFolder As String
 
         ' The Windows user name fills the <User> placeholder.
@@ -617,17 +617,17 @@ Public Class Form1
             ' are already filled in. Tips must therefore be exported in order 1..n, and each pass
             ' only fills the placeholders indexed with its own tip number.
             If iTipNumber = 1 Then
-                outputFile = oFSO.GetFile(sContent)
+                inputFile = oFSO.GetFile(sContent)
             Else
-                outputFile = oFSO.GetFile(sUserFolder & sTempBuf)
+                inputFile = oFSO.GetFile(sUserFolder & sTempBuf)
             End If
 
             ' Opens for reading (1) in the system default format (-2).
-            outputFile = outputFile.OpenAsTextStream(1, -2)
+            inputFile = inputFile.OpenAsTextStream(1, -2)
             Dim iSpaces As Integer = doc.NumberOfDigits
 
-            Do While Not outputFile.AtEndOfStream
-                lineIn = outputFile.ReadLine
+            Do While Not inputFile.AtEndOfStream
+                lineIn = inputFile.ReadLine
                 If InStr(lineIn, "<User>") > 0 Then
                     lineIn = Replace(lineIn, "<User>", sUser)
                 End If
@@ -706,7 +706,7 @@ Public Class Form1
                 MsgBox(strTapeFile & " & " & sTempBuf & " has been created.", , "Calibration File Created")
             End If
 
-            outputFile.Close()    ' this virtual file is no longer needed
+            inputFile.Close()    ' this virtual file is no longer needed
 
             VoutputFile.Close()
 
