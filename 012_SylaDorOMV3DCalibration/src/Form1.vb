@@ -183,7 +183,7 @@ Public Class Form1
             Exit Function
         End If
 
-        Dim iRet As Integer = 0 ' Fail status value
+        Dim iRet As Integer = CalibrationFail_NONE ' Fail status value
 
         ' Result bits: position = 1, radius = 2, form = 4. Any of the three centre axes sets
         ' position, and assigning the bit (rather than adding it) counts it once. Example: X out
@@ -216,7 +216,7 @@ Public Class Form1
         For i = 0 To iTipCount - 1
             Select Case iTipStatus(i)
 
-                Case 0
+                Case CalibrationFail_NONE
                     result = result & "Tip " & i + 1 & " - Calibrated within the sphere measurement tolerance" & vbNewLine
 
                 Case Else
