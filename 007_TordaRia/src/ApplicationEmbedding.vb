@@ -130,7 +130,7 @@ Public Class ApplicationEmbedding
                 Try
                     ' MainWindowHandle throws once the process has exited, and the empty Catch
                     ' keeps panel resizing working when that happens.
-                    SetWindowPos(oProcAq.ApplicationProcess.MainWindowHandle.ToInt32, 0, iXLeft, iYTop, CType(oPanelContainer.Width + iXRight, Integer), CType(oPanelContainer.Height + iYBottom, Integer), 16)
+                    SetWindowPos(oProcAq.ApplicationProcess.MainWindowHandle.ToInt32, 0, iXLeft, iYTop, oPanelContainer.Width + iXRight, oPanelContainer.Height + iYBottom, 16)
                 Catch ex As Exception
 
                 End Try

@@ -77,7 +77,7 @@ Friend Class ProcessAquisition
             If Not oProdProcess.HasExited Then
                 ' Places the window at 0,0 of the parent with the parent's current size. Nothing
                 ' here tracks later resizes, so callers must call this again.
-                SetWindowPos(oProdProcess.MainWindowHandle.ToInt32, CInt(0), CInt(0), CInt(0), oParent.Width, oParent.Height, CInt(&H10))
+                SetWindowPos(oProdProcess.MainWindowHandle.ToInt32, 0, 0, 0, oParent.Width, oParent.Height, &H10)
             End If
         End If
     End Sub

@@ -109,7 +109,7 @@ Namespace JALRENORControls
         ''' </summary>
         Public Property ShowProgressBar() As Boolean
             Get
-                Return CBool(pgbStatus.Visible)
+                Return pgbStatus.Visible
             End Get
             Set(ByVal Value As Boolean)
                 pgbStatus.Visible = Value
