@@ -74,7 +74,7 @@ namespace LearnRetracePoints
                 m_cookie = cookie;
                 // An existing bar with this name is reused, so reconnecting does not stack
                 // duplicate toolbars.
-                CommandBar bar = PWI.CommandBars["Learn Retrace Points"] as CommandBar;
+                CommandBar bar = PWI.CommandBars["Learn Retrace Points"];
                 if (bar == null)
                 {
                     bar = PWI.CommandBars.Add("Learn Retrace Points", 0, 0);
@@ -106,7 +106,7 @@ namespace LearnRetracePoints
 
         public void OnDisconnect(bool bLastTime)
         {
-            CommandBar bar = PWI.CommandBars["Learn Retrace Points"] as CommandBar;
+            CommandBar bar = PWI.CommandBars["Learn Retrace Points"];
             if (bar.Controls.Count != 0)
             {
                 // Errors from deleting individual controls are swallowed so the loop and the
