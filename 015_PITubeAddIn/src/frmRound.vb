@@ -18,7 +18,7 @@ Public Class frmRound
                 PWI1.Visible = True
             End If
             ' A Units value of 0 selects Inches and any other value selects Millimetres.
-            If PWI1.ActiveDocument.Units = 0 Then
+            If PWI1.ActiveDocument.Units = PWI_Units.units_INCHES Then
                 optIN.Checked = True
             Else
                 optMM.Checked = True

@@ -34,9 +34,9 @@ Public Class frmSquare
         If optMetric.Checked() Then
             ' 1 selects millimetres and 0 selects inches. This value is written to the active
             ' document's Units before any geometry is added.
-            MeasUnits = 1
+            MeasUnits = PWI_Units.units_MILLIMETRES
         Else
-            MeasUnits = 0
+            MeasUnits = PWI_Units.units_INCHES
         End If
         If txtNoStraights.Text = "" Then
             MsgBox("Enter the Number of Staights to Make", MsgBoxStyle.Exclamation)
