@@ -79,7 +79,7 @@ namespace AxToleranceColourBandCTRLLib
                 }
                 // The OLE colour is laid out as 0x00BBGGRR, so a raw value of 0x000000FF reads
                 // back as red.
-                return AxHost.GetColorFromOleColor(((uint)(this.ocx.NormalBorderColour)));
+                return AxHost.GetColorFromOleColor(this.ocx.NormalBorderColour);
             }
             set
             {
@@ -102,7 +102,7 @@ namespace AxToleranceColourBandCTRLLib
                 {
                     throw new AxHost.InvalidActiveXStateException("HighlightBorderColour", AxHost.ActiveXInvokeKind.PropertyGet);
                 }
-                return AxHost.GetColorFromOleColor(((uint)(this.ocx.HighlightBorderColour)));
+                return AxHost.GetColorFromOleColor(this.ocx.HighlightBorderColour);
             }
             set
             {
@@ -125,7 +125,7 @@ namespace AxToleranceColourBandCTRLLib
                 {
                     throw new AxHost.InvalidActiveXStateException("DraggingBorderColour", AxHost.ActiveXInvokeKind.PropertyGet);
                 }
-                return AxHost.GetColorFromOleColor(((uint)(this.ocx.DraggingBorderColour)));
+                return AxHost.GetColorFromOleColor(this.ocx.DraggingBorderColour);
             }
             set
             {
@@ -367,7 +367,7 @@ namespace AxToleranceColourBandCTRLLib
             }
             uint retVal = this.ocx.get_SingleColour(a_iID);
             // This applies the same OLE-to-Color conversion as the colour properties.
-            return AxHost.GetColorFromOleColor(((uint)(retVal)));
+            return AxHost.GetColorFromOleColor(retVal);
         }
         
         public virtual int get_NumberOfKeyColours()
