@@ -33,8 +33,8 @@ namespace AxKNOBCTRLLib
 		/// </summary>
 		public virtual void OnChange(double newValue)
 		{
-			_IKnobEvents_OnChangeEvent _IKnobEvents_OnChangeEvent = new _IKnobEvents_OnChangeEvent(newValue);
-			this.parent.RaiseOnOnChange(this.parent, _IKnobEvents_OnChangeEvent);
+			_IKnobEvents_OnChangeEvent e = new _IKnobEvents_OnChangeEvent(newValue);
+			this.parent.RaiseOnOnChange(this.parent, e);
 		}
 	}
 
