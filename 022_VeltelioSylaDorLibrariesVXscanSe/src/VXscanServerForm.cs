@@ -76,9 +76,9 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 			}
 			catch (VXelementsException e)
 			{
-				string c = e.Message;
-				string d = "Failed to connect to VXelementsApi";
-				MessageBox.Show(c, d, MessageBoxButtons.OK, MessageBoxIcon.Hand);
+				string text = e.Message;
+				string caption = "Failed to connect to VXelementsApi";
+				MessageBox.Show(text, caption, MessageBoxButtons.OK, MessageBoxIcon.Hand);
 			}
 		}
 
@@ -334,10 +334,10 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 		/// </summary>
 		private bool filter(bool positional)
 		{
-			long e = m_stop_watch.ElapsedMilliseconds;
+			long elapsed = m_stop_watch.ElapsedMilliseconds;
 
 			// Resets the stopwatch and both marks, and lets this event through.
-			if (e < 0)//Check for rollover
+			if (elapsed < 0)//Check for rollover
 			{
 				m_stop_watch.Reset();
 				m_position_ticks = 0L;
@@ -347,21 +347,21 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 
 			if (positional)
 			{
-				if ((e - m_position_ticks) < 250L)//Ignore positional events occuring faster than 4fps
+				if ((elapsed - m_position_ticks) < 250L)//Ignore positional events occuring faster than 4fps
 				{
 					return true;
 				}
 
-				m_position_ticks = e;
+				m_position_ticks = elapsed;
 				return false;
 			}
 
-			if ((e - m_measure_ticks) < 250L)//Ignore measure events occuring faster than 4fps
+			if ((elapsed - m_measure_ticks) < 250L)//Ignore measure events occuring faster than 4fps
 			{
 				return true;
 			}
 
-			m_measure_ticks = e;
+			m_measure_ticks = elapsed;
 			return false;
 		}
 
@@ -486,20 +486,20 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 				{
 					string s = m_string_builder.ToString();
 
-					int e = s.IndexOf('\n');
+					int newline_index = s.IndexOf('\n');
 
-					if (e == -1)
+					if (newline_index == -1)
 					{
 						break;
 					}
 
-					int l = e + 1;
+					int line_length = newline_index + 1;
 
-					string msg = s.Substring(0, l);
+					string msg = s.Substring(0, line_length);
 
 					process_read(msg);
 
-					m_string_builder.Remove(0, l);
+					m_string_builder.Remove(0, line_length);
 				}
 
 				start_read();
