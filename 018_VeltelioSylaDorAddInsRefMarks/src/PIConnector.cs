@@ -289,11 +289,11 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
             return true;
         }
 
-        public bool AddLink(int nCadFileIndes, string refMarkName)
+        public bool AddLink(int nCadFileIndex, string refMarkName)
         {
             if (SetFormAddin() == true)
             {
-                m_formAddin.AddLink(nCadFileIndes, refMarkName);
+                m_formAddin.AddLink(nCadFileIndex, refMarkName);
             }
             return true;
         }
