@@ -265,8 +265,8 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
 		#endregion
 
 		private void localize() {
-			string displayFormatDropDownString = LS.Lc("Distance");
-			radioButtonDistance.Text = displayFormatDropDownString;
+			string distanceText = LS.Lc("Distance");
+			radioButtonDistance.Text = distanceText;
 			radioButtonXYZ.Text = LS.Lc("XYZ");
 			// -
 			toolStripMenuItemTrackerForm_Hide.Text = LS.Lc("Hide");
@@ -276,7 +276,7 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
 			toolStripMenuItemTrackerForm_ShowHeaders.ToolTipText = LS.Lc("Show/Hide  Headers for the List of results");
 			// -
 			columnHeaderName.Text = LS.Lc("Name");
-			columnHeaderDistance.Text = displayFormatDropDownString;
+			columnHeaderDistance.Text = distanceText;
 			columnHeaderX.Text = LS.Lc("X");
 			columnHeaderY.Text = LS.Lc("Y");
 			columnHeaderZ.Text = LS.Lc("Z");
@@ -369,14 +369,14 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
 					} 
 				}
 				if (nIndex > -1) {
-					Point3D lastSavedRefMark = (rgLastSavedRefMarks[nIndex] as FeaturePoint).nominalPosition;
-					m_parent.TransformFrom(ref lastSavedRefMark);
-					Point3D rgCoordinates = (rgLastSavedRefMarks[nIndex] as FeaturePoint).actualPosition;
+					Point3D nominalPosition = (rgLastSavedRefMarks[nIndex] as FeaturePoint).nominalPosition;
+					m_parent.TransformFrom(ref nominalPosition);
+					Point3D actualPosition = (rgLastSavedRefMarks[nIndex] as FeaturePoint).actualPosition;
 					Point3D distance3D = new Point3D();
 					// The offset is nominal minus actual, taken after the nominal point has been
 					// transformed, so both points are in the same frame. For example, a nominal X
 					// of 10.5 and an actual X of 10.2 show 0.3.
-					distance3D.SetCoordinates(lastSavedRefMark.X - rgCoordinates.X, lastSavedRefMark.Y - rgCoordinates.Y, lastSavedRefMark.Z - rgCoordinates.Z);
+					distance3D.SetCoordinates(nominalPosition.X - actualPosition.X, nominalPosition.Y - actualPosition.Y, nominalPosition.Z - actualPosition.Z);
 					// The band width is used as the threshold. For example, an upper tolerance of
 					// 0.1 and a lower of -0.1 give 0.2.
 					double dTolerance = (rgLastSavedRefMarks[nIndex] as FeaturePoint).dUpperTolerance - (rgLastSavedRefMarks[nIndex] as FeaturePoint).dLowerTolerance;
@@ -392,11 +392,11 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
 		/// offset itself.
 		/// </summary>
 		private void ChangedDatumsPositions(object sender, DatumsEventArgs e) {
-			Point3D rgCoordinates = new Point3D();
-			rgCoordinates.X = e.m_X; rgCoordinates.Y = e.m_Y; rgCoordinates.Z = e.m_Z;
+			Point3D distance3D = new Point3D();
+			distance3D.X = e.m_X; distance3D.Y = e.m_Y; distance3D.Z = e.m_Z;
 			double dTolerance = e.m_dTolerance;
 			listViewTracker.Items.Clear();
-			AddItemInList(e.m_szDatumName, dTolerance, rgCoordinates);
+			AddItemInList(e.m_szDatumName, dTolerance, distance3D);
 		}
 
 		private void FormTracker_Closing(object sender, System.ComponentModel.CancelEventArgs e)
@@ -450,14 +450,14 @@ namespace Veltelio.SylaDor.AddIns.RefMarks
 
 		private void FormTracker_Resize(object sender, System.EventArgs e)
 		{
-			Size sz1 = this.ClientSize;
-			Size sz2 = listViewTracker.Size;
+			Size clientSize = this.ClientSize;
+			Size listSize = listViewTracker.Size;
 			int w=20;
 			int h=20;
 			// Leaves a 20-pixel margin at the right and at the bottom below the list's top.
-			sz2.Width = sz1.Width - w/1;
-			sz2.Height = sz1.Height - listViewTracker.Location.Y - h/1;
-			listViewTracker.Size = sz2;
+			listSize.Width = clientSize.Width - w/1;
+			listSize.Height = clientSize.Height - listViewTracker.Location.Y - h/1;
+			listViewTracker.Size = listSize;
 			listViewTracker.Scrollable = false;
 			ResizeColumns();
 			listViewTracker.Scrollable = false;
