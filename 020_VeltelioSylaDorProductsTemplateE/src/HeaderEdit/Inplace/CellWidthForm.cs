@@ -17,7 +17,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 		public delegate void WidthChanged(int newWidth, bool vertical);
 
 		public void GetCellWidth(
-			int max, string description, bool vertical, WidthChanged widthÑhanged)
+			int max, string description, bool vertical, WidthChanged widthChanged)
 		{
 			// With max 1 no dialog appears and the callback is not invoked; Number becomes 1
 			// directly.
@@ -27,7 +27,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 				return;
 			}
 			m_vertical = vertical;
-			m_width_changed = widthÑhanged;
+			m_width_changed = widthChanged;
 			// NumericUpDown clamps Value to the new Maximum.
 			m_col_num_updown.Maximum = max;
 			m_query_label.Text = "Enter number of " + description + " in the new cell";
