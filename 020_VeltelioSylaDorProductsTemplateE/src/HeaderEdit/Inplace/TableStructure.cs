@@ -27,12 +27,12 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         /// and after the moved column. The x coordinate relative to the table is returned even when
         /// the drag is rejected.
         /// </summary>
-        public static bool ValidateColumnResize(int m_moved_column_idx, IHTMLEventObj2 a_click, out int a_click_x,
+        public static bool ValidateColumnResize(int a_moved_column_idx, IHTMLEventObj2 a_click, out int a_click_x,
                                                 string activeAreaName, ReportObject reportObject)
         {
             int l_left_bound;
             int l_right_bound;
-            GetNeigborColumns(m_moved_column_idx, out l_left_bound, out l_right_bound, activeAreaName, reportObject);
+            GetNeigborColumns(a_moved_column_idx, out l_left_bound, out l_right_bound, activeAreaName, reportObject);
 
             a_click_x = ClickCoordRelativeToTable(a_click, activeAreaName, reportObject);
 
@@ -47,10 +47,10 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         }
 
         /// <summary>
-        /// Moves the border between column m_moved_column_idx and the next one. Only these two
+        /// Moves the border between column a_moved_column_idx and the next one. Only these two
         /// widths change, and their sum stays the same, so the colgroup keeps its total.
         /// </summary>
-        public static void ApplyColumnResize(int m_moved_column_idx, IHTMLEventObj2 a_click, 
+        public static void ApplyColumnResize(int a_moved_column_idx, IHTMLEventObj2 a_click, 
                                                 string activeAreaName, ReportObject reportObject)
         {
             // Всё высчитывается в процентах от ВСЕЙ таблицы.
@@ -58,15 +58,15 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             int l_click_x;
 
             // A rejected drag leaves the widths untouched.
-            if (ValidateColumnResize(m_moved_column_idx, a_click, out l_click_x, activeAreaName, reportObject))
+            if (ValidateColumnResize(a_moved_column_idx, a_click, out l_click_x, activeAreaName, reportObject))
             {
                 int l_left_bound;
                 int l_right_bound;
-                GetNeigborColumns(m_moved_column_idx, out l_left_bound, out l_right_bound, activeAreaName, reportObject);
+                GetNeigborColumns(a_moved_column_idx, out l_left_bound, out l_right_bound, activeAreaName, reportObject);
 
                 IHTMLElementCollection l_columns = (IHTMLElementCollection)reportObject.ColGroup(activeAreaName).children;
-                IHTMLTableCol l_left_columns = (IHTMLTableCol)l_columns.item(m_moved_column_idx, m_moved_column_idx);
-                IHTMLTableCol l_right_columns = (IHTMLTableCol)l_columns.item(m_moved_column_idx + 1, m_moved_column_idx + 1);
+                IHTMLTableCol l_left_columns = (IHTMLTableCol)l_columns.item(a_moved_column_idx, a_moved_column_idx);
+                IHTMLTableCol l_right_columns = (IHTMLTableCol)l_columns.item(a_moved_column_idx + 1, a_moved_column_idx + 1);
 
                 // Округление 46% и 54%. Округ должно происходить не только в меньшую сторону, но и в большую. Разница остается правому столбцу.
 
@@ -169,12 +169,12 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         }
 
         // Get the right and left border of the selected column
-        public static void GetNeigborColumns(int m_moved_column_idx, out int a_left_bound, out int a_right_bound,
+        public static void GetNeigborColumns(int a_moved_column_idx, out int a_left_bound, out int a_right_bound,
                                                             string activeAreaName, ReportObject reportObject)
         {
             // The moved column's own right edge can travel between the right edge of the previous
             // column and the right edge of the next column.
-            GetTwoColumnBounds(m_moved_column_idx - 1, m_moved_column_idx + 1, out a_left_bound, out a_right_bound,
+            GetTwoColumnBounds(a_moved_column_idx - 1, a_moved_column_idx + 1, out a_left_bound, out a_right_bound,
                                                                                             activeAreaName, reportObject);
         }
 
