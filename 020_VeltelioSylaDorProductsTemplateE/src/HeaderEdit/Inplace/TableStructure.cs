@@ -94,8 +94,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         /// </summary>
         public static int ClickCoordRelativeToTable(IHTMLEventObj2 a_click, string activeAreaName, ReportObject reportObject)
         {
-            Rectangle l_rechtangle = ReportObject.GetBorders(reportObject.ReportItem(activeAreaName));
-            return a_click.x - l_rechtangle.Left;
+            Rectangle l_table_rectangle = ReportObject.GetBorders(reportObject.ReportItem(activeAreaName));
+            return a_click.x - l_table_rectangle.Left;
         }
 
         /// <summary>
@@ -105,7 +105,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         /// </summary>
         public static int ClickInColumnResizeArea(IHTMLEventObj2 a_click, string activeAreaName, ReportObject reportObject)
         {
-            Rectangle l_rechtangle = ReportObject.GetBorders(reportObject.ReportItem(activeAreaName));
+            Rectangle l_table_rectangle = ReportObject.GetBorders(reportObject.ReportItem(activeAreaName));
 
             int l_click_x = ClickCoordRelativeToTable(a_click, activeAreaName, reportObject);
 
@@ -121,7 +121,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                 // The check runs before the current column's width is added, so l_coord is the
                 // left edge of column l_number and the border found belongs to column l_number -
                 // 1.
-                if (l_coord != 0 && l_coord < l_rechtangle.Width && Math.Abs(l_coord - l_click_x) < 3)
+                if (l_coord != 0 && l_coord < l_table_rectangle.Width && Math.Abs(l_coord - l_click_x) < 3)
                 {
                     return l_number - 1;
                 }
