@@ -650,17 +650,17 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                                                             string activeAreaName)
         {
             IHTMLElement l_colGroup;
-            int l_insert_after_column;
+            int l_first_idx_to_remove;
             IHTMLTableSection l_tbody;
-            IHTMLTableCell colToInsert;
+            IHTMLTableCell cellToRemove;
 
-            if (FindColumn(out l_insert_after_column, out colToInsert, out l_colGroup, out l_tbody,
+            if (FindColumn(out l_first_idx_to_remove, out cellToRemove, out l_colGroup, out l_tbody,
                             lastClickedElement, a_report_object, activeAreaName))
             {
                 int[] widths;
                 // Returns false when the colgroup has a single column, so a table can never lose
                 // its last column.
-                if (!CalculateColumnDeletion(l_colGroup, out widths, l_insert_after_column))
+                if (!CalculateColumnDeletion(l_colGroup, out widths, l_first_idx_to_remove))
                 {
                     MessageBox.Show(LS.Lc("Can't delete column because its the only column of the table."), 
                         LS.error_c, MessageBoxButtons.OK, MessageBoxIcon.Error);
@@ -670,11 +670,11 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 
                 a_report_object.ReplaceColCroup(l_colGroup, widths);
 
-                int l_last_idx_to_remove = l_insert_after_column + colToInsert.colSpan - 1;
+                int l_last_idx_to_remove = l_first_idx_to_remove + cellToRemove.colSpan - 1;
 
                 foreach (IHTMLTableRow row in l_tbody.rows)
                 {
-                    for (int col_idx = l_last_idx_to_remove; col_idx >= l_insert_after_column; col_idx--)
+                    for (int col_idx = l_last_idx_to_remove; col_idx >= l_first_idx_to_remove; col_idx--)
                     {
                         int l_cur_pos = 0;
                         bool l_found_column = false;
