@@ -584,24 +584,24 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             Point[] l_first_row_cells;
             int l_first_row_cells_coord;
 
-            IHTMLTableCell[,] matrixOfAdmissibleSelectionCellPairs =
+            IHTMLTableCell[,] selection =
                 reportObject.GetSelectedTableCells(selStart, selFinish,
                     out l_first_row_cells, out l_first_row_cells_coord, activeAreaName);
 
-            if (matrixOfAdmissibleSelectionCellPairs != null)
+            if (selection != null)
             {
-                for (int line_number = matrixOfAdmissibleSelectionCellPairs.Length - 1; line_number >= 0 ; --line_number)
+                for (int line_number = selection.Length - 1; line_number >= 0 ; --line_number)
                 {
                     if (line_number < l_first_row_cells.Length)
                     {
                         for (int j = l_first_row_cells[line_number].X; j <= l_first_row_cells[line_number].Y;
                             j++)
                         {
-                            IHTMLElement ch = (IHTMLElement)matrixOfAdmissibleSelectionCellPairs[line_number,
+                            IHTMLElement cell = (IHTMLElement)selection[line_number,
                                                                                 j - l_first_row_cells[line_number].X];
-                            if (ch != null)
+                            if (cell != null)
                             {
-                                RemoveRow(ch);
+                                RemoveRow(cell);
 
                                 break;
                             }
@@ -621,16 +621,16 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             Point[] l_first_row_cells;
             int l_first_row_cells_coord;
 
-            IHTMLTableCell[,] chs = reportObject.GetSelectedTableCells(selStart, selFinish,
+            IHTMLTableCell[,] selection = reportObject.GetSelectedTableCells(selStart, selFinish,
                 out l_first_row_cells, out l_first_row_cells_coord, activeAreaName);
 
-            if (chs != null)
+            if (selection != null)
             {
                 if (l_first_row_cells.Length != 0)
                 {
                     for (int j = l_first_row_cells[0].Y; j >= l_first_row_cells[0].X; j--)
                     {
-                        IHTMLElement tested = (IHTMLElement)chs[0, j - l_first_row_cells[0].X];
+                        IHTMLElement tested = (IHTMLElement)selection[0, j - l_first_row_cells[0].X];
 
                         if (tested != null)
                         {
