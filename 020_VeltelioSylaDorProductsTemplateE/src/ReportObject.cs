@@ -21,20 +21,20 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
     {
       ArrayList res = new ArrayList();
 
-      Point[] ma_width_mk_selected;  //  !!!!  X-is COLUMNS offset, Y - COLUMNS END
+      Point[] row_ranges;  //  !!!!  X-is COLUMNS offset, Y - COLUMNS END
       int top = -1;
 
-      IHTMLTableCell[,] cells = GetSelectedTableCells(a_sel_start, a_sel_finish, out ma_width_mk_selected, out top, a_active_area_name);
+      IHTMLTableCell[,] cells = GetSelectedTableCells(a_sel_start, a_sel_finish, out row_ranges, out top, a_active_area_name);
 
       if (cells != null)
       {
         for (int i = 0; i <= cells.GetUpperBound(0); i++)  // for each row
         {
-          if (i < ma_width_mk_selected.Length)
+          if (i < row_ranges.Length)
           {
-            for (int j = ma_width_mk_selected[i].X; j <= ma_width_mk_selected[i].Y; j++)
+            for (int j = row_ranges[i].X; j <= row_ranges[i].Y; j++)
             {
-              IHTMLElement item = (IHTMLElement)cells[i, j - ma_width_mk_selected[i].X];
+              IHTMLElement item = (IHTMLElement)cells[i, j - row_ranges[i].X];
 
               if (item != null)
               {

@@ -401,14 +401,14 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                 return;
             }
 
-            Point[] l_first_row_cells;
-            int l_first_row_cells_coord;
+            Point[] l_row_ranges;
+            int l_top_row;
 
             IHTMLTableCell[,] selection = reportObject.GetSelectedTableCells(selStart, selFinish,
-                out l_first_row_cells, out l_first_row_cells_coord, activeAreaName);
+                out l_row_ranges, out l_top_row, activeAreaName);
 
             ChooseCellForm chooseFormElementOfJoinedOnes = new ChooseCellForm();
-            IHTMLElement l_element_to_unite = chooseFormElementOfJoinedOnes.ChooseCell(l_first_row_cells, selection,
+            IHTMLElement l_element_to_unite = chooseFormElementOfJoinedOnes.ChooseCell(l_row_ranges, selection,
                                                                                             preliminarySelectedCell);
 
             if (l_element_to_unite != null)
@@ -425,13 +425,13 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                 // Delete excess.
                 for (int i = 0; i < selection.Length; i++)
                 {
-                    // Rows past l_first_row_cells carry no column range and are skipped.
-                    if (i < l_first_row_cells.Length)
+                    // Rows past l_row_ranges carry no column range and are skipped.
+                    if (i < l_row_ranges.Length)
                     {
-                        for (int j = l_first_row_cells[i].X; j <= l_first_row_cells[i].Y; j++)
+                        for (int j = l_row_ranges[i].X; j <= l_row_ranges[i].Y; j++)
                         {
                             IHTMLElement l_element = (IHTMLElement)selection[i,
-                                                        j - l_first_row_cells[i].X];
+                                                        j - l_row_ranges[i].X];
 
                             if (l_element != null)
                             {
@@ -581,24 +581,24 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         public static void RemoveRows(IHTMLElement selStart, IHTMLElement selFinish, ReportObject reportObject,
                                         string activeAreaName)
         {
-            Point[] l_first_row_cells;
-            int l_first_row_cells_coord;
+            Point[] l_row_ranges;
+            int l_top_row;
 
             IHTMLTableCell[,] selection =
                 reportObject.GetSelectedTableCells(selStart, selFinish,
-                    out l_first_row_cells, out l_first_row_cells_coord, activeAreaName);
+                    out l_row_ranges, out l_top_row, activeAreaName);
 
             if (selection != null)
             {
                 for (int line_number = selection.Length - 1; line_number >= 0 ; --line_number)
                 {
-                    if (line_number < l_first_row_cells.Length)
+                    if (line_number < l_row_ranges.Length)
                     {
-                        for (int j = l_first_row_cells[line_number].X; j <= l_first_row_cells[line_number].Y;
+                        for (int j = l_row_ranges[line_number].X; j <= l_row_ranges[line_number].Y;
                             j++)
                         {
                             IHTMLElement cell = (IHTMLElement)selection[line_number,
-                                                                                j - l_first_row_cells[line_number].X];
+                                                                                j - l_row_ranges[line_number].X];
                             if (cell != null)
                             {
                                 RemoveRow(cell);
@@ -618,19 +618,19 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         public static void RemoveCols(IHTMLElement selStart, IHTMLElement selFinish,
                                                 ReportObject reportObject, string activeAreaName)
         {
-            Point[] l_first_row_cells;
-            int l_first_row_cells_coord;
+            Point[] l_row_ranges;
+            int l_top_row;
 
             IHTMLTableCell[,] selection = reportObject.GetSelectedTableCells(selStart, selFinish,
-                out l_first_row_cells, out l_first_row_cells_coord, activeAreaName);
+                out l_row_ranges, out l_top_row, activeAreaName);
 
             if (selection != null)
             {
-                if (l_first_row_cells.Length != 0)
+                if (l_row_ranges.Length != 0)
                 {
-                    for (int j = l_first_row_cells[0].Y; j >= l_first_row_cells[0].X; j--)
+                    for (int j = l_row_ranges[0].Y; j >= l_row_ranges[0].X; j--)
                     {
-                        IHTMLElement tested = (IHTMLElement)selection[0, j - l_first_row_cells[0].X];
+                        IHTMLElement tested = (IHTMLElement)selection[0, j - l_row_ranges[0].X];
 
                         if (tested != null)
                         {
