@@ -528,12 +528,12 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 
                 if (l_row.cells.length == 0) // This means that there is an empty string.
                 {
-                    ArrayList l_prev_strings = new ArrayList();
-                    reportObject.GetCellsRangeInLine(l_prev_strings, -1, i, false, true, 0, activeAreaName);
+                    ArrayList l_spanning_cells = new ArrayList();
+                    reportObject.GetCellsRangeInLine(l_spanning_cells, -1, i, false, true, 0, activeAreaName);
 
-                    foreach (IHTMLTableCell l_prev_string in l_prev_strings)
+                    foreach (IHTMLTableCell l_spanning_cell in l_spanning_cells)
                     {
-                        l_prev_string.rowSpan = l_prev_string.rowSpan - 1;
+                        l_spanning_cell.rowSpan = l_spanning_cell.rowSpan - 1;
                     }
 
                     l_item.deleteRow(l_row.rowIndex);
@@ -548,16 +548,16 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 
             for (int i = l_columns.length - 1; i >= 0; i--)
             {
-                ArrayList l_prev_columns = new ArrayList();
-                reportObject.GetCellsRangeInLine(l_prev_columns, -1, i, true, false, 0, activeAreaName);
+                ArrayList l_column_cells = new ArrayList();
+                reportObject.GetCellsRangeInLine(l_column_cells, -1, i, true, false, 0, activeAreaName);
 
-                if (l_prev_columns.Count == 0)
+                if (l_column_cells.Count == 0)
                 {
-                    reportObject.GetCellsRangeInLine(l_prev_columns, -1, i, true, true, 0, activeAreaName);
+                    reportObject.GetCellsRangeInLine(l_column_cells, -1, i, true, true, 0, activeAreaName);
 
-                    foreach (IHTMLTableCell l_prev_column in l_prev_columns)
+                    foreach (IHTMLTableCell l_column_cell in l_column_cells)
                     {
-                        l_prev_column.colSpan = l_prev_column.colSpan - 1;
+                        l_column_cell.colSpan = l_column_cell.colSpan - 1;
                     }
 
                     IHTMLTableCol l_column_width_to_delete = (IHTMLTableCol)l_columns.item(i, i);
