@@ -854,12 +854,12 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         private static IHTMLTableCell CreateCell(IHTMLTableRow curRow, int cellIdx)
         {
             curRow.insertCell(cellIdx);
-            IHTMLTableCell ls_start =
+            IHTMLTableCell l_new_cell =
                 (IHTMLTableCell)curRow.cells.item(cellIdx, cellIdx);
-            ((IHTMLElement)ls_start).innerHTML = m_new_cell_internals_c;
-            ls_start.colSpan = 1;
+            ((IHTMLElement)l_new_cell).innerHTML = m_new_cell_internals_c;
+            l_new_cell.colSpan = 1;
 
-            return ls_start;
+            return l_new_cell;
         }
 
         /// <summary>
