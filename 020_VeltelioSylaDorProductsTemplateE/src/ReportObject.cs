@@ -489,18 +489,18 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
           int j = 0;
           foreach (IHTMLTableCell curCell in curRow.cells)
           {
-            object obj2 = curCell.width;
+            object cellWidth = curCell.width;
             // When the width attribute is not an int, the rendered offsetWidth is used instead.
-            if (!(obj2 is int))
+            if (!(cellWidth is int))
             {
-              obj2 = ((IHTMLElement)curCell).offsetWidth;
+              cellWidth = ((IHTMLElement)curCell).offsetWidth;
             }
 
-            if (obj2 != null)
+            if (cellWidth != null)
             {
               // A spanned cell shares its width evenly across its columns. A width of 90 with
               // colSpan 3 gives 30 for each column. Integer division drops the remainder.
-              int widthIfOneCell = (int)obj2 / curCell.colSpan;
+              int widthIfOneCell = (int)cellWidth / curCell.colSpan;
 
               if (1 != curCell.colSpan)
               {
@@ -522,26 +522,26 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
             j += curCell.colSpan;
           }
         }
-        int index = 0;
+        int total = 0;
         foreach (int col in colGroup)
         {
-          index += col;
+          total += col;
         }
         // Turns pixel widths into whole percentages. Widths 30, 30, 40 out of 100 stay 30, 30, 40.
         // Widths 1, 1, 1 give 33 each. If every width is 0 the total is 0 and the division throws.
         for (int l = 0; l < colGroup.Length; l++)
         {
           colGroup[l] *= 100;
-          colGroup[l] /= index;
+          colGroup[l] /= total;
         }
-        index = 0;
+        total = 0;
         foreach (int col in colGroup)
         {
-          index += col;
+          total += col;
         }
         // The last column takes the rounding remainder so the total is exactly 100, for example
         // 33, 33, 34.
-        colGroup[colGroup.Length - 1] += 100 - index;
+        colGroup[colGroup.Length - 1] += 100 - total;
         result = Document.createElement("<colgroup></colgroup>");
         ((IHTMLDOMNode)table).insertBefore((IHTMLDOMNode)result, ((IHTMLElementCollection)((IHTMLElement)table).children).item(0, 0));
         ReplaceColCroup(result, colGroup);
