@@ -751,31 +751,31 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
 
       IHTMLTableCell[,] result = new IHTMLTableCell[rect.Height, rect.Width];
 
-      int startX = selTop;
+      int rowNum = selTop;
 
-      ArrayList resultCells1 = new ArrayList();
+      ArrayList earlierRowsCells = new ArrayList();
 
       for (int i = rect.Y; i < rect.Bottom; i++)
       {
         ArrayList resultCells = new ArrayList();
-        GetCellsRangeInLine(resultCells, rect.Width, startX, false, false, rect.Left, activeAreaName);
+        GetCellsRangeInLine(resultCells, rect.Width, rowNum, false, false, rect.Left, activeAreaName);
         if (resultCells.Count > 0)
         {
           // X and Y hold DOM cellIndex values of the first and last cells found in this row, not
           // grid columns.
           selected[i - rect.Y] = new Point(((IHTMLTableCell)resultCells[0]).cellIndex, ((IHTMLTableCell)resultCells[resultCells.Count - 1]).cellIndex);
 
-          int i1 = rect.X;
+          int col = rect.X;
           foreach (IHTMLTableCell re_cell in resultCells)
           {
-            // A cell already taken from an earlier row is not placed again, but i1 still advances,
+            // A cell already taken from an earlier row is not placed again, but col still advances,
             // leaving a gap.
-            if (!resultCells1.Contains(re_cell))
+            if (!earlierRowsCells.Contains(re_cell))
             {
-              result[i - rect.Y, i1 - rect.X] = re_cell;
+              result[i - rect.Y, col - rect.X] = re_cell;
             }
 
-            i1++;
+            col++;
           }
         }
         else
@@ -783,9 +783,9 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
           selected[i - rect.Y] = new Point(0, 0);
         }
 
-        startX++;
+        rowNum++;
 
-        resultCells1.AddRange(resultCells);
+        earlierRowsCells.AddRange(resultCells);
       }
 
       return result;
