@@ -228,9 +228,9 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
      // Keeps everything up to and including the last '/' of the document URL, which is the folder
      // the relative paths start from.
      string start_of_path = doc_uri.Substring(0, doc_uri.LastIndexOf("/") + 1);
-     string im = href.Replace(start_of_path, "");
+     string relative_path = href.Replace(start_of_path, "");
 
-     return tm.LocateFile(im);
+     return tm.LocateFile(relative_path);
    }
 
    #endregion
