@@ -279,8 +279,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 			if( m_sel_start == null )
 				return;
 
-			bool v_enabled, g_enabled;
-			CheckSplitEnabled( out v_enabled, out g_enabled );
+			bool v_enabled, h_enabled;
+			CheckSplitEnabled( out v_enabled, out h_enabled );
 
 			// Merging is offered only when the selection covers more than one element.
 			m_unite_cells.Enabled = ( m_sel_start != m_sel_finish );
@@ -314,10 +314,10 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 
 		private void m_split_cell_horiz_Click(object sender, EventArgs e) 
 		{ 
-            bool v_enabled, g_enabled;
-            CheckSplitEnabled( out v_enabled, out g_enabled );
+            bool v_enabled, h_enabled;
+            CheckSplitEnabled( out v_enabled, out h_enabled );
 
-            if( !g_enabled )
+            if( !h_enabled )
             {
 			    System.Windows.Forms.MessageBox.Show(LS.Lc("This cell contains only one row and cannot be split horizontally..\n") + 
                                                      LS.Lc("To create a new cell beneath this cell, insert a new row, ") + 
@@ -345,8 +345,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 
 		private void m_split_cell_vert_Click(object sender, EventArgs e) 
 		{ 
-			bool v_enabled, g_enabled;
-			CheckSplitEnabled( out v_enabled, out g_enabled );
+			bool v_enabled, h_enabled;
+			CheckSplitEnabled( out v_enabled, out h_enabled );
 			
 			if( !v_enabled )
 			{
