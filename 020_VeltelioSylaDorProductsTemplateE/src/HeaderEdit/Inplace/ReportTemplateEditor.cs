@@ -1189,12 +1189,12 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 			m_report_object = m_template_manager.CreateReportObject();
 
             IHTMLTableCell[,] cell_matrix;
-            string faulty_area_name;
+            string error_text;
             foreach ( string item in ReportObject.ReportItemNames  )
-                if( !m_report_object.GetCellsMatrix( out cell_matrix, item, out faulty_area_name ) )
+                if( !m_report_object.GetCellsMatrix( out cell_matrix, item, out error_text ) )
                 {
                     if (InvalidTemplate != null) 
-                        InvalidTemplate( faulty_area_name );
+                        InvalidTemplate( error_text );
                     break;
                 }
 
