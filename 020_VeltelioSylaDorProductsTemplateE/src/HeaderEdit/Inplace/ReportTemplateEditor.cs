@@ -1032,9 +1032,9 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 		        return CellContentType.PiParam;
 		    else if (editable_element.id == "idReportVariable")
 		    {
-		        bool is_name;
-		        bool is_value = ReportVariables.var_is_value(editable_element, out is_name);
-		        if (!is_name)
+		        bool is_variable;
+		        bool is_value = ReportVariables.var_is_value(editable_element, out is_variable);
+		        if (!is_variable)
 		            return CellContentType.Text;
 		        return is_value ? CellContentType.PiVarValue : CellContentType.PiVarName;
 		    }
