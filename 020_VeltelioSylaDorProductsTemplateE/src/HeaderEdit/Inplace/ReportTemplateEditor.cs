@@ -1202,7 +1202,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 			m_report_object.TemplateIsModified = false;
 		}
 
-        public void ChangeCellContentType( CellContentType index )
+        public void ChangeCellContentType( CellContentType new_type )
         {
             // Content changes replace the whole table cell's content, not just the selected
             // element.
@@ -1218,7 +1218,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                 return;
             }
 
-            switch( index )
+            switch( new_type )
             {
                 case CellContentType.Img:
                     string image_path;
