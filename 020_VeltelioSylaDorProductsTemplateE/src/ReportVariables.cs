@@ -193,7 +193,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
         private Hashtable MineAndSaveReportVariables()
         {
             // Variables collection for returning
-            Hashtable hosted_vars = new Hashtable();
+            Hashtable var_values = new Hashtable();
 
             // Title collection of variables for return
             Hashtable var_titles = new Hashtable();
@@ -209,7 +209,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
                 IHTMLDOMNode item = (IHTMLDOMNode) m_report_object.ReportItem(itemName);
                 // Each item is searched from its root downward; the first value and first title
                 // met for a UID win.
-                MineReportVariablesRecursive(item, hosted_vars, var_titles, var_nodes);
+                MineReportVariablesRecursive(item, var_values, var_titles, var_nodes);
             }
 
             // Reconstruct and save in the session storage a new variable storage object
@@ -217,7 +217,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
             // Built as editable, because the rows are written right away.
             CreateVariablesTable(mineVarTable, false);
 
-            foreach (string uid in hosted_vars.Keys)
+            foreach (string uid in var_values.Keys)
             {
                 // Two passes cover UIDs that have only a value element or only a title element.
                 // AddRow skips UIDs already added, so the second pass adds only title-only
@@ -225,14 +225,14 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
                 AddRow(mineVarTable,
                        uid,
                        var_titles.ContainsKey(uid) ? var_titles[uid].ToString() : "",
-                       hosted_vars[uid].ToString());
+                       var_values[uid].ToString());
             }
             foreach (string uid in var_titles.Keys)
             {
                 AddRow(mineVarTable,
                        uid,
                        var_titles[uid].ToString(),
-                       hosted_vars.ContainsKey(uid) ? hosted_vars[uid].ToString() : "");
+                       var_values.ContainsKey(uid) ? var_values[uid].ToString() : "");
             }
             // Replaces the whole static storage with what was found in the document.
             SaveVariablesOnDisk(mineVarTable);
