@@ -244,15 +244,15 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             }
 
             // LostFocus event handler for embeded controls
-            EventHandler da = new EventHandler(subControl_LostFocus);
-            this.alignmentControl.LostFocus += da;
-			this.comboBoxFontName.LostFocus += da;
-			this.boldBut.LostFocus += da;
-			this.italicBut.LostFocus += da;
-			this.underlineBut.LostFocus += da;
-			this.sizeCombo.LostFocus += da;
-			this.foreColorEditor.LostFocus += da;
-			this.backColorEditor.LostFocus += da;
+            EventHandler lostFocusHandler = new EventHandler(subControl_LostFocus);
+            this.alignmentControl.LostFocus += lostFocusHandler;
+			this.comboBoxFontName.LostFocus += lostFocusHandler;
+			this.boldBut.LostFocus += lostFocusHandler;
+			this.italicBut.LostFocus += lostFocusHandler;
+			this.underlineBut.LostFocus += lostFocusHandler;
+			this.sizeCombo.LostFocus += lostFocusHandler;
+			this.foreColorEditor.LostFocus += lostFocusHandler;
+			this.backColorEditor.LostFocus += lostFocusHandler;
 
             // Each delegate is removed and nulled before adding, so exactly one subscription of
             // this control remains.
