@@ -179,11 +179,11 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 				// scrollbar and 6 px. For example, a 168 px grid with a 17 px scrollbar gives 145
 				// px, so the width column gets 85 px.
 				int fullWidth	= m_columns_grid.Width - SystemInformation.VerticalScrollBarWidth - 6;
-				int sourceWidth	= 60;
+				int nameWidth	= 60;
 				m_columns_grid.TableStyles[m_table_id_c].GridColumnStyles[m_name_col_header_c].Width
-					= sourceWidth;
+					= nameWidth;
 				m_columns_grid.TableStyles[m_table_id_c].GridColumnStyles[m_width_col_header_c].Width
-					= fullWidth - sourceWidth;
+					= fullWidth - nameWidth;
 			}
 		}
 
