@@ -185,7 +185,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
             PILifeTimeManager.Manager pm_manager = new PILifeTimeManager.ManagerClass();
             // The key ends with a backslash so that "RecentFiles\" can be appended directly below
             // it.
-            m_program_registry_path = ((PILifeTimeManager.IManager)pm_manager).DefaultRegistryPath + "\\TemplateEditor" + "\\";
+            m_program_registry_path = pm_manager.DefaultRegistryPath + "\\TemplateEditor" + "\\";
 			m_path_to_recent_files = m_program_registry_path + "RecentFiles" + "\\";
 
             this.TopMost = false;

@@ -224,7 +224,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor
 
    internal string FixedHref(string href, TemplateManager tm)
    {
-     string doc_uri = ((IHTMLLocation)this.Document.location).href;
+     string doc_uri = this.Document.location.href;
      // Keeps everything up to and including the last '/' of the document URL, which is the folder
      // the relative paths start from.
      string start_of_path = doc_uri.Substring(0, doc_uri.LastIndexOf("/") + 1);

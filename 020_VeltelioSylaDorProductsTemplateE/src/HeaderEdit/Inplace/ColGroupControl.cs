@@ -125,7 +125,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 			foreach( mshtml.IHTMLTableCol nextColInfo in
 				(mshtml.IHTMLElementCollection)colGroup.children )
 			{
-				string nextWidth = (string)(object)nextColInfo.width;
+				string nextWidth = (string)nextColInfo.width;
 				AddRow( i, i.ToString(),
 					TableStructure.WidthToInt(nextWidth).ToString() );
 				i++;

@@ -538,7 +538,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 				buttons |= MouseButtons.Middle;
 
 			MouseEventArgs retVal = new MouseEventArgs(buttons, 1,
-				(int)eventObj.clientX, (int)eventObj.clientY,
+				eventObj.clientX, eventObj.clientY,
 				wheelEvent == null ? 0 : wheelEvent.wheelDelta);
 
 			return retVal;

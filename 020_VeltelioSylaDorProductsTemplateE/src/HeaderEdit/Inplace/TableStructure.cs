@@ -986,7 +986,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         /// </summary>
         private static void GetRow(IHTMLElement element, out IHTMLTableRow row)
         {
-            IHTMLElement l_element = (IHTMLElement)ReportObject.GetTableParent(element);
+            IHTMLElement l_element = ReportObject.GetTableParent(element);
             
             if (l_element != null)
             {
