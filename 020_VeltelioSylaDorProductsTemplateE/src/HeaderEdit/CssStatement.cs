@@ -238,7 +238,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit
         private static BorderAttr[] get_css_binding_to_border_type()
         {
             // Four slots, one per simple border. Right shares index 0 with Btype.Start.
-            BorderAttr[] result = new BorderAttr[4] ;
+            BorderAttr[] result = new BorderAttr[(int)Border.Btype.SimpleBordersCount] ;
             result[(int)Border.Btype.Left] = BorderAttr.BorderLeft;
             result[(int)Border.Btype.Right] = BorderAttr.BorderRight;
             result[(int)Border.Btype.Upper] = BorderAttr.BorderTop;

@@ -85,8 +85,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 			m_top_but.LostFocus += new EventHandler(subControl_LostFocus);
 			m_bottom_but.LostFocus += new EventHandler(subControl_LostFocus);
 
-			m_alignment_buttons = new Button[4]{ m_left_but, m_width_but, m_center_but, m_right_but };
-			m_valign_buttons = new Button[3] { m_middle_but, m_top_but, m_bottom_but };
+			m_alignment_buttons = new Button[(int)AlignmentType.Length]{ m_left_but, m_width_but, m_center_but, m_right_but };
+			m_valign_buttons = new Button[(int)ValignType.Length] { m_middle_but, m_top_but, m_bottom_but };
 		}
 
 		//Свойства

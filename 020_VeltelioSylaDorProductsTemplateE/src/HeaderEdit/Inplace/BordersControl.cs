@@ -125,9 +125,9 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 				// Runs after DisplayBordersState, so a new selection always starts with Internal,
 				// All and Absent unpressed. Only the side buttons and External reflect the
 				// selection.
-				DisplayButtonState(buttons[6], false);
-				DisplayButtonState(buttons[4], false);
-				DisplayButtonState(buttons[7], false);
+				DisplayButtonState(buttons[(int)Border.Btype.Internal], false);
+				DisplayButtonState(buttons[(int)Border.Btype.All], false);
+				DisplayButtonState(buttons[(int)Border.Btype.Absent], false);
 			}
 		}
 
