@@ -442,8 +442,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         {
             try
             {
-                string ss = ((TextBox)sender).Text;
-                ShowInsertHint(ss);
+                ShowInsertHint(((TextBox)sender).Text);
                 if (m_select_mode)
                 {
                     Utils.HideCaret(m_data_grid_box.Handle);
