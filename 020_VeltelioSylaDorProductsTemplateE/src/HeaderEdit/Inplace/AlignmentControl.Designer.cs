@@ -102,7 +102,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 		/// <summary>
 		/// Текущий способ выравнивания по горизонтали.
 		/// </summary>
-		public AlignmentType ÑurrentAlignmentType
+		public AlignmentType CurrentAlignmentType
 		{
 			get { return m_current_align; }
 			set 
@@ -117,7 +117,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 		/// <summary>
 		/// Текущий способ выравнивания по вертикали.
 		/// </summary>
-		public ValignType ÑurrentValignType
+		public ValignType CurrentValignType
 		{
 			get { return m_current_valign; }
 			set 
@@ -183,14 +183,14 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 
 		private void ExecuteValignCommand(ValignType valignType)
 		{
-			ÑurrentValignType = valignType;
+			CurrentValignType = valignType;
 			if (m_state_change_event != null)
 				m_state_change_event( m_current_align, valignType );
 		}
 
 		private void ExecuteAlignmentCommand(AlignmentType alignment)
 		{
-			ÑurrentAlignmentType = alignment;
+			CurrentAlignmentType = alignment;
 			if (m_state_change_event != null)
 				m_state_change_event( alignment, m_current_valign );
 		}

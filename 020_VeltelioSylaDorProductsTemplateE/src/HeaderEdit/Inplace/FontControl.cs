@@ -205,8 +205,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             foreColorEditor.ColorChanged += new EventHandler(OnForeColorChanged);
 
             alignmentControl.StateChangeEvent -= new AlignmentControl.AlignChanged(OnAlignChanged);
-            alignmentControl.ÑurrentAlignmentType = alignment;
-            alignmentControl.ÑurrentValignType = valign;
+            alignmentControl.CurrentAlignmentType = alignment;
+            alignmentControl.CurrentValignType = valign;
             alignmentControl.StateChangeEvent += new AlignmentControl.AlignChanged(OnAlignChanged);
             
             backColorEditor.ColorChanged -= new EventHandler(OnBackColorChanged);
@@ -674,8 +674,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 			this.alignmentControl.Size = new System.Drawing.Size(98, 52);
 			this.alignmentControl.StateChangeEvent = null;
             this.alignmentControl.TabIndex = 14;
-			this.alignmentControl.ÑurrentAlignmentType = AlignmentControl.AlignmentType.Left;
-			this.alignmentControl.ÑurrentValignType = AlignmentControl.ValignType.Middle;
+			this.alignmentControl.CurrentAlignmentType = AlignmentControl.AlignmentType.Left;
+			this.alignmentControl.CurrentValignType = AlignmentControl.ValignType.Middle;
 			// 
 			// FontControl
 			// 
@@ -885,7 +885,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             if(a_update_html && fontDisplayed != null) // Redraw ghost cell
             {
                 fontDisplayed(userFont, foreColorEditor.ColorAttr, backColorEditor.ColorAttr, 
-                                        alignmentControl.ÑurrentAlignmentType, alignmentControl.ÑurrentValignType,
+                                        alignmentControl.CurrentAlignmentType, alignmentControl.CurrentValignType,
                                         definedFontPart);
             }
 
