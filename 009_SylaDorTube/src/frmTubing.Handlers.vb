@@ -382,9 +382,9 @@ Partial Public Class frmTubing
 
         Try
 
-            Dim jjj As Double = dblConvert(TxtNbLongueursDroites.Text)
+            Dim dNumberOfStraights As Double = dblConvert(TxtNbLongueursDroites.Text)
             ' Math.Round uses round-half-to-even by default, so 2.5 becomes 2 and 3.5 becomes 4.
-            TxtNbLongueursDroites.Text = Math.Round(jjj)
+            TxtNbLongueursDroites.Text = Math.Round(dNumberOfStraights)
         Catch ex As Exception
 
         End Try
