@@ -435,8 +435,8 @@ Partial Public Class frmTubing
         End If
 
         Dim X1, X2, X3, Y1, Y2, Y3, Z1, Z2, Z3 As Double
-        Dim CalculateYBC2(,) As Double
-        ReDim Preserve CalculateYBC2(ControleList.Items.Count, 2)
+        Dim dYBC(,) As Double
+        ReDim Preserve dYBC(ControleList.Items.Count, 2)
 
         X1 = dblConvert(ControleList.Items.Item(n).SubItems(iFirstPointSubItem).Text)
         Y1 = dblConvert(ControleList.Items.Item(n).SubItems(iFirstPointSubItem + 1).Text)
@@ -546,13 +546,13 @@ Partial Public Class frmTubing
             ' Column 0 is the straight between bends: the point-to-point distance less this bend's
             ' tangent and the previous bend's tangent. Example: 200 - 50 - 28.87 = 121.13. The
             ' first row removes only one tangent, since the previous one starts at 0.
-            CalculateYBC2(n, 0) = dRemainingLength
-            CalculateYBC2(n, 1) = dAngleBetweenPlanes
-            CalculateYBC2(n, 2) = dAngleBetweenVectors
+            dYBC(n, 0) = dRemainingLength
+            dYBC(n, 1) = dAngleBetweenPlanes
+            dYBC(n, 2) = dAngleBetweenVectors
 
-            ControleList.Items.Item(n).SubItems(iFirstToOutput).Text = FormatNumber(CalculateYBC2(n, 0), iNumberOfDigits, TriState.UseDefault, TriState.UseDefault)
-            ControleList.Items.Item(n).SubItems(iFirstToOutput + 1).Text = FormatNumber(CalculateYBC2(n, 1), iNumberOfDigits, TriState.UseDefault, TriState.UseDefault)
-            ControleList.Items.Item(n).SubItems(iFirstToOutput + 2).Text = FormatNumber(CalculateYBC2(n, 2), iNumberOfDigits, TriState.UseDefault, TriState.UseDefault)
+            ControleList.Items.Item(n).SubItems(iFirstToOutput).Text = FormatNumber(dYBC(n, 0), iNumberOfDigits, TriState.UseDefault, TriState.UseDefault)
+            ControleList.Items.Item(n).SubItems(iFirstToOutput + 1).Text = FormatNumber(dYBC(n, 1), iNumberOfDigits, TriState.UseDefault, TriState.UseDefault)
+            ControleList.Items.Item(n).SubItems(iFirstToOutput + 2).Text = FormatNumber(dYBC(n, 2), iNumberOfDigits, TriState.UseDefault, TriState.UseDefault)
 
 
             X1 = X2
