@@ -122,13 +122,13 @@ Partial Public Class frmTubing
         ButLoadCurrentSession.Enabled = True
 
         Dim sMeasArray As clsPWIObjects.Struct3DMeasPoint
-        Dim dXGap As Double
-        Dim dYGap As Double
-        Dim dZGap As Double
+        Dim dMeasuredLength As Double
+        Dim dMeasuredTwist As Double
+        Dim dMeasuredAngle As Double
 
-        Dim dRadAv As Double
-        Dim dRadMes As Double
-        Dim dRadGap As Double
+        Dim dNominalLength As Double
+        Dim dNominalTwist As Double
+        Dim dNominalAngle As Double
         ListResult.Items.Clear()
 
         ' Lets the cleared list repaint before the document is queried.
@@ -208,12 +208,12 @@ Partial Public Class frmTubing
         CalculateValues(ListResult, 7, 10, False)
 
 
-        dRadAv = 0
-        dRadMes = 0
-        dRadGap = 0
-        dXGap = 0
-        dYGap = 0
-        dZGap = 0
+        dNominalLength = 0
+        dNominalTwist = 0
+        dNominalAngle = 0
+        dMeasuredLength = 0
+        dMeasuredTwist = 0
+        dMeasuredAngle = 0
 
         Dim i As Integer = 0
         ' Columns 17-19 hold column 4 minus 10, 5 minus 11 and 6 minus 12. Converting a "-" cell
@@ -221,17 +221,17 @@ Partial Public Class frmTubing
         For i = 0 To ListResult.Items.Count - 1
             Try
 
-                dRadAv = ListResult.Items(i).SubItems(4).Text
-                dRadMes = ListResult.Items(i).SubItems(5).Text
-                dRadGap = ListResult.Items(i).SubItems(6).Text
+                dNominalLength = ListResult.Items(i).SubItems(4).Text
+                dNominalTwist = ListResult.Items(i).SubItems(5).Text
+                dNominalAngle = ListResult.Items(i).SubItems(6).Text
 
-                dXGap = ListResult.Items(i).SubItems(10).Text
-                dYGap = ListResult.Items(i).SubItems(11).Text
-                dZGap = ListResult.Items(i).SubItems(12).Text
+                dMeasuredLength = ListResult.Items(i).SubItems(10).Text
+                dMeasuredTwist = ListResult.Items(i).SubItems(11).Text
+                dMeasuredAngle = ListResult.Items(i).SubItems(12).Text
 
-                ListResult.Items(i).SubItems.Add(fm(GetDeviation(dXGap, dRadAv, 3)), IIf(GetDeviation(dXGap, dRadAv, 3) > 0, Color.Blue, Color.Green), ListResult.BackColor, ListResult.Font)
-                ListResult.Items(i).SubItems.Add(fm(GetDeviation(dYGap, dRadMes, 3)), IIf(GetDeviation(dYGap, dRadMes, 3) > 0, Color.Blue, Color.Green), ListResult.BackColor, ListResult.Font)
-                ListResult.Items(i).SubItems.Add(fm(GetDeviation(dZGap, dRadGap, 3)), IIf(GetDeviation(dZGap, dRadGap, 3) > 0, Color.Blue, Color.Green), ListResult.BackColor, ListResult.Font)
+                ListResult.Items(i).SubItems.Add(fm(GetDeviation(dMeasuredLength, dNominalLength, 3)), IIf(GetDeviation(dMeasuredLength, dNominalLength, 3) > 0, Color.Blue, Color.Green), ListResult.BackColor, ListResult.Font)
+                ListResult.Items(i).SubItems.Add(fm(GetDeviation(dMeasuredTwist, dNominalTwist, 3)), IIf(GetDeviation(dMeasuredTwist, dNominalTwist, 3) > 0, Color.Blue, Color.Green), ListResult.BackColor, ListResult.Font)
+                ListResult.Items(i).SubItems.Add(fm(GetDeviation(dMeasuredAngle, dNominalAngle, 3)), IIf(GetDeviation(dMeasuredAngle, dNominalAngle, 3) > 0, Color.Blue, Color.Green), ListResult.BackColor, ListResult.Font)
 
             Catch
             End Try
