@@ -121,7 +121,7 @@ Partial Public Class frmTubing
 
         ButLoadCurrentSession.Enabled = True
 
-        Dim sMeasArray As clsPWIObjects.Struct3DMeasPoint
+        Dim oMeasPoint As clsPWIObjects.Struct3DMeasPoint
         Dim dMeasuredLength As Double
         Dim dMeasuredTwist As Double
         Dim dMeasuredAngle As Double
@@ -156,33 +156,33 @@ Partial Public Class frmTubing
             ' Only intersection points (two 3D lines, or a plane and a line) are listed. Other
             ' items in the group are skipped.
             If spi.ItemType = SYLADOR.PWI_EntityItemType.pwi_ent_Point_Inter2Lines3D_ Or spi.ItemType = SYLADOR.PWI_EntityItemType.pwi_ent_Point_InterPlaneLine_ Then
-                sMeasArray = clsPWIObjects.GetMeasuredPointCoordinates(DOC.ActiveMeasure, spi, iNumberOfDigits)
+                oMeasPoint = clsPWIObjects.GetMeasuredPointCoordinates(DOC.ActiveMeasure, spi, iNumberOfDigits)
                 ' Column layout: 0 name, 1-3 nominal XYZ, 4-6 "-", 7-9 measured XYZ, 10-12 "-",
                 ' 13-15 XYZ deviation, 16 3D deviation. Columns 17-19 are added further down. The
                 ' visibility checkboxes and the export depend on these indexes.
-                With ListResult.Items.Add(sMeasArray.Name)
+                With ListResult.Items.Add(oMeasPoint.Name)
                     ' Must be False, or the per-subitem colours below would be replaced by the
                     ' item style.
                     .UseItemStyleForSubItems = False
-                    .SubItems.Add(fm(sMeasArray.XNominal))
-                    .SubItems.Add(fm(sMeasArray.YNominal))
-                    .SubItems.Add(fm(sMeasArray.ZNominal))
+                    .SubItems.Add(fm(oMeasPoint.XNominal))
+                    .SubItems.Add(fm(oMeasPoint.YNominal))
+                    .SubItems.Add(fm(oMeasPoint.ZNominal))
                     .SubItems.Add("-")
                     .SubItems.Add("-")
                     .SubItems.Add("-")
-                    .SubItems.Add(fm(sMeasArray.XMeas), Color.Black, ListResult.BackColor, ListResult.Font)
-                    .SubItems.Add(fm(sMeasArray.YMeas), Color.Black, ListResult.BackColor, ListResult.Font)
-                    .SubItems.Add(fm(sMeasArray.ZMeas), Color.Black, ListResult.BackColor, ListResult.Font)
+                    .SubItems.Add(fm(oMeasPoint.XMeas), Color.Black, ListResult.BackColor, ListResult.Font)
+                    .SubItems.Add(fm(oMeasPoint.YMeas), Color.Black, ListResult.BackColor, ListResult.Font)
+                    .SubItems.Add(fm(oMeasPoint.ZMeas), Color.Black, ListResult.BackColor, ListResult.Font)
                     .SubItems.Add("-")
                     .SubItems.Add("-")
                     .SubItems.Add("-")
                     ' Deviation is nominal minus measured. Positive values are blue, and zero or
                     ' negative values are green. For example, nominal 10.000 and measured 9.950
                     ' give 0.050, shown in blue.
-                    .SubItems.Add(fm(GetDeviation(sMeasArray.XMeas, sMeasArray.XNominal, 3)), IIf(GetDeviation(sMeasArray.XMeas, sMeasArray.XNominal, 3) > 0, Color.Blue, Color.Green), ListResult.BackColor, ListResult.Font)
-                    .SubItems.Add(fm(GetDeviation(sMeasArray.YMeas, sMeasArray.YNominal, 3)), IIf(GetDeviation(sMeasArray.YMeas, sMeasArray.YNominal, 3) > 0, Color.Blue, Color.Green), ListResult.BackColor, ListResult.Font)
-                    .SubItems.Add(fm(GetDeviation(sMeasArray.ZMeas, sMeasArray.ZNominal, 3)), IIf(GetDeviation(sMeasArray.ZMeas, sMeasArray.ZNominal, 3) > 0, Color.Blue, Color.Green), ListResult.BackColor, ListResult.Font)
-                    .SubItems.Add(fm(Math.Abs(Get3DDeviation(sMeasArray.XNominal, sMeasArray.YNominal, sMeasArray.ZNominal, sMeasArray.XMeas, sMeasArray.YMeas, sMeasArray.ZMeas, 3))), Color.Blue, ListResult.BackColor, ListResult.Font)
+                    .SubItems.Add(fm(GetDeviation(oMeasPoint.XMeas, oMeasPoint.XNominal, 3)), IIf(GetDeviation(oMeasPoint.XMeas, oMeasPoint.XNominal, 3) > 0, Color.Blue, Color.Green), ListResult.BackColor, ListResult.Font)
+                    .SubItems.Add(fm(GetDeviation(oMeasPoint.YMeas, oMeasPoint.YNominal, 3)), IIf(GetDeviation(oMeasPoint.YMeas, oMeasPoint.YNominal, 3) > 0, Color.Blue, Color.Green), ListResult.BackColor, ListResult.Font)
+                    .SubItems.Add(fm(GetDeviation(oMeasPoint.ZMeas, oMeasPoint.ZNominal, 3)), IIf(GetDeviation(oMeasPoint.ZMeas, oMeasPoint.ZNominal, 3) > 0, Color.Blue, Color.Green), ListResult.BackColor, ListResult.Font)
+                    .SubItems.Add(fm(Math.Abs(Get3DDeviation(oMeasPoint.XNominal, oMeasPoint.YNominal, oMeasPoint.ZNominal, oMeasPoint.XMeas, oMeasPoint.YMeas, oMeasPoint.ZMeas, 3))), Color.Blue, ListResult.BackColor, ListResult.Font)
 
                     System.Windows.Forms.Application.DoEvents()
 
