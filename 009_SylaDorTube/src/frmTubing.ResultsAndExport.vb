@@ -84,32 +84,32 @@ Partial Public Class frmTubing
         End If
         If Not strFileName = "" Then
 
-            Dim IO As IO.StreamWriter
-            IO = New IO.StreamWriter(strFileName)
+            Dim oWriter As IO.StreamWriter
+            oWriter = New IO.StreamWriter(strFileName)
 
 
             ' Each value goes on its own line, in this fixed order. The list rows follow the blank
             ' separator lines, with fields separated by ";" and the fifth field taken from column
             ' 6.
-            IO.WriteLine("FileVersion=" + System.Windows.Forms.Application.ProductVersion.Replace(".", ""))
-            IO.WriteLine(TxtNomTube.Text)
-            IO.WriteLine(TxtCodeArticle.Text)
-            IO.WriteLine(TxtIndice.Text)
+            oWriter.WriteLine("FileVersion=" + System.Windows.Forms.Application.ProductVersion.Replace(".", ""))
+            oWriter.WriteLine(TxtNomTube.Text)
+            oWriter.WriteLine(TxtCodeArticle.Text)
+            oWriter.WriteLine(TxtIndice.Text)
 
-            IO.WriteLine(TxtDiamTube.Text)
-            IO.WriteLine(TxtNbLongueursDroites.Text)
-            IO.WriteLine(TxtRayonConstant.Text)
+            oWriter.WriteLine(TxtDiamTube.Text)
+            oWriter.WriteLine(TxtNbLongueursDroites.Text)
+            oWriter.WriteLine(TxtRayonConstant.Text)
 
             '3 lignes vides = Séparateur infos formulaire / contenu liste
-            IO.WriteLine("")
-            IO.WriteLine("")
-            IO.WriteLine("")
+            oWriter.WriteLine("")
+            oWriter.WriteLine("")
+            oWriter.WriteLine("")
 
             For ii = 0 To ListISO.Items.Count - 1
-                IO.WriteLine(ListISO.Items.Item(ii).SubItems(0).Text + ";" + ListISO.Items.Item(ii).SubItems(1).Text + ";" + ListISO.Items.Item(ii).SubItems(2).Text + ";" + ListISO.Items.Item(ii).SubItems(3).Text + ";" + ListISO.Items.Item(ii).SubItems(6).Text)
+                oWriter.WriteLine(ListISO.Items.Item(ii).SubItems(0).Text + ";" + ListISO.Items.Item(ii).SubItems(1).Text + ";" + ListISO.Items.Item(ii).SubItems(2).Text + ";" + ListISO.Items.Item(ii).SubItems(3).Text + ";" + ListISO.Items.Item(ii).SubItems(6).Text)
 
             Next
-            IO.Close()
+            oWriter.Close()
             SetMyTitle(Path.GetFileNameWithoutExtension(strFileName), False)
         End If
 
