@@ -549,9 +549,9 @@ Partial Public Class frmTubing
 
         Dim sHeaderText As String = 0
 
-        Dim dicTempON As New Dictionary(Of Integer, Integer) ' Key : column number, Value : Zone number
+        Dim dicVisibleColumns As New Dictionary(Of Integer, Integer) ' Key : column number, Value : Zone number
 
-        ' Visible columns are collected only while reading row 0. dicTempON maps a one-based
+        ' Visible columns are collected only while reading row 0. dicVisibleColumns maps a one-based
         ' export position to the list column index, e.g. visible columns 0, 7, 8 become 1→0, 2→7,
         ' 3→8.
         For ii As Integer = 0 To iNbLineRows - 1
@@ -566,7 +566,7 @@ Partial Public Class frmTubing
 
                             iNbVisibleColumns += 1
 
-                            dicTempON.Add(iNbVisibleColumns, oControlList.Columns(jj).Index)
+                            dicVisibleColumns.Add(iNbVisibleColumns, oControlList.Columns(jj).Index)
 
                         End If
 
@@ -596,13 +596,13 @@ Partial Public Class frmTubing
                 If jj = 0 Then
                     ' Headers come from the same map as the data, so the header and data columns
                     ' line up.
-                    sHeaderArray(0, iIndex - 1) = oControlList.Columns.Item(dicTempON(iIndex)).Text
+                    sHeaderArray(0, iIndex - 1) = oControlList.Columns.Item(dicVisibleColumns(iIndex)).Text
                 End If
 
                 ' A row with fewer subitems than the mapped column gets "-" instead of stopping
                 ' the export.
                 Try
-                    sArray(jj, iIndex - 1) = oControlList.Items.Item(jj).SubItems(dicTempON(iIndex)).Text
+                    sArray(jj, iIndex - 1) = oControlList.Items.Item(jj).SubItems(dicVisibleColumns(iIndex)).Text
                 Catch
                     sArray(jj, iIndex - 1) = "-"
                 End Try
