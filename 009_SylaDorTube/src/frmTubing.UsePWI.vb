@@ -434,7 +434,7 @@ Partial Public Class frmTubing
         Dim oPlane As SylaDor.Plane_Probed
         Dim oPatch As SylaDor.IFeat_LaserScannedPatchItem
         Dim oLaserCyl As SylaDor.LaserScannedCylinder
-        Dim oGeoltem As SylaDor.SequenceItem = Nothing
+        Dim oGeoItem As SylaDor.SequenceItem = Nothing
         Dim isOdd As Boolean = False
         Dim aItem As String = ""
         Dim oItem As String = ""
@@ -452,17 +452,17 @@ Partial Public Class frmTubing
             MessageBox.Show("Cannot find a geometric group.")
             Return listOfPoints
         End Try
-        For Each oGeoltem In DOC.ActiveGroup.SequenceItems
-            DOC.ActiveItem = oGeoltem
-            Select Case oGeoltem.ItemType
+        For Each oGeoItem In DOC.ActiveGroup.SequenceItems
+            DOC.ActiveItem = oGeoItem
+            Select Case oGeoItem.ItemType
                 Case SylaDor.PWI_EntityItemType.pwi_ent_Point_InterPlaneLine_
                     ' plane cylinder intersections. Add to the group.
-                    PtItmLine = CType(oGeoltem, SylaDor.Point_InterPlaneLine)
+                    PtItmLine = CType(oGeoItem, SylaDor.Point_InterPlaneLine)
                     iNumberOfIntersectionPoints += 1
                     listOfPoints.Add(PtItmLine.FeaturePoint)
                 Case SylaDor.PWI_EntityItemType.pwi_ent_Point_Inter2Lines3D_
                     ' cylinder cylinder intersections. Add to the group.
-                    PtItm = CType(oGeoltem, SylaDor.Point_Inter2Lines3D)
+                    PtItm = CType(oGeoItem, SylaDor.Point_Inter2Lines3D)
 
                     iNumberOfIntersectionPoints += 1
                     listOfPoints.Add(PtItm.FeaturePoint)
@@ -473,31 +473,31 @@ Partial Public Class frmTubing
         ' group has none.
         If iNumberOfIntersectionPoints = 0 Then
             ' no intersection points. Do the intersections.
-            For Each oGeoltem In DOC.ActiveGroup.SequenceItems
+            For Each oGeoItem In DOC.ActiveGroup.SequenceItems
                 ' Nominals are taken from the active measure before any intersection is created,
                 ' so the new points have nominal inputs to copy from.
-                Select Case oGeoltem.ItemType
+                Select Case oGeoItem.ItemType
                     Case SylaDor.PWI_EntityItemType.pwi_ent_Plane_Probed_
-                        oPlane = CType(oGeoltem, SylaDor.Plane_Probed)
+                        oPlane = CType(oGeoItem, SylaDor.Plane_Probed)
                         If oPlane.UseNominals = False Then
                             oPlane.SetupNominalsFromMeasure(Me.DOC.ActiveMeasure)
                             oPlane.Refresh()
                         End If
                     Case SylaDor.PWI_EntityItemType.pwi_ent_LaserScannedPatch_
-                        oPatch = CType(oGeoltem, SylaDor.IFeat_LaserScannedPatchItem)
+                        oPatch = CType(oGeoItem, SylaDor.IFeat_LaserScannedPatchItem)
                         If oPatch.UseNominals = False Then
                             oPatch.SetupNominalsFromMeasure(Me.DOC.ActiveMeasure)
                             oPatch.Refresh()
                         End If
                     Case SylaDor.PWI_EntityItemType.pwi_ent_Feat_Cylinder_
-                        oCyl = CType(oGeoltem, SylaDor.Feat_Cylinder)
+                        oCyl = CType(oGeoItem, SylaDor.Feat_Cylinder)
                         If oCyl.UseNominals = False Then
                             oCyl.UseNominals = True
                             oCyl.SetupNominalsFromMeasure(Me.DOC.ActiveMeasure)
                             oCyl.Refresh()
                         End If
                     Case SylaDor.PWI_EntityItemType.pwi_ent_LaserScannedCylinder_
-                        oLaserCyl = CType(oGeoltem, SylaDor.LaserScannedCylinder)
+                        oLaserCyl = CType(oGeoItem, SylaDor.LaserScannedCylinder)
                         If oLaserCyl.UseNominals = False Then
                             oLaserCyl.UseNominals = True
                             oLaserCyl.SetupNominalsFromMeasure(Me.DOC.ActiveMeasure)
@@ -511,14 +511,14 @@ Partial Public Class frmTubing
             ' Cyl3, Plane2 the pairs are (Plane1, Cyl1), (Cyl1, Cyl2), (Cyl2, Cyl3) and (Cyl3,
             ' Plane2). Cylinders that come before the first plane are not paired. Dictionary.Add
             ' throws ArgumentException if a left-hand name repeats.
-            For Each oGeoltem In DOC.ActiveGroup.SequenceItems
-                Select Case oGeoltem.ItemType
+            For Each oGeoItem In DOC.ActiveGroup.SequenceItems
+                Select Case oGeoItem.ItemType
                     Case SylaDor.PWI_EntityItemType.pwi_ent_Plane_Probed_, SylaDor.PWI_EntityItemType.pwi_ent_LaserScannedPatch_
                         If isOdd = False Then
-                            aItem = oGeoltem.Name
+                            aItem = oGeoItem.Name
                             isOdd = True
                         Else
-                            oItem = oGeoltem.Name
+                            oItem = oGeoItem.Name
                             dictPairOfItems.Add(aItem, oItem)
                             aItem = oItem
                             oItem = ""
@@ -526,12 +526,12 @@ Partial Public Class frmTubing
 
                     Case SylaDor.PWI_EntityItemType.pwi_ent_Feat_Cylinder_, SylaDor.PWI_EntityItemType.pwi_ent_LaserScannedCylinder_
                         If isOdd = True Then
-                            oItem = oGeoltem.Name
+                            oItem = oGeoItem.Name
                             dictPairOfItems.Add(aItem, oItem)
                             aItem = oItem
                             oItem = ""
                         Else
-                            aItem = oGeoltem.Name
+                            aItem = oGeoItem.Name
                         End If
                 End Select
 
