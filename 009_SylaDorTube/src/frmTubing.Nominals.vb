@@ -7,7 +7,7 @@ Partial Public Class frmTubing
 
     Private Function LoadNominals() As Boolean
 
-        Dim bnestPos = False
+        Dim bCylinderFound = False
         Dim dblTotalDiam As Double = 0.0
 
         Dim oParentGroupSeqItem As SylaDor.SequenceItem = Nothing
@@ -25,7 +25,7 @@ Partial Public Class frmTubing
             iGroup = 4
         Else
             MessageBox.Show("Cannot find a Geometric group.")
-            Return bnestPos
+            Return bCylinderFound
         End If
 
 
@@ -65,11 +65,11 @@ Partial Public Class frmTubing
                             CylItm.SetupNominalsFromMeasure(DOC.ActiveMeasure)
                         End If
                         dblTotalDiam += GetDiameterOfACylinder(CylItm)
-                        bnestPos = True
+                        bCylinderFound = True
                     Case PWI_EntityItemType.pwi_ent_LaserScannedCylinder_
                         iNumberOfCylinders += 1
                         CylItm_Scanned = oFeat
-                        bnestPos = True
+                        bCylinderFound = True
 
                         sCylinderNames.Add(CylItm_Scanned)
 
@@ -135,7 +135,7 @@ Partial Public Class frmTubing
 
         ' This is True only when at least one probed or scanned cylinder was found. Planes and
         ' points alone give False.
-        Return bnestPos
+        Return bCylinderFound
     End Function
 
     Private Sub LoadDataFromAPoint_IntersectionTwo3DLines(ByVal i As Integer, ByVal oPoint As Point_Inter2Lines3D)
