@@ -312,9 +312,9 @@ Partial Public Class frmTubing
                     .SetupNominalsFromMeasure(DOC.ActiveMeasure)   'Sujet a divergence
                 End With
             Case PWI_EntityItemType.pwi_ent_LaserScannedPatch_
-                Dim feat_LaserScannedPantch As Feat_LaserScannedPatch = pItem
-                feat_LaserScannedPantch.UseNominals = True
-                feat_LaserScannedPantch.SetupNominalsFromMeasure(DOC.ActiveMeasure)
+                Dim feat_LaserScannedPatch As Feat_LaserScannedPatch = pItem
+                feat_LaserScannedPatch.UseNominals = True
+                feat_LaserScannedPatch.SetupNominalsFromMeasure(DOC.ActiveMeasure)
             Case PWI_EntityItemType.pwi_ent_LaserScannedCylinder_
                 Dim feat_LaserScannedCylinder As LaserScannedCylinder = pItem
                 feat_LaserScannedCylinder.UseNominals = True
