@@ -528,15 +528,14 @@ Public Class clsPWIObjects
 
 
     ''' <summary>
-    ''' The argument named ReferencePlane becomes the first line reference, and ReferenceLine
-    ''' becomes the second.
+    ''' ReferenceLine1 and ReferenceLine2 are the two lines whose intersection is the point.
     ''' </summary>
-    Public Shared Function CreatePointInter2Lines3D(oGroup As GeometricGroup, sName As String, ReferencePlane As SylaDor.Feature, ReferenceLine As SylaDor.Feature, NominalX As Double, NominalY As Double, NominalZ As Double, Optional oOrigin As DatumShift = Nothing) As Point_Inter2Lines3D
+    Public Shared Function CreatePointInter2Lines3D(oGroup As GeometricGroup, sName As String, ReferenceLine1 As SylaDor.Feature, ReferenceLine2 As SylaDor.Feature, NominalX As Double, NominalY As Double, NominalZ As Double, Optional oOrigin As DatumShift = Nothing) As Point_Inter2Lines3D
         Dim oPoint2L As Point_Inter2Lines3D
         oPoint2L = oGroup.SequenceItems.AddItem(PWI_EntityItemType.pwi_ent_Point_Inter2Lines3D_)
         oPoint2L.Name = sName
-        oPoint2L.ReferenceLine1.Feature = ReferencePlane
-        oPoint2L.ReferenceLine2.Feature = ReferenceLine
+        oPoint2L.ReferenceLine1.Feature = ReferenceLine1
+        oPoint2L.ReferenceLine2.Feature = ReferenceLine2
         oPoint2L.PropertyPoint.SetNominals(NominalX, NominalY, NominalZ)
         If Not oOrigin Is Nothing Then
             oPoint2L.LocalCoordinateSystem = oOrigin.FeatureDatum
