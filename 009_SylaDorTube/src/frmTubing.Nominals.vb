@@ -144,9 +144,9 @@ Partial Public Class frmTubing
             ' The label number is the row count plus one, not i, so rows are numbered in the order
             ' they are added.
             TargetPoint = ListISO.Items.Add(Lang_PWI_PointN.Replace("<Name>", ListISO.Items.Count + 1))
-            TargetPoint.SubItems.Add(fm(oPoint.PropertyPoint(PWI_PointProperty.pwi_X)).ToString)
-            TargetPoint.SubItems.Add(fm(oPoint.PropertyPoint(PWI_PointProperty.pwi_Y)).ToString)
-            TargetPoint.SubItems.Add(fm(oPoint.PropertyPoint(PWI_PointProperty.pwi_Z)).ToString)
+            TargetPoint.SubItems.Add(fm(oPoint.PropertyPoint(PWI_PointProperty.pwi_X)))
+            TargetPoint.SubItems.Add(fm(oPoint.PropertyPoint(PWI_PointProperty.pwi_Y)))
+            TargetPoint.SubItems.Add(fm(oPoint.PropertyPoint(PWI_PointProperty.pwi_Z)))
             TargetPoint.SubItems.Add("")
             TargetPoint.SubItems.Add("")
             TargetPoint.SubItems.Add("")
@@ -201,9 +201,9 @@ Partial Public Class frmTubing
             TargetPoint = ListISO.Items.Add(Lang_PWI_PointN.Replace("<Name>", ListISO.Items.Count + 1))
             ' FormatNumber gives two decimals in the regional number format, so digit grouping may
             ' appear, for example 1,234.50.
-            TargetPoint.SubItems.Add(FormatNumber(oPoint.PropertyPoint(PWI_PointProperty.pwi_X), 2).ToString)
-            TargetPoint.SubItems.Add(FormatNumber(oPoint.PropertyPoint(PWI_PointProperty.pwi_Y), 2).ToString)
-            TargetPoint.SubItems.Add(FormatNumber(oPoint.PropertyPoint(PWI_PointProperty.pwi_Z), 2).ToString)
+            TargetPoint.SubItems.Add(FormatNumber(oPoint.PropertyPoint(PWI_PointProperty.pwi_X), 2))
+            TargetPoint.SubItems.Add(FormatNumber(oPoint.PropertyPoint(PWI_PointProperty.pwi_Y), 2))
+            TargetPoint.SubItems.Add(FormatNumber(oPoint.PropertyPoint(PWI_PointProperty.pwi_Z), 2))
             TargetPoint.SubItems.Add("")
             TargetPoint.SubItems.Add("")
             TargetPoint.SubItems.Add("")

@@ -270,7 +270,7 @@ Partial Public Class frmTubing
         ' Note that maximum number of digits output by this function must be preset 
         ' using global variable 'iNumberOfDigits'.
 
-        Return FormatNumber(CDbl(dDouble), iNumberOfDigits, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+        Return FormatNumber(dDouble, iNumberOfDigits, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 
     End Function
 

@@ -39,7 +39,7 @@ Partial Public Class frmTubing
     ''' </summary>
     Dim oConfig As New clsXmlDOM(System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, System.IO.Path.GetFileNameWithoutExtension(System.Windows.Forms.Application.ExecutablePath) + ".cfg"))
 
-    Public App_path As String = System.Windows.Forms.Application.StartupPath.ToString()
+    Public App_path As String = System.Windows.Forms.Application.StartupPath
 
     Dim Lang_Msg_Error1, Lang_Msg_Error2,
     Lang_Msg_CheckInputData, Lang_Msg_LicenceErrorMsg,
