@@ -42,8 +42,7 @@ Public Class ExportToExcel_EB
                 ' Merge with True merges the cells of each row separately, not the whole block.
                 oRange.Merge(blnPB)
             End If
-            Dim vaus As Object = sArray
-            oRange.Value2 = vaus
+            oRange.Value2 = sArray
             EBBool = True
             oStartCell = Nothing
             oRange = Nothing
@@ -61,8 +60,7 @@ Public Class ExportToExcel_EB
             ' Always writes from A1.
             Dim oRange As Excel.Range = oSheet.Cells.Resize(iRow, iColumn)
             oRange.AutoFit()
-            Dim vaus As Object = dblArray
-            oRange.Value2 = vaus
+            oRange.Value2 = dblArray
             EBBool = True
         Catch ex As Exception
 
