@@ -38,7 +38,7 @@ Public Class PI_OMV_pritevel
     Const dblInch = 0.0393700787
     Private sResults As String = ""
     Private sResultsCXM As String = ""
-    Private sFlafour As String = ""
+    Private sFlavour As String = ""
 
     Private strElectrodeFlavour As String = ""
     Public WithEvents pi As SylaDor.Application
@@ -138,13 +138,13 @@ Public Class PI_OMV_pritevel
         Get
             Select Case pi.ProductType
                 Case lcnProductType.lcnPRODUCT_TYPE_ULTIMATE
-                    sFlafour = "CNC"
+                    sFlavour = "CNC"
                 Case lcnProductType.lcnPRODUCT_TYPE_ULTIMATE_OMV
-                    sFlafour = "OMV"
+                    sFlavour = "OMV"
                 Case lcnProductType.lcnPRODUCT_TYPE_PREMIUM
-                    sFlafour = "Manual"
+                    sFlavour = "Manual"
             End Select
-            Return sFlafour
+            Return sFlavour
         End Get
     End Property
     Public Property PositionRelativeToPart() As PWIMATHBOXLib.Transform
