@@ -623,8 +623,8 @@ Public Class PI_OMV_pritevel
             vYAxis.SetCoordinates(0, 1, 0)
             TRANSLOF.CreateRotation(vYAxis, 180)
             oDatum.ParameterTransformation.matrix.Transform.CreateCopy(TRANSLOF)
-            Dim ooip As SylaDor.IAlignmentsDeltaTransform = CType(doc.SequenceItems("Delta Transformation 1"), SylaDor.IAlignmentsDeltaTransform)
-            ooip.LocalCoordinateSystem = oDatum.FeatureDatum
+            Dim oDeltaTransform As SylaDor.IAlignmentsDeltaTransform = CType(doc.SequenceItems("Delta Transformation 1"), SylaDor.IAlignmentsDeltaTransform)
+            oDeltaTransform.LocalCoordinateSystem = oDatum.FeatureDatum
         End If
         oDatum.Refresh()
 
