@@ -515,21 +515,21 @@ Public Class PI_OMV_pritevel
         ' Empty input becomes 0, and unparseable input becomes 0 after a message. The FORM name
         ' carries the display text, and its "FORM" substring is what MoveFormToTheEnd and
         ' IsThereA_FORM_item look for.
-        Dim dblGap As String = "0"
+        Dim sSparkGap As String = "0"
         If frmElectrodeInspection.gIsElectrode = True Then
-            dblGap = InputBox("Enter spark gap for the FORM", "Enter spark gap", "0")
+            sSparkGap = InputBox("Enter spark gap for the FORM", "Enter spark gap", "0")
         End If
-        dblGap = frmElectrodeInspection.s_CorrectDecimalSeparator_display(dblGap)
-        If dblGap = "" Then dblGap = "0"
+        sSparkGap = frmElectrodeInspection.s_CorrectDecimalSeparator_display(sSparkGap)
+        If sSparkGap = "" Then sSparkGap = "0"
         Try
-            dSparkGap = Convert.ToDouble(dblGap)
+            dSparkGap = Convert.ToDouble(sSparkGap)
         Catch
             MessageBox.Show("Typing error for spark gap, edit Offset if needed.")
             dSparkGap = 0
         End Try
 
         If bIgesCreated = True AndAlso pi.ProductType <> lcnProductType.lcnPRODUCT_TYPE_PREMIUM Then
-            Dim sFormName As String = "FORM " & frmElectrodeInspection.s_CorrectDecimalSeparator_display(dblGap)
+            Dim sFormName As String = "FORM " & frmElectrodeInspection.s_CorrectDecimalSeparator_display(sSparkGap)
             bIgesCreated = CreatePPath(dSparkGap, sFormName)
         End If
 
