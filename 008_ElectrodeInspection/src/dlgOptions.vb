@@ -217,7 +217,7 @@ Public Class dlgOptions
     ''' <summary>
     ''' Also called from dlgOptions_FormClosed, so closing the dialog shows the main form again.
     ''' </summary>
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBack.Click
+    Private Sub btnBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBack.Click
 
         Me.Hide()
         frmElectrodeInspection.Show()
@@ -742,6 +742,6 @@ Public Class dlgOptions
     End Sub
 
     Private Sub dlgOptions_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
-        Button2_Click(sender, e)
+        btnBack_Click(sender, e)
     End Sub
 End Class
