@@ -423,7 +423,7 @@ Partial Public Class diaNominals
         Next
         Return oAlignment2
     End Function
-    Private Sub Button2_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCarryOn.Click
+    Private Sub btnCarryOn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCarryOn.Click
 
         ' For the GF flavour, the job-details check is skipped.
         If frmElectrodeInspection.ElectrodeFlavour = "GF" Then GoTo cont
