@@ -604,7 +604,7 @@ cont:
             MessageBox.Show("No SafeZ value.")
             Exit Sub
         End Try
-        Dim LlPoint As SylaDor.Point_RetracePoint = Nothing
+        Dim oRetracePoint As SylaDor.Point_RetracePoint = Nothing
 
 
         oGr = FindGeometricGroup(oDoc)
@@ -619,10 +619,10 @@ cont:
             oDoc.ActiveItem = oitem
 
             If oitem.ItemType = SylaDor.PWI_EntityItemType.pwi_ent_Point_RetracePoint_ Then
-                LlPoint = oitem
-                LlPoint.UseNominals = True
+                oRetracePoint = oitem
+                oRetracePoint.UseNominals = True
                 Try
-                    LlPoint.SetupNominalsFromMeasure(oDoc.ActiveMeasure)
+                    oRetracePoint.SetupNominalsFromMeasure(oDoc.ActiveMeasure)
                 Catch ex As Exception
                     MessageBox.Show("Items not measured.")
                     oDoc.ActiveGroup = Nothing
@@ -632,7 +632,7 @@ cont:
                 ' Only items that can hold a CNC probe path get the Z-axis-safe strategy with the
                 ' safe height dZ.
                 If oitem.CanContainCNCProbePath = True Then
-                    UpdateInspGroupStrategy(LlPoint, dZ, SylaDor.PWI_MethodTemplate.PWI_METHOD_TEMPLATE_ZAXISSAFE)
+                    UpdateInspGroupStrategy(oRetracePoint, dZ, SylaDor.PWI_MethodTemplate.PWI_METHOD_TEMPLATE_ZAXISSAFE)
                 End If
 
             End If
