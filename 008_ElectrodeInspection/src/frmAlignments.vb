@@ -97,20 +97,20 @@ Public Class frmAlignments
 
     Public Sub FillComboWithFolderNames(ByVal sRoot As String, ByVal oCombo As ComboBox)
         oCombo.Items.Clear()
-        Dim sFiles() As String
+        Dim sSubFolders() As String
         If IO.Directory.Exists(sRoot) = False Then
             MsgBox("No templates found.", MsgBoxStyle.SystemModal)
             Exit Sub
         End If
-        sFiles = IO.Directory.GetDirectories(sRoot)
-        If sFiles.Length = 0 Then
+        sSubFolders = IO.Directory.GetDirectories(sRoot)
+        If sSubFolders.Length = 0 Then
             MessageBox.Show("No alignments subfolders found.")
             Exit Sub
         End If
-        For Each sFile In sFiles
-            sFile = IO.Path.GetFileName(sFile)
-            sFile = sFile.Replace("\", "")
-            oCombo.Items.Add(sFile.ToString)
+        For Each sFolder In sSubFolders
+            sFolder = IO.Path.GetFileName(sFolder)
+            sFolder = sFolder.Replace("\", "")
+            oCombo.Items.Add(sFolder.ToString)
         Next
         ' Selecting the first folder fires ComboBox1_SelectedIndexChanged, which lists its .mat
         ' files.
