@@ -765,8 +765,8 @@ Public Class frmMain_PWIOnly
                 aFiles(x) = str
 
 
-                For Each arr As String In sPWIFiles
-                    s1 = arr
+                For Each sPWIPath As String In sPWIFiles
+                    s1 = sPWIPath
                     If InStr(s1, str) > 0 Then
 
                         sPWIName = Path.GetFileName(s1)
