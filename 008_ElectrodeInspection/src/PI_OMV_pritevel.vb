@@ -1286,10 +1286,8 @@ Public Class PI_OMV_pritevel
         oBestFit.Refresh()
     End Sub
     Private Function AngleBetweenTwoVectors(ByVal oUnitV1 As PWIMATHBOXLib.UnitVector3D, ByVal oUnitV2 As PWIMATHBOXLib.UnitVector3D) As Double
-        Dim oDbl As Double
         Dim omb As PWIMATHBOXLib.MathToolbox = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("D3F1E210-E3B1-11D3-A051-0060B057490A"))) ' CreateCOMObjec t("PWIMathbox.MathToolbox")
-        oDbl = omb.AngleVector(oUnitV1, oUnitV2)
-        Return oDbl
+        Return omb.AngleVector(oUnitV1, oUnitV2)
     End Function
     Private Sub SplitFORMGroupIn2coordAndMachiningDirection(ByVal oInspGroup As SylaDor.SurfaceGroup)
     End Sub
@@ -1443,14 +1441,12 @@ Public Class PI_OMV_pritevel
             ObestFIt.FixedPlaneAxis.type = SylaDor.PWI_ParameterEXType.pvex_EXPLICITLY_DEFINED
             ObestFIt.FixedPlaneAxis.ExplicitDefinition.SetCoordinates(0, 0, 1)
             Dim oPG2_ As SylaDor.SurfaceGroup = Nothing
-            Dim sENtSeq As String
             For Each o As SylaDor.SequenceItem In doc.SequenceItems
                 If o.ItemType = PWI_EntityItemType.pwi_grp_SurfPointsCNC_ Then
                     oPG2_ = o
-                    sENtSeq = sBFItems
                     ' "0" links groups with zero surface offset, "<0" every group whose offset is
                     ' not zero, and "All" every CNC group. Any other value links none.
-                    Select Case sENtSeq
+                    Select Case sBFItems
                         Case "0"
                             If oPG2_.SurfaceOffset() <> 0 Then Exit Select
                             ObestFIt.LinkElements.Add(oPG2_.Features(1))
