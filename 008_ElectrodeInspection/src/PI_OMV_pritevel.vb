@@ -1490,7 +1490,7 @@ Public Class PI_OMV_pritevel
     Public Sub EditReportVariable(ByVal sName As String, ByVal sValue As String)
         Dim oRptVar As SylaDor.ReportVariable
         For Each oRptVar In doc.ReportVariables
-            If oRptVar.Name = sName Then oRptVar.Value = CStr(sValue)
+            If oRptVar.Name = sName Then oRptVar.Value = sValue
         Next
     End Sub
     ''' <summary>

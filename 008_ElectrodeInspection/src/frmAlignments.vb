@@ -110,7 +110,7 @@ Public Class frmAlignments
         For Each sFolder In sSubFolders
             sFolder = IO.Path.GetFileName(sFolder)
             sFolder = sFolder.Replace("\", "")
-            oCombo.Items.Add(sFolder.ToString)
+            oCombo.Items.Add(sFolder)
         Next
         ' Selecting the first folder fires ComboBox1_SelectedIndexChanged, which lists its .mat
         ' files.
@@ -192,7 +192,7 @@ Public Class frmAlignments
                 sFile = IO.Path.GetFileName(sFile)
                 sFile = sFile.Replace("\", "")
                 sFile = sFile.Replace(".mat", "")
-                oCombo.Items.Add(sFile.ToString)
+                oCombo.Items.Add(sFile)
             Next
             ' Items(0) exists here, and selecting it fires DisplayAlignment through
             ' ComboBox2_SelectedIndexChanged.

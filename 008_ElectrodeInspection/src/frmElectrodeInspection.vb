@@ -40,7 +40,7 @@ Public Class frmElectrodeInspection
     Public Shared sPILang As String = "English"
     Dim sConfigPath As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Autodesk", "SylaDor", "InspectionWizard_config.dat")
     Public Shared PartFilesFolder As String = ""
-    Public App_path As String = Application.StartupPath.ToString ' filepath for resource files
+    Public App_path As String = Application.StartupPath ' filepath for resource files
     Public Shared strAlignmentFile As String = ""
     Public Shared PPathSafeZ As String = ""
     Public Shared CopyTranslationToUUDatum As String = ""
@@ -415,7 +415,7 @@ Public Class frmElectrodeInspection
                 sFile = sFile.Replace(Directory.GetParent(sFile).ToString, "")
                 sFile = sFile.Replace("\", "")
                 sFile = sFile.Replace(".mat", "")
-                oCombo.Items.Add(sFile.ToString)
+                oCombo.Items.Add(sFile)
             Next
             oCombo.SelectedItem = oCombo.Items(0).ToString
             FillComboWithFileNames = oCombo.SelectedItem
@@ -436,7 +436,7 @@ Public Class frmElectrodeInspection
         For Each sFolder As String In sSubFolders
             sFolder = sFolder.Replace(Directory.GetParent(sFolder).ToString, "")
             sFolder = sFolder.Replace("\", "")
-            oCombo.Items.Add(sFolder.ToString)
+            oCombo.Items.Add(sFolder)
         Next
         oCombo.SelectedItem = oCombo.Items(0).ToString
     End Sub

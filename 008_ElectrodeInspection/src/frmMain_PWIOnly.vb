@@ -41,7 +41,7 @@ Public Class frmMain_PWIOnly
     Dim dictPWIFiles As New System.Collections.Generic.Dictionary(Of String, String)
     Dim sPTSFile As String
     Public dictConfig As New System.Collections.Generic.Dictionary(Of String, String)
-    Public App_path As String = System.Windows.Forms.Application.StartupPath.ToString
+    Public App_path As String = System.Windows.Forms.Application.StartupPath
     Dim sBFLimitsFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Autodesk", "SylaDor", "electrode_settings.xml")
     Dim sBFLimitsFileConfig As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Autodesk", "SylaDor", "electrode_settings.xml")
     ''' <summary>
@@ -136,7 +136,7 @@ Public Class frmMain_PWIOnly
         Me.MaximizeBox = False
         Try
 
-            piObject = New PI_OMV_pritevel("2020", "SYLADOR--ELECTRODE", System.Windows.Forms.Application.StartupPath.ToString)
+            piObject = New PI_OMV_pritevel("2020", "SYLADOR--ELECTRODE", System.Windows.Forms.Application.StartupPath)
         Catch ex As Exception
             MessageBox.Show("Cannot connect to SylaDor, not the expected version.")
             End

@@ -359,7 +359,7 @@ Form_Resize_Error:
             ' "C:\App\pwi\Copper" becomes "Copper".
             itm = Path.GetFileName(itm)
             itm = itm.Replace("\", "")
-            Combo1.Items.Add(itm.ToString())
+            Combo1.Items.Add(itm)
         Next
 
         If Combo1.Items.Count > 0 Then
