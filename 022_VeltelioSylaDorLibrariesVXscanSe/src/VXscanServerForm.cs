@@ -42,7 +42,7 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 		private BinaryReader m_bin_reader;
 		private StringBuilder m_string_builder = new StringBuilder();
 		private Stopwatch m_stop_watch;
-		private const int m_buffer_size = 256;
+		private const int m_buffer_size = 1;
 		/// <summary>
 		/// Elapsed milliseconds of the last forwarded position and measurement events. filter
 		/// compares against these two marks separately, so position updates never hold back
@@ -508,7 +508,7 @@ namespace Veltelio.SylaDor.Libraries.VXscanServer
 
 		private void start_read()
 		{
-			m_net_stream.BeginRead(m_buffer, 0, 1,
+			m_net_stream.BeginRead(m_buffer, 0, m_buffer_size,
 				new AsyncCallback(read_handler), null);
 		}
 
