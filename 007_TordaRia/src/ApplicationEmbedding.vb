@@ -80,8 +80,8 @@ Public Class ApplicationEmbedding
                 'certain error occured
                 If (Not oProcAq Is Nothing) Then
                     'destroy object
-                    oProcAquisition.ReleaseProcessToDesktop()
-                    oProcAquisition = Nothing
+                    oProcAq.ReleaseProcessToDesktop()
+                    oProcAq = Nothing
                 End If
             End Try
         End Sub
@@ -115,6 +115,7 @@ Public Class ApplicationEmbedding
                 If (bReleaseProcessToDesktop) Then
                     oProcAq.ReleaseProcessToDesktop()
                     ShowApplicationFrame(oProcAq.ApplicationProcess)
+                    oProcAq = Nothing
                 End If
 
                 oProcAquisition = Nothing
