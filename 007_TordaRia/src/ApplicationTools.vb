@@ -71,7 +71,7 @@ Public Class ApplicationTools
         Dim oAboutForm As frmAbout
         oAboutForm = New frmAbout
         oAboutForm.eAppStatus = Me.eAppStatus
-        If Owner Is Nothing Then
+        If Owner IsNot Nothing Then
             oAboutForm.Show(Owner)
         Else
             oAboutForm.ShowDialog()

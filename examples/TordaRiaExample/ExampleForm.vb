@@ -23,7 +23,7 @@ Public Class ExampleForm
     End Sub
 
     Private Sub btnAbout_Click(sender As Object, e As EventArgs) Handles btnAbout.Click
-        oTools.DisplayAboutScreen()
+        oTools.DisplayAboutScreen(Me)
     End Sub
 
     Private Sub btnLicence_Click(sender As Object, e As EventArgs) Handles btnLicence.Click
