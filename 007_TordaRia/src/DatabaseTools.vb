@@ -110,7 +110,14 @@ Public Class DataBaseTools
         ' Exectute the Sql command if cabn be executed ...
         If Me.bIsConnected = True Then
             Try
+                ' A connection opened here is closed before return, so keep the rows on the client side
+                If bDBConnected = False Then
+                    oConnexion.CursorLocation = ADODB.CursorLocationEnum.adUseClient
+                End If
                 oRecordSet = oConnexion.Execute(SqlCommand)
+                If bDBConnected = False AndAlso oRecordSet IsNot Nothing AndAlso (oRecordSet.State And CInt(ADODB.ObjectStateEnum.adStateOpen)) <> 0 Then
+                    oRecordSet.ActiveConnection = Nothing
+                End If
             Catch ex As Exception
                 oLang.DisplayMessage("DBRequestError", MessageBoxButtons.OK, MessageBoxIcon.Error, SqlCommand)
             End Try

@@ -10,8 +10,13 @@ using Microsoft.Data.Sqlite;
 
 namespace ADODB
 {
+    public enum CursorLocationEnum { adUseServer = 2, adUseClient = 3 }
+
+    public enum ObjectStateEnum { adStateClosed = 0, adStateOpen = 1 }
+
     public interface Connection
     {
+        CursorLocationEnum CursorLocation { get; set; }
         void Open(string ConnectionString);
         Recordset Execute(string CommandText);
         void Close();
@@ -20,6 +25,8 @@ namespace ADODB
     public class ConnectionClass : Connection
     {
         private SqliteConnection connection;
+
+        public CursorLocationEnum CursorLocation { get; set; } = CursorLocationEnum.adUseServer;
 
         static ConnectionClass()
         {
@@ -78,6 +85,10 @@ namespace ADODB
             }
         }
 
+        public int State { get; private set; } = (int)ObjectStateEnum.adStateOpen;
+
+        public object ActiveConnection { get; set; }
+
         public bool EOF { get { return position >= rows.Count; } }
 
         public void MoveNext() { position++; }
@@ -90,7 +101,11 @@ namespace ADODB
             return new Field(rows[position][column]);
         }
 
-        public void Close() { rows.Clear(); }
+        public void Close()
+        {
+            rows.Clear();
+            State = (int)ObjectStateEnum.adStateClosed;
+        }
     }
 
     public class Field
