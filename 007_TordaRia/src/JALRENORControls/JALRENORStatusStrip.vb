@@ -283,6 +283,17 @@ Namespace JALRENORControls
 
         End Sub
 
+        ''' <summary>
+        ''' Release the timer with the strip
+        ''' </summary>
+        ''' <remarks></remarks>
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing AndAlso oTimer IsNot Nothing Then
+                oTimer.Dispose()
+            End If
+            MyBase.Dispose(disposing)
+        End Sub
+
 #End Region
 
     End Class
