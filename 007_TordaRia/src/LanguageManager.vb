@@ -76,7 +76,8 @@ Public Class LanguageManager
     ''' <param name="ParentControl">The parent form or control which contains the control to translate</param>
     Public Sub LoadLanguage(ByVal ParentControl As Control)
         ' Title part
-        ParentControl.Text = oLangReader.ReadINI("TEXT", ParentControl.Name.ToString)
+        Dim sTitle As String = oLangReader.ReadINI("TEXT", ParentControl.Name.ToString)
+        If sTitle <> String.Empty And sTitle <> "##" Then ParentControl.Text = sTitle
         ' Controls part
         For Each oCurrentControl As Control In ParentControl.Controls
             If oCurrentControl.GetType Is GetType(ToolStrip) Then

@@ -32,11 +32,15 @@ Public Class TordaRiaTests
         Using form As New Form With {.Name = "frmTest"}
             Dim ok As New Button With {.Name = "btnOk", .Text = "OK"}
             Dim cancel As New Button With {.Name = "btnCancel", .Text = "Cancel"}
+            Dim typed As New TextBox With {.Name = "txtTyped", .Text = "typed"}
             form.Controls.Add(ok)
             form.Controls.Add(cancel)
+            form.Controls.Add(typed)
             lang.LoadLanguage(form)
             Assert.Equal("Test window", form.Text)
             Assert.Equal("Accept", ok.Text)
+            ' A control that the file does not name keeps its text.
+            Assert.Equal("typed", typed.Text)
         End Using
         ' A control missing from the file is added to it, marked "##" for the translator.
         Assert.Equal("##", lang.GetString("TEXT", "btnCancel"))
