@@ -41,6 +41,7 @@ Public Class MathTools
 
         ' Dot product of two unit vectors, which equals the cosine of the angle between them.
         Cosine = Xac * Xbc + Yac * Ybc + Zac * Zbc
+        Cosine = Math.Max(-1.0, Math.Min(1.0, Cosine))
         A = Math.Acos(Cosine) / Math.PI * 180
         Return Math.Round(A, NbDecimal)
 
