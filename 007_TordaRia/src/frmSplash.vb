@@ -50,6 +50,8 @@ Friend NotInheritable Class frmSplash
         If iPastTime > iLastTime Then
             'Show the form long enough.  Dispose.
             If (Me.Opacity = 0) Or (Not bExitWithFadeEffect) Then
+                oTimer.Stop()
+                oTimer.Dispose()
                 Me.Dispose()
             Else
                 ' Each 40 ms tick lowers opacity by 0.05, so fading from full takes 20 ticks,
@@ -63,6 +65,8 @@ Friend NotInheritable Class frmSplash
     ''' Any click closes at once and skips the fade.
     ''' </summary>
     Private Sub CloseSplash(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Click, pgrSplash.Click, lblVersion.Click, lblApplicationTitle.Click, lblCopyright.Click
+        oTimer.Stop()
+        oTimer.Dispose()
         Me.Dispose()
     End Sub
 End Class
