@@ -76,7 +76,7 @@ Public Class AutoExchange
                     End While
                     While oXchg.Finished = 0
                     End While
-                    While Not IsFileComplete(outputFile)
+                    While File.Exists(outputFile) AndAlso Not IsFileComplete(outputFile)
                     End While
                 End If
                 oXchg.Detach()
