@@ -31,7 +31,9 @@ Public Class Localise
         Catch
         End Try
         ' The line after the last assigned control becomes the form caption.
-        oForm.Text = list(i)
+        If i < list.Length Then
+            oForm.Text = list(i)
+        End If
         LoadTextFileForTranslation = True
     End Function
 
