@@ -354,6 +354,7 @@ Public Class PI_OMV_pritevel
         Dim oCustomAction As ICustomActionItem = CType(doc.SequenceItems.AddItem(PWI_EntityItemType.pwi_ent_CustomAction_), ICustomActionItem)
         oCustomAction.Name = sLOADChcu
         oCustomAction.CustomAction = "macro:" & sScriptPAthAndName
+        CType(oCustomAction, ISequenceItem).Move(iPosition)
     End Sub
     ''' <summary>
     ''' For GF this builds a fixed chain of named user-defined alignments and returns True without
@@ -689,6 +690,7 @@ Public Class PI_OMV_pritevel
         Dim PointLoad As PWIMATHBOXLib.Point3D = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("D3F1E20A-E3B1-11D3-A051-0060B057490A"))) ' CreateCOMObjec t("PWIMathbox.Point3D")
         Dim vecLoad As PWIMATHBOXLib.UnitVector3D = Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("D3F1E215-E3B1-11D3-A051-0060B057490A"))) ' CreateCOMObjec t("PWIMathbox.UnitVector3D")
         Dim oReader As StreamReader = New StreamReader(sfile)
+        Try
         Dim oLInetoREad As String = ""
         Dim ct As Integer = 0
         Dim sFeedread As String = ""
@@ -716,7 +718,7 @@ Public Class PI_OMV_pritevel
             ' separate runs.
             If sFeed <> sFeedread Then
                 If SylaDor.lcnProductType.lcnPRODUCT_TYPE_PREMIUM <> pi.ProductType Then
-                    CreatePPath(CDbl(sFeedread), "")
+                    CreatePPath(dblConvert(sFeedread), "")
                 End If
 
                 doc.DynamicPoints.DeleteAll()
@@ -748,8 +750,10 @@ Public Class PI_OMV_pritevel
             End Try
         End If
         doc.DynamicPoints.DeleteAll()
-        oReader.Close()
-        If frmMain_PWIOnly.sInches = "inches" Then doc.Units = PWIMATHBOXLib.PWI_Units.units_INCHES
+        Finally
+            oReader.Close()
+            If frmMain_PWIOnly.sInches = "inches" Then doc.Units = PWIMATHBOXLib.PWI_Units.units_INCHES
+        End Try
         frmMain_PWIOnly.bDeg = doc.ShowAnglesWithMinutes
         oReader = Nothing
         ZoomFull()
@@ -769,17 +773,17 @@ Public Class PI_OMV_pritevel
         pi.ExecuteCommandID(36802)
     End Sub
     ''' <summary>
-    ''' Text with "e" after its first character goes through Decimal.TryParse in the current
-    ''' culture. Other text is read with the invariant culture, so "1.25" gives 1.25. Any failure
+    ''' Text with "e" or "E" after its first character goes through Decimal.TryParse with the invariant
+    ''' culture and exponent allowed. Other text is read with the invariant culture, so "1.25" gives 1.25. Any failure
     ''' returns 0 rather than throwing, so a bad field becomes a zero coordinate.
     ''' </summary>
     Public Function dblConvert(ByVal s As String) As Double
         Dim DBL As Double = 0
 
-        If InStr(s, "e") > 1 Then
+        If InStr(1, s, "e", CompareMethod.Text) > 1 Then
             Dim decimalVal As Decimal = 0
             Dim value As String = s
-            Decimal.TryParse(value, decimalVal)
+            Decimal.TryParse(value, NumberStyles.Float, CultureInfo.InvariantCulture, decimalVal)
             DBL = decimalVal
         Else
             Try
@@ -1184,14 +1188,14 @@ Public Class PI_OMV_pritevel
             ' On .NET Framework Encoding.Default is the system ANSI code page.
             setting.Encoding = System.Text.Encoding.Default
 
-            Dim writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(sXML, setting) 'create file
+            Using writer As System.Xml.XmlWriter = System.Xml.XmlWriter.Create(sXML, setting) 'create file
             writer.WriteStartDocument()
             writer.WriteStartElement("OMVElectrodeResult")
             ' The .mat file name becomes an element name, so it must be a valid XML name:
             ' "job1.mat" works, "1job.mat" throws.
             writer.WriteStartElement(Path.GetFileName(sFileName))
 
-            Dim reader As New StreamReader(sFileName)
+            Using reader As New StreamReader(sFileName)
             Do While Not reader.EndOfStream
 
                 ' The exported file is reread only to see which lines it has. The values written
@@ -1217,12 +1221,14 @@ Public Class PI_OMV_pritevel
                 End Select
             Loop
             reader.Close()
+            End Using
 
             writer.WriteEndElement()
             writer.WriteEndElement()
             writer.WriteEndDocument()
 
             writer.Close()
+            End Using
             bExported = True
         End If
         Return bExported
@@ -1317,7 +1323,7 @@ Public Class PI_OMV_pritevel
         Dim sSearch1 As Regex = New Regex(oSrchStringFORM)
         Dim Matches1 As Match
 
-        Dim oSrchStringFORMBerif As String = "\s\[A-Z]$"
+        Dim oSrchStringFORMBerif As String = "\s[A-Z]$"
         Dim sSearch2 As Regex = New Regex(oSrchStringFORMBerif)
         Dim Matches2 As Match
         Dim oSeq0, oSeq1, oSeq2 As SylaDor.SequenceItem
@@ -1576,6 +1582,7 @@ Public Class PI_OMV_pritevel
         For Each ExistingItem In doc.SequenceItems
             If ExistingItem.InterfaceType = PWI_SequenceItemInterfaceType.pwi_sq_IAlignmentItem Then
                 bAlgExists = True
+                Exit For
             Else
                 bAlgExists = False
             End If
