@@ -113,7 +113,7 @@ L0:
         ArcCos = -Atan(douAngle / Sqrt(1 - (douAngle * douAngle))) + 1.570796326794895
     End Function
     Function Cos(ByVal dAngle As Double) As Double
-        Cos = Sqrt(1 - Math.Sin(dAngle) * Math.Sin(dAngle))
+        Cos = Math.Cos(dAngle)
     End Function
     Function VecAtAngle(ByVal oDirection As pwiCOMGeometry.IUnitVector3D, ByVal dCosine As Double) As pwiCOMGeometry.IVector3D
         Dim Vector As New PWIMATHBOXLib.Vector3D
@@ -146,7 +146,7 @@ L0:
         ' Near |x| = 1 the square root below approaches zero, so that case is caught first within
         ' EPS.
         If (Math.Abs(Math.Abs(dAngle) - 1.0) < EPS) Then
-            ASIN = 1.570796326794895
+            ASIN = 1.570796326794895 * Math.Sign(dAngle)
         Else
             ASIN = Atan((dAngle) / Sqrt((-dAngle * dAngle + 1)))
         End If
@@ -156,7 +156,7 @@ L0:
         tmp = Atan(Y / X)
 
         If X < 0.0 Then
-            tmp = (-VEC_PI) + tmp
+            If Y >= 0.0 Then tmp = VEC_PI + tmp Else tmp = (-VEC_PI) + tmp
         End If
 
         Return tmp
