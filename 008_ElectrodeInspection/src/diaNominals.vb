@@ -413,12 +413,13 @@ Partial Public Class diaNominals
         Dim oAlignment2 As SylaDor.AlignmentItem
         Dim i As Integer
         oAlignment2 = Nothing
-        ' Scans every item after position iItem and keeps overwriting the result, so it returns
-        ' the last alignment after iItem, not the next one. It returns Nothing when there is none.
+        ' Scans the items after position iItem and stops at the first alignment, so it returns
+        ' the next alignment after iItem. It returns Nothing when there is none.
         For i = iItem + 1 To oDoc.SequenceItems.Count
 
             If oDoc.SequenceItems(i).InterfaceType = SylaDor.PWI_SequenceItemInterfaceType.pwi_sq_IAlignmentItem Then
                 oAlignment2 = oDoc.SequenceItems(i)
+                Exit For
             End If
         Next
         Return oAlignment2
@@ -484,14 +485,22 @@ cont:
         ' Item() gives the position of the first alignment, and the search for the offset point
         ' starts after it.
         oAlignment2 = FindSecondAlignment(oAlignment.Item()) 'find the 2nd alignment (which is the offset)
+        If oAlignment2 Is Nothing Then
+            MessageBox.Show("No offset alignment item found.")
+            Exit Sub
+        End If
 
         Dim oMatrix As PWIMATHBOXLib.Transform 'create a new coordinate system Transform object
         oMatrix = New PWIMATHBOXLib.Transform
 
         Dim v3 As PWIMATHBOXLib.Vector3D 'create a new Vector3D object
         v3 = New PWIMATHBOXLib.Vector3D
-        ' The text boxes are converted to numbers here. An empty or non-numeric box throws at this
-        ' line.
+        ' The text boxes are converted to numbers here. An empty or non-numeric box stops the run
+        ' before the offset is applied.
+        If Not IsNumeric(txOffsetX.Text) OrElse Not IsNumeric(txOffsetY.Text) OrElse Not IsNumeric(txOffsetZ.Text) Then
+            MessageBox.Show("Invalid offset value.")
+            Exit Sub
+        End If
         v3.SetCoordinates(txOffsetX.Text, txOffsetY.Text, txOffsetZ.Text) 'our new coordinates are the one we have just placed at the txOffset texboxes
         oMatrix.CreateTranslation(v3) 'move from the current coordinates to the new ones
 
