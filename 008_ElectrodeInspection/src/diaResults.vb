@@ -286,15 +286,15 @@ Public Class diaResults
         TxtBoxFilter(e, txZ.Text)
     End Sub
 
-    Private Sub txOffsetX_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub txOffsetX_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txOffsetX.KeyPress
         TxtBoxFilter(e, txOffsetX.Text)
     End Sub
 
-    Private Sub txOffsetY_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub txOffsetY_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txOffsetY.KeyPress
         TxtBoxFilter(e, txOffsetY.Text)
     End Sub
 
-    Private Sub txOffsetZ_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub txOffsetZ_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txOffsetZ.KeyPress
         TxtBoxFilter(e, txOffsetZ.Text)
     End Sub
 
@@ -336,10 +336,12 @@ Public Class diaResults
 
         Select Case e.KeyChar
 
-            ' A period, comma, minus or Backspace is swallowed once the text holds a period or
+            Case ChrW(Keys.Back) 'Backspace is always allowed
+
+            ' A period, comma or minus is swallowed once the text holds a period or
             ' comma after its first character. InStr is 1-based, so a separator in position 1 does
             ' not block it.
-            Case ChrW(Keys.Back), "."c, ","c, "-"c 'Backspace, period, comma and minus sign
+            Case "."c, ","c, "-"c 'Period, comma and minus sign
 
                 If InStr(sTextBoxText, ".") > 1 Then
                     e.KeyChar = Nothing
@@ -377,9 +379,10 @@ Public Class diaResults
         sngY = Convert.ToDouble(txY.Text)
         sngZ = Convert.ToDouble(txZ.Text)
 
-        sngOffsetXX = Convert.ToDouble(txOffsetX.Text)
-        sngOffsetYY = Convert.ToDouble(txOffsetY.Text)
-        sngOffsetZZ = Convert.ToDouble(txOffsetZ.Text)
+        If Not Double.TryParse(txOffsetX.Text, sngOffsetXX) OrElse Not Double.TryParse(txOffsetY.Text, sngOffsetYY) OrElse Not Double.TryParse(txOffsetZ.Text, sngOffsetZZ) Then
+            MsgBox("Invalid offset")
+            Exit Sub
+        End If
 
         sngX += sngOffsetXX
         sngY += sngOffsetYY
