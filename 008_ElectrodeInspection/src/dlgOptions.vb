@@ -312,6 +312,11 @@ Public Class dlgOptions
         Dim i As Integer = 0
         Dim strLines(32) As String
 
+        If Not IsNumeric(txtAngle.Text) Then
+            MessageBox.Show(txtAngle.Text + " is not a valid angle.")
+            Exit Sub
+        End If
+
         frmElectrodeInspection.IncludeJobDetailsInExportFileName = chkJobDetailsInExportFileName.Checked
         strLines(i) = "IncludeJobDetailsInExportFileName = " & chkJobDetailsInExportFileName.Checked.ToString
         i = i + 1
@@ -367,14 +372,15 @@ Public Class dlgOptions
         i = i + 1
 
 
-        ' An existing file with a non-alignment extension only shows a message. Its slot stays
-        ' Nothing and the shared value keeps its old path.
+        ' An existing file with a non-alignment extension only shows a message. Its line and the
+        ' shared value keep the old path.
         If CheckFileExists(txtE_alignment) Then
             ' is file alignmetn file. iges or MatrixAlignment format
             If CheckFileIsAlignment(txtE_alignment.Text) Then
                 frmElectrodeInspection.E_Alignment = txtE_alignment.Text
                 strLines(i) = "E_alignment = " & txtE_alignment.Text
             Else
+                strLines(i) = "E_alignment = " & frmElectrodeInspection.E_Alignment
                 MessageBox.Show(txtE_alignment.Text + " E_Alignment is not an alignment file.")
             End If
         Else
@@ -387,6 +393,7 @@ Public Class dlgOptions
                 frmElectrodeInspection.W_Alignment = txtW_alignment.Text
                 strLines(i) = "W_alignment = " & txtW_alignment.Text
             Else
+                strLines(i) = "W_alignment = " & frmElectrodeInspection.W_Alignment
                 MessageBox.Show(txtW_alignment.Text + " is not an alignment file.")
             End If
         Else
@@ -507,8 +514,7 @@ Public Class dlgOptions
         strLines(i) = "RobotRotationAxis = " & frmElectrodeInspection.RobotRotationAxis
         i = i + 1
 
-        ' CDbl throws on text that is not a number, which ends this handler before
-        ' CreateConfigDat. Then nothing is written and the dialog stays open.
+        ' The angle text was checked as numeric at the start of this handler.
         frmElectrodeInspection.RobotRotationAngle = CDbl(txtAngle.Text)
         strLines(i) = "RobotRotationAngle = " & txtAngle.Text
         i = i + 1
@@ -588,10 +594,8 @@ Public Class dlgOptions
         Call SetInitialFolder(txtAlignmentsFolder, FolderBrowserDialog1)
 
 
-        ' The dialog result is ignored. After Cancel, SelectedPath keeps its preset value and that
-        ' path is copied into the box.
-        FolderBrowserDialog1.ShowDialog()
-        If FolderBrowserDialog1.SelectedPath <> "" Then
+        ' After Cancel the box is left as it is.
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath <> "" Then
             If System.IO.Directory.Exists(FolderBrowserDialog1.SelectedPath) Then
                 txtAlignmentsFolder.Text = FolderBrowserDialog1.SelectedPath
             Else
@@ -666,8 +670,7 @@ Public Class dlgOptions
         Call SetInitialFolder(txtOutputFolderPath, FolderBrowserDialog1)
 
 
-        FolderBrowserDialog1.ShowDialog()
-        If FolderBrowserDialog1.SelectedPath <> "" Then
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath <> "" Then
             If System.IO.Directory.Exists(FolderBrowserDialog1.SelectedPath) Then
                 txtOutputFolderPath.Text = FolderBrowserDialog1.SelectedPath
             Else
@@ -693,8 +696,7 @@ Public Class dlgOptions
         Call SetInitialFolder(txtCADFilesFolder, FolderBrowserDialog1)
 
 
-        FolderBrowserDialog1.ShowDialog()
-        If FolderBrowserDialog1.SelectedPath <> "" Then
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath <> "" Then
             If System.IO.Directory.Exists(FolderBrowserDialog1.SelectedPath) Then
                 txtCADFilesFolder.Text = FolderBrowserDialog1.SelectedPath
             Else
@@ -705,8 +707,7 @@ Public Class dlgOptions
     Private Sub btnResultsFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnResultsFolder.Click
         Call SetInitialFolder(txtResultsFolder, FolderBrowserDialog1)
 
-        FolderBrowserDialog1.ShowDialog()
-        If FolderBrowserDialog1.SelectedPath <> "" Then
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath <> "" Then
             If System.IO.Directory.Exists(FolderBrowserDialog1.SelectedPath) Then
                 txtResultsFolder.Text = FolderBrowserDialog1.SelectedPath
             Else
