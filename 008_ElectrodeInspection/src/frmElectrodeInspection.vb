@@ -94,12 +94,12 @@ Public Class frmElectrodeInspection
     Public Shared sTempDrive As String
 
     Public Sub ParseInputFile(ByVal sIF As String)
-        ' The file must hold at least two lines: the name comes after the first "=" on line one
-        ' and the pallet after the first "=" on line two. A line without "=" is taken whole.
+        ' The name comes after the first "=" on line one and the pallet after the first "=" on
+        ' line two; a file of one line sets only the name. A line without "=" is taken whole.
         Dim sLines() As String = File.ReadAllLines(sIF)
         If sLines.Count > 0 Then
             txtName.Text = Trim(Mid(sLines(0), InStr(sLines(0), "=") + 1, Len(sLines(0))))
-            txtPallet.Text = Trim(Mid(sLines(1), InStr(sLines(1), "=") + 1, Len(sLines(1))))
+            If sLines.Count > 1 Then txtPallet.Text = Trim(Mid(sLines(1), InStr(sLines(1), "=") + 1, Len(sLines(1))))
         End If
         Me.Refresh()
     End Sub
