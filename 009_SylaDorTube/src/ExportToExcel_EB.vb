@@ -21,9 +21,8 @@ Public Class ExportToExcel_EB
     End Sub
 
     Public Function CheckCell_Value(ByVal iRow As Integer, ByVal iColumn As Integer) As String
-        ' Resize counts from A1, so this is the block of iRow rows by iColumn columns, not the
-        ' single cell at that position.
-        Return oSheet.Cells.Resize(iRow, iColumn).Value2.ToString
+        ' Reads the single cell at row iRow, column iColumn.
+        Return CType(oSheet.Cells(iRow, iColumn), Excel.Range).Value2.ToString
     End Function
 
     ''' <summary>
@@ -91,7 +90,7 @@ Public Class ExportToExcel_EB
             Dim iColumn As Integer = 1        'Cols per row
 
             For Each Val As Double In s
-                rowTEMP = FormatNumber(Val, 3) & tmpStr
+                rowTEMP = FormatNumber(Val, 3, , , TriState.False) & tmpStr
                 Select Case iColumn
                     Case > 3
                         writer.WriteLine(row)
@@ -105,6 +104,7 @@ Public Class ExportToExcel_EB
             If row <> "" Then writer.WriteLine(row)
             writer.Close()
             writer = Nothing
+            Return True
         End If
     End Function
 
@@ -142,6 +142,7 @@ Public Class ExportToExcel_EB
             If row <> "" Then writer.WriteLine(row)
             writer.Close()
             writer = Nothing
+            Return True
         End If
     End Function
 
