@@ -7,13 +7,13 @@ Imports PWIMATHBOXLib
 Public Class clsPWIObjects
 
     ''' <summary>
-    ''' Text containing a lowercase "e" after the first character is parsed as scientific notation,
+    ''' Text containing an "e" or "E" after the first character is parsed as scientific notation,
     ''' so "1.5e3" gives 1500. Any text that fails to parse returns 0, which callers cannot tell
     ''' apart from a real zero.
     ''' </summary>
     Public Shared Function dblConvert(ByVal s As String) As Double
         Dim d As Double = 0
-        If InStr(s, "e") > 1 Then
+        If InStr(1, s, "e", CompareMethod.Text) > 1 Then
             ' On failure TryParse leaves d at 0, so no exception is raised here.
             Decimal.TryParse(s, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, d)
         Else
@@ -453,6 +453,7 @@ Public Class clsPWIObjects
         Dim oNewTorus As Feat_LaserScannedTorus = Nothing
 
         oNewTorus = oGroup.SequenceItems.AddGeometricItem(PWI_GeometricItemType.pwi_ent_Feat_Torus)
+        oNewTorus.Name = sName
         ' UseNominals is switched on before the nominal values are assigned.
         oNewTorus.UseNominals = True
         oNewTorus.PropertyCentre.NominalCoord.Value = oCentrePoint
@@ -511,6 +512,7 @@ Public Class clsPWIObjects
     ''' </summary>
     Public Shared Function CreateProbedTorus(oGroup As GeometricGroup, sName As String, oCentrePoint As Point3D, oNormal As UnitVector3D, dblSmallRad As Double, dblBigRad As Double, dblStartAngle As Double, dblEndAngle As Double) As Feat_Torus
         Dim oNewTorus As Feat_Torus = oGroup.SequenceItems.AddGeometricItem(PWI_GeometricItemType.pwi_ent_Feat_Torus)
+        oNewTorus.Name = sName
         oNewTorus.UseNominals = True
         oNewTorus.PropertyCentre.SetNominals(oCentrePoint.X, oCentrePoint.Y, oCentrePoint.Z)
         oNewTorus.PropertyDirection.SetNominals(oNormal.I, oNormal.J, oNormal.K)
