@@ -18,8 +18,8 @@ Friend Class clsTextFun
         If (Texte.Trim() = "") Then
             Texte = "0"
         End If
-        ' NbChr also sets FormatNumber's number of decimal places here.
-        Texte = FormatNumber(dblConvert(Texte), NbChr)
+        ' NB_Decimal sets FormatNumber's number of decimal places here.
+        Texte = FormatNumber(dblConvert(Texte), NB_Decimal)
         Dim str As String = ""
         If (NbChr <> 0) Then
             For i As Int16 = Texte.Length To NbChr - 1
