@@ -162,7 +162,7 @@ Public Class clsXmlDOM
 
         Dim oNode As Xml.XmlNode = oXml.DocumentElement.SelectSingleNode("/" & oXmlRootNodeName & "/" & Key)
         If oNode Is Nothing Then oNode = CreateXmlPath(Key)
-        If Not Value Is Nothing Then oNode.InnerText = Value
+        If Not Value Is Nothing Then oNode.InnerXml = Value
 
         SaveMe()
         Return oNode

@@ -178,6 +178,7 @@ Public Class FrmTubingTests
         StartForm()
         FillTable(Square)
         Form.TxtNomTube.Text = "T1"
+        Form.TxtCodeArticle.Text = "A&B <2>"
         DialogFile = Path.Combine(Dir, "t1.tubx")
         Form.ButSave.PerformClick()
         Assert.True(File.Exists(DialogFile))
@@ -186,6 +187,7 @@ Public Class FrmTubingTests
         Assert.Equal(0, Form.ListISO.Items.Count)
         Form.ButOpen.PerformClick()
         Assert.Equal("T1", Form.TxtNomTube.Text)
+        Assert.Equal("A&B <2>", Form.TxtCodeArticle.Text)
         Assert.Equal(4, Form.ListISO.Items.Count)
         Assert.Equal("10", Cell(Form.ListISO, 1, 7))
         Assert.Equal("", Cell(Form.ListISO, 0, 7))
