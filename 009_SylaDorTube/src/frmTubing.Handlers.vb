@@ -325,7 +325,9 @@ Partial Public Class frmTubing
 
                     Next
 
-
+                Else
+                    MsgBox(Lang_Msg_CheckInputData, MsgBoxStyle.Exclamation, Lang_Msg_Error1)
+                    Exit Sub
                 End If
 
             Catch ex As Exception

@@ -130,9 +130,14 @@ Public Class FrmTubingTests
     <Fact>
     Public Sub CreateTable_GivesRows_AndEditingARowRecomputes()
         StartForm()
-        Form.TxtDiamTube.Text = "10"
+        ' A diameter of 0 is refused with a message, and the fields stay open for a correction.
+        Form.TxtDiamTube.Text = "0"
         Form.TxtNbLongueursDroites.Text = "3"
         Form.TxtRayonConstant.Text = "10"
+        Form.ButCreerTable.PerformClick()
+        Assert.Single(Messages)
+        Assert.True(Form.ButCreerTable.Enabled)
+        Form.TxtDiamTube.Text = "10"
         Form.ButCreerTable.PerformClick()
         Assert.Equal(4, Form.ListISO.Items.Count)
         Assert.Equal("Point 4", Form.ListISO.Items(3).Text)
