@@ -102,7 +102,7 @@ Partial Public Class frmTubing
             Z3 = dblConvert(ControleList.Items.Item(n + 1).SubItems(3).Text)
             Try
                 ' On the last pass there is no fourth point. The exception path puts it at the
-                ' origin, so that pass's second bend angle and rotation are taken toward (0,0,0).
+                ' origin; that pass's second bend angle, its tangent and the rotation are zeroed below.
                 X4 = dblConvert(ControleList.Items.Item(n + 2).SubItems(1).Text)
                 Y4 = dblConvert(ControleList.Items.Item(n + 2).SubItems(2).Text)
                 Z4 = dblConvert(ControleList.Items.Item(n + 2).SubItems(3).Text)
@@ -143,12 +143,16 @@ Partial Public Class frmTubing
 
             dAngleC2 = dAngle2 / 2
             dLength2C = dCombinedRad * Tan(dAngleC2 * PI / 180)
+            If n = ControleList.Items.Count - 2 Then
+                dAngle2 = 0
+                dLength2C = 0
+            End If
 
 
             If n = 1 Then
                 ' The first straight runs from the start point with no tangent removed at its
                 ' start. The second straight loses the tangents of both bends.
-                dLength1 = dPLDistL :
+                dLength1 = dPLDistL - dLength1C :
                 dLength2 = dPLDistR - dLength2C - dLength1C
             Else
                 dLength1 = dPLDistR - dLength1C - dLength2C
@@ -172,6 +176,7 @@ Partial Public Class frmTubing
             ' The rotation sign follows the B component of the normal of the plane built from the
             ' incoming and the third direction.
             If oUV3_YBC.B > 0 Then dAngleBetweenAxis = dAngleBetweenAxis * -1
+            If n = ControleList.Items.Count - 2 Then dAngleBetweenAxis = 0
 
             dAngleOfFirstPlane = oMB.DotProduct(oPlaneL.NormalVector, oPlaneR.NormalVector)
             dAngleOfSecondPlane = oMB.DotProduct(oPlaneR.NormalVector, oPlaneL.NormalVector)
@@ -212,8 +217,8 @@ Partial Public Class frmTubing
 
     ''' <summary>
     ''' Same as CalculateYBC, but points are read from iFirstPointSubItem and results written from
-    ''' iFirstToOutput. The radius comes only from TxtRayonConstant, and if that does not parse it
-    ''' stays 0, making every tangent 0.
+    ''' iFirstToOutput. The radius comes from TxtRayonConstant, or from dBendRadius if that does
+    ''' not parse.
     ''' </summary>
     Function CalculateYBCMeas(ByVal ControleList As ListView, ByVal iFirstPointSubItem As Integer, ByVal iFirstToOutput As Integer, ByVal dBendRadius As Double) As Double(,)
         Dim dAngleBetweenAxis As Double = 0.0
@@ -277,6 +282,7 @@ Partial Public Class frmTubing
 
 
         Catch ex As Exception
+            dTempValue2 = dBendRadius
         End Try
 
         n = 0
@@ -337,10 +343,14 @@ Partial Public Class frmTubing
 
             dAngleC2 = dAngle2 / 2
             dLength2C = dTempValue2 * Tan(dAngleC2 * PI / 180)
+            If n = ControleList.Items.Count - 2 Then
+                dAngle2 = 0
+                dLength2C = 0
+            End If
 
 
             If n = 1 Then
-                dLength1 = dPLDistL :
+                dLength1 = dPLDistL - dLength1C :
                 dLength2 = dPLDistR - dLength2C - dLength1C
             Else
                 dLength1 = dPLDistR - dLength1C - dLength2C
@@ -363,6 +373,7 @@ Partial Public Class frmTubing
             dAngleBetweenAxis = oMB.AngleVector(oPlaneL.NormalVector, oPlaneR.NormalVector)
             ' Unlike CalculateYBC, the sign flip is skipped for the first two passes.
             If oUV3_YBC.B > 0 AndAlso n > 2 Then dAngleBetweenAxis = dAngleBetweenAxis * -1
+            If n = ControleList.Items.Count - 2 Then dAngleBetweenAxis = 0
 
             dAngleOfFirstPlane = oMB.DotProduct(oPlaneL.NormalVector, oPlaneR.NormalVector)
             dAngleOfSecondPlane = oMB.DotProduct(oPlaneR.NormalVector, oPlaneL.NormalVector)
