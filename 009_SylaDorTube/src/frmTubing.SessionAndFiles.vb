@@ -107,6 +107,7 @@ Partial Public Class frmTubing
         'otherwise you get errors.
 
         For Each FeaturePoint In CollFeaturePoint
+            RPSConstraintPWI = New SylaDor.RPSConstraint
             RPSConstraintPWI.LockDirection = PWI_RPSDirectionLock.pwirps_LOCK_POSITION
             RPSConstraintPWI.LockX = False
             RPSConstraintPWI.LockY = False
@@ -601,6 +602,7 @@ Partial Public Class frmTubing
 
         PtrFichier = New StreamReader(FilePath)
 
+        Try
         Do While Not PtrFichier.EndOfStream
             TextLineNb += 1
 
@@ -658,7 +660,9 @@ Partial Public Class frmTubing
             End Select
         Loop
 
-        PtrFichier.Close()
+        Finally
+            PtrFichier.Close()
+        End Try
 
         PnlCreate.Enabled = True
         TxtNbLongueursDroites.Enabled = False

@@ -209,6 +209,7 @@ namespace SylaDor
         object Add();
     }
 
+    [ComImport, Guid("5B7E2C41-8D3A-4F69-B1E0-6A2D9C4F7E13"), CoClass(typeof(RPSConstraintClass))]
     public interface RPSConstraint
     {
         Feature Feature { get; set; }

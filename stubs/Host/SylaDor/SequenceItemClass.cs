@@ -469,6 +469,16 @@ namespace SylaDor
         public object ImplicitDefinition => this;
     }
 
+    /// A point of an RPS alignment and the directions it locks; Features.Add puts it on the alignment.
+    public class RPSConstraintClass : RPSConstraint
+    {
+        public Feature Feature { get; set; }
+        public PWI_RPSDirectionLock LockDirection { get; set; }
+        public bool LockX { get; set; }
+        public bool LockY { get; set; }
+        public bool LockZ { get; set; }
+    }
+
     /// Links(i) / LinkElements: the item's numbered links. Links(i) is the link (its Feature settable);
     /// Links(i) = feature links it; Add(feature) links the next one.
     public class LinkListClass : IEnumerable
