@@ -75,7 +75,9 @@ Partial Public Class frmTubing
         Dim ii As Short
 
         ' Write data to file
-        SaveFileDialog.ShowDialog()
+        If SaveFileDialog.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+            Exit Sub
+        End If
 
         ' If filename is selected
         strFileName = SaveFileDialog.FileName
@@ -192,7 +194,12 @@ Partial Public Class frmTubing
         Next
         ' Both the bend radius and the tube diameter must be non-zero. Otherwise the list is
         ' cleared and no bend values are derived.
-        If fm(CDbl(TxtRayonConstant.Text)) <> 0 And fm(CDbl(TxtDiamTube.Text)) <> 0 Then
+        Dim bRadDiamOk As Boolean = False
+        Try
+            bRadDiamOk = fm(CDbl(TxtRayonConstant.Text)) <> 0 And fm(CDbl(TxtDiamTube.Text)) <> 0
+        Catch
+        End Try
+        If bRadDiamOk Then
             CalculateCombinedRad()
         Else
             MessageBox.Show(" TUBE Diameter and Bend Radius needed...")
@@ -397,6 +404,7 @@ Partial Public Class frmTubing
         If TxtRayonConstant.Text = "" Then
             Try
                 TxtRayonConstant.Text = InputBox("Bend radius?")
+                dBendRad = dblConvert(TxtRayonConstant.Text)
             Catch
             End Try
         End If
