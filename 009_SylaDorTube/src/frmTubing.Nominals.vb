@@ -71,7 +71,7 @@ Partial Public Class frmTubing
                         CylItm_Scanned = oFeat
                         bCylinderFound = True
 
-                        sCylinderNames.Add(CylItm_Scanned)
+                        sCylinderNames.Add(CylItm_Scanned.Name)
 
                         If (CylItm_Scanned.UseNominals = False) Then
                             CylItm_Scanned.UseNominals = True
@@ -255,10 +255,10 @@ Partial Public Class frmTubing
                     DOC.ActiveItem = oFeat
 
                     ' Check if it's a Point or Feat
-                    If oSeqItem.InterfaceType = SylaDor.PWI_SequenceItemInterfaceType.pwi_sq_IGeometricItem Then
+                    If oFeat.InterfaceType = SylaDor.PWI_SequenceItemInterfaceType.pwi_sq_IGeometricItem Then
 
                         ' Get the state of the item
-                        Dim oMeasureState As PWI_MeasureState = oSeqItem.MeasureState(DOC.ActiveMeasure)
+                        Dim oMeasureState As PWI_MeasureState = oFeat.MeasureState(DOC.ActiveMeasure)
 
                         ' Nominals are set up for original or destructed items
                         Dim oStateSpecialCase As PWI_MeasureState = PWI_MeasureState.pwi_meas_Destructed
@@ -273,7 +273,7 @@ Partial Public Class frmTubing
 
                                 'Then download the nominals
 
-                                oSeqItem.SetupNominalsFromMeasure(DOC.ActiveMeasure)
+                                oFeat.SetupNominalsFromMeasure(DOC.ActiveMeasure)
 
                         End Select
 
