@@ -19,13 +19,13 @@ Partial Public Class frmTubing
     End Sub
 
     ''' <summary>
-    ''' Text with "e" after the first character goes to Decimal.TryParse; all other text goes to
+    ''' Text with "e" or "E" after the first character goes to Decimal.TryParse; all other text goes to
     ''' Convert.ToDecimal in the current culture. Unparsable text yields 0 on either path.
     ''' </summary>
     Function dblConvert(ByVal s As String) As Double
         Dim d As Double = 0
-        If InStr(s, "e") > 1 Then
-            Call Decimal.TryParse(s, d)
+        If InStr(1, s, "e", CompareMethod.Text) > 1 Then
+            Call Decimal.TryParse(s, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.CurrentCulture, d)
         Else
             Try
                 d = Convert.ToDecimal(s, System.Globalization.CultureInfo.CurrentCulture)
@@ -36,7 +36,7 @@ Partial Public Class frmTubing
         Return d
     End Function
 
-    Private Sub DislpayValueText(ByVal sText As String, ByVal dValue As Double)
+    Private Sub DislpayValueText(ByRef sText As String, ByVal dValue As Double)
         sText = FormatNumber(dValue, iNumberOfDigits)
     End Sub
 
