@@ -60,7 +60,7 @@ Module modPWILibrary
         ' The caller gets the final vX through its ByRef argument.
         tmpV = New structVector
         tmpV.Vector1 = vX
-        tmpV.Vector1 = vY
+        tmpV.Vector2 = vY
         Return tmpV
     End Function
 
