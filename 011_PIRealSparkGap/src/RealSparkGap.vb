@@ -105,7 +105,9 @@ Partial Public Class RealSparkGap
         ' The result file is overwritten. Template lines with no placeholder are copied unchanged,
         ' and each placeholder is replaced everywhere on its line.
         Dim s As StreamWriter = New StreamWriter(sResultFile)
-        Dim f As StreamReader = New StreamReader(sTemplateFile)
+        Dim f As StreamReader = Nothing
+        Try
+        f = New StreamReader(sTemplateFile)
         While Not f.EndOfStream
             Dim sRecord As String
             sRecord = f.ReadLine
@@ -124,8 +126,10 @@ Partial Public Class RealSparkGap
             If InStr(sRecord, "<offsetZ>") > 0 Then sRecord = sRecord.Replace("<offsetZ>", sZOffset)
             s.WriteLine(sRecord)
         End While
-        f.Close()
-        s.Close()
+        Finally
+            If f IsNot Nothing Then f.Close()
+            s.Close()
+        End Try
     End Sub
 
     Public Sub ExportPartResults()
@@ -177,10 +181,13 @@ Partial Public Class RealSparkGap
         'chuck(4C)
         Dim sLine As String
         Dim iSwitch As Integer = 0
+        Dim file As System.IO.StreamReader = Nothing
+        Dim SR As System.IO.StreamWriter = Nothing
+        Dim ST As System.IO.StreamWriter = Nothing
         Try
-            Dim file As System.IO.StreamReader = New System.IO.StreamReader(System.IO.Path.Combine(OutputFolder, "Zero_location.txt"))
-            Dim SR As System.IO.StreamWriter = New System.IO.StreamWriter(System.IO.Path.Combine(OutputFolder, "Zero_locationR.mat"))
-            Dim ST As System.IO.StreamWriter = New System.IO.StreamWriter(System.IO.Path.Combine(OutputFolder, "Zero_locationT.mat"))
+            file = New System.IO.StreamReader(System.IO.Path.Combine(OutputFolder, "Zero_location.txt"))
+            SR = New System.IO.StreamWriter(System.IO.Path.Combine(OutputFolder, "Zero_locationR.mat"))
+            ST = New System.IO.StreamWriter(System.IO.Path.Combine(OutputFolder, "Zero_locationT.mat"))
 
             While Not file.EndOfStream
                 sLine = file.ReadLine
@@ -222,6 +229,10 @@ Partial Public Class RealSparkGap
             GC.Collect()
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+        Finally
+            If SR IsNot Nothing Then SR.Close()
+            If ST IsNot Nothing Then ST.Close()
+            If file IsNot Nothing Then file.Close()
         End Try
     End Sub
     ''' <summary>
@@ -320,7 +331,7 @@ Partial Public Class RealSparkGap
                 ' Asks for the chuck folder only when the config gave an empty value. Cancelling
                 ' the box leaves it empty.
                 If ChuckAlignmentsFolder = "" Then
-                    ChuckAlignmentsFolder = InputBox("Enter path to CHUCK alignments folder.", "D:\CHUCK_Alignments")
+                    ChuckAlignmentsFolder = InputBox("Enter path to CHUCK alignments folder.", DefaultResponse:="D:\CHUCK_Alignments")
                 End If
 
             Catch ex As Exception
