@@ -671,10 +671,10 @@ Public Class Form1
                         lineIn = Replace(lineIn, "<Zd(" & iTipNumber & ")>", sZd)
                     End If
                     If InStr(lineIn, "<Xeccf(" & iTipNumber & ")>") > 0 Then
-                        lineIn = Replace(lineIn, "<Xeccf(" & iTipNumber & ")>", FormatNumber(dParameters(5, iTipNumber - 1), 4))
+                        lineIn = Replace(lineIn, "<Xeccf(" & iTipNumber & ")>", Replace(FormatNumber(dParameters(5, iTipNumber - 1), 4), ",", "."))
                     End If
                     If InStr(lineIn, "<Yeccf(" & iTipNumber & ")>") > 0 Then
-                        lineIn = Replace(lineIn, "<Yeccf(" & iTipNumber & ")>", FormatNumber(dParameters(6, iTipNumber - 1), 4))
+                        lineIn = Replace(lineIn, "<Yeccf(" & iTipNumber & ")>", Replace(FormatNumber(dParameters(6, iTipNumber - 1), 4), ",", "."))
                     End If
                 Else
                     If InStr(lineIn, "<Xecc>") > 0 Then
@@ -690,10 +690,10 @@ Public Class Form1
                         lineIn = Replace(lineIn, "<Zd>", sZd)
                     End If
                     If InStr(lineIn, "<Xeccf>") > 0 Then
-                        lineIn = Replace(lineIn, "<Xeccf>", FormatNumber(dParameters(5, iTipNumber - 1), 4))
+                        lineIn = Replace(lineIn, "<Xeccf>", Replace(FormatNumber(dParameters(5, iTipNumber - 1), 4), ",", "."))
                     End If
                     If InStr(lineIn, "<Yeccf>") > 0 Then
-                        lineIn = Replace(lineIn, "<Yeccf>", FormatNumber(dParameters(6, iTipNumber - 1), 4))
+                        lineIn = Replace(lineIn, "<Yeccf>", Replace(FormatNumber(dParameters(6, iTipNumber - 1), 4), ",", "."))
                     End If
                 End If
 
