@@ -204,10 +204,13 @@ Public Class PIConnector
                 form2.ShowDialog()
 
                 oPath.strPartPath = form2.txtPartPath.Text
-            End If
+                If Not .FileExists(oPath.strPartPath) Then
+                    Exit Sub
+                End If
 
-            NcFile = .GetFile(oPath.strPartPath)
-            NcFile = NcFile.OpenAsTextStream(1, -2)
+                NcFile = .GetFile(oPath.strPartPath)
+                NcFile = NcFile.OpenAsTextStream(1, -2)
+            End If
 
             ' An empty unit falls through to inches further down.
             strProgUnit = "" 'Sets progUnit to default.
