@@ -43,10 +43,10 @@ Public Class frmFeatGen
         Dim how_many As Integer
         Dim wht As String = ""
 
-        ' An empty box or exactly "0" returns silently. Otherwise the text is converted implicitly
-        ' to Integer.
+        ' An empty box or exactly "0" returns silently. Otherwise the text is parsed as an
+        ' Integer, and text that does not parse returns silently too.
         If txtNumberOf.Text <> "" And txtNumberOf.Text <> "0" Then
-            how_many = txtNumberOf.Text
+            If Not Integer.TryParse(txtNumberOf.Text, how_many) Then Exit Sub
         Else
             Exit Sub
         End If
