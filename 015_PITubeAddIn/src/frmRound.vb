@@ -38,7 +38,7 @@ Public Class frmRound
         End If
         Dim SelItems As SequenceItem = PWI1.ActiveDocument.ActiveItem
         Dim NumCir, NumSLt As Integer
-        NumStr = CInt(txtNoStraights.Text)
+        NumStr = If(txtNoStraights.Text = "", 0, CInt(txtNoStraights.Text))
         Dim grp As SequenceGroup = PWI1.ActiveDocument.SequenceItems.AddGroup(PWI_GroupType.pwi_grp_GeometricGroup)
             grp.Name = "Tube Geometry"
         Dim PrevCyl As Feat_Cylinder
@@ -154,7 +154,7 @@ Public Class frmRound
                     End If
 
             End Select
-        NumCir = CInt(txtNoCirs.Text)
+        NumCir = If(txtNoCirs.Text = "", 0, CInt(txtNoCirs.Text))
             ' Each circle gets its own probed plane, added just before it and used as its
             ' reference. A count of 0 skips the loop.
             For i As Integer = 1 To NumCir
@@ -166,7 +166,7 @@ Public Class frmRound
                 PrCir_1.Name = "Circle-" & i
             PrCir_1.ReferencePlane.Feature = C_Plane_1.FeaturePlane
             Next
-        NumSLt = CInt(txtNoSlts.Text)
+        NumSLt = If(txtNoSlts.Text = "", 0, CInt(txtNoSlts.Text))
             ' Slots follow the same plane-then-feature pattern as circles.
             For i As Integer = 1 To NumSLt
                 Dim S_Plane_1 As IPlane_ProbedItem
