@@ -92,7 +92,7 @@ Public Class PIConnector
         objBar = PWI.CommandBars.Item("Bar Code Add-In")
 
         If (objBar.Controls.Count <> 0) Then
-            For cntr As Integer = objBar.Controls.Count To 0 Step -1
+            For cntr As Integer = objBar.Controls.Count To 1 Step -1
                 ' A failed delete is ignored so the remaining controls and the toolbar itself are
                 ' still removed.
                 Try
