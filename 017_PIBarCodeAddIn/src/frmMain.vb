@@ -84,15 +84,15 @@ Public Class frmMain
         Dim sReplace, sNewLabel, sStart As String
         Dim iStart As Integer
 
-        MessageBox.Show(lblPartPath.Text)
-
         sStart = lblPartPath.Text
         If sStart.Length >= 37 + 3 Then
             sReplace = sStart.Substring(0, 3)
             iStart = sStart.IndexOf("\", sStart.Length - 37)
-            sNewLabel = sStart.Substring(iStart, sStart.Length - iStart)
+            If iStart >= 0 Then
+                sNewLabel = sStart.Substring(iStart, sStart.Length - iStart)
 
-            lblPartPath.Text = sReplace + sNewLabel
+                lblPartPath.Text = sReplace + sNewLabel
+            End If
         End If
 
     End Sub
