@@ -150,14 +150,14 @@ Public Class Form1
 
     End Sub
     ''' <summary>
-    ''' A string with "e" after its first character goes to Decimal.TryParse in the current culture.
+    ''' A string with "e" or "E" after its first character goes to Decimal.TryParse in the current culture, exponent allowed.
     ''' Anything else is parsed with the invariant culture. A failed parse returns 0, e.g. "abc"
     ''' gives 0 and "0.2" gives 0.2.
     ''' </summary>
     Public Function dblConvert(ByVal s As String) As Double
         ' from VB6
-        If InStr(s, "e") > 1 Then
-            Decimal.TryParse(s, dblConvert)
+        If InStr(1, s, "e", CompareMethod.Text) > 1 Then
+            Decimal.TryParse(s, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.CurrentCulture, dblConvert)
         Else
             Try
                 dblConvert = Convert.ToDecimal(s, System.Globalization.CultureInfo.InvariantCulture)
