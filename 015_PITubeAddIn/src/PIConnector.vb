@@ -130,7 +130,7 @@ Public Class PIConnector
         If ToolBar.Controls.Count <> 0 Then
             ' Each delete is in its own Try, so one failing item does not stop the rest from being
             ' removed.
-            For i As Integer = ToolBar.Controls.Count To 0 Step -1
+            For i As Integer = ToolBar.Controls.Count To 1 Step -1
                 Try
                     ToolBar.Controls.Item(i).Delete()
                 Catch

@@ -111,7 +111,7 @@ namespace LearnRetracePoints
             {
                 // Errors from deleting individual controls are swallowed so the loop and the
                 // toolbar removal still run.
-                for (int num = bar.Controls.Count; num >= 0; num += -1)
+                for (int num = bar.Controls.Count; num >= 1; num += -1)
                 {
                     try
                     {
