@@ -130,7 +130,7 @@ Public Class PIConnector
         If ToolBar.Controls.Count <> 0 Then
             ' Each delete is in its own Try, so one failing item does not stop the rest from being
             ' removed.
-            For i As Integer = ToolBar.Controls.Count To 0 Step -1
+            For i As Integer = ToolBar.Controls.Count To 1 Step -1
                 Try
                     ToolBar.Controls.Item(i).Delete()
                 Catch
@@ -204,10 +204,13 @@ Public Class PIConnector
                 form2.ShowDialog()
 
                 oPath.strPartPath = form2.txtPartPath.Text
-            End If
+                If Not .FileExists(oPath.strPartPath) Then
+                    Exit Sub
+                End If
 
-            NcFile = .GetFile(oPath.strPartPath)
-            NcFile = NcFile.OpenAsTextStream(1, -2)
+                NcFile = .GetFile(oPath.strPartPath)
+                NcFile = NcFile.OpenAsTextStream(1, -2)
+            End If
 
             ' An empty unit falls through to inches further down.
             strProgUnit = "" 'Sets progUnit to default.

@@ -130,9 +130,14 @@ Public Class FrmTubingTests
     <Fact>
     Public Sub CreateTable_GivesRows_AndEditingARowRecomputes()
         StartForm()
-        Form.TxtDiamTube.Text = "10"
+        ' A diameter of 0 is refused with a message, and the fields stay open for a correction.
+        Form.TxtDiamTube.Text = "0"
         Form.TxtNbLongueursDroites.Text = "3"
         Form.TxtRayonConstant.Text = "10"
+        Form.ButCreerTable.PerformClick()
+        Assert.Single(Messages)
+        Assert.True(Form.ButCreerTable.Enabled)
+        Form.TxtDiamTube.Text = "10"
         Form.ButCreerTable.PerformClick()
         Assert.Equal(4, Form.ListISO.Items.Count)
         Assert.Equal("Point 4", Form.ListISO.Items(3).Text)
@@ -178,6 +183,7 @@ Public Class FrmTubingTests
         StartForm()
         FillTable(Square)
         Form.TxtNomTube.Text = "T1"
+        Form.TxtCodeArticle.Text = "A&B <2>"
         DialogFile = Path.Combine(Dir, "t1.tubx")
         Form.ButSave.PerformClick()
         Assert.True(File.Exists(DialogFile))
@@ -186,6 +192,7 @@ Public Class FrmTubingTests
         Assert.Equal(0, Form.ListISO.Items.Count)
         Form.ButOpen.PerformClick()
         Assert.Equal("T1", Form.TxtNomTube.Text)
+        Assert.Equal("A&B <2>", Form.TxtCodeArticle.Text)
         Assert.Equal(4, Form.ListISO.Items.Count)
         Assert.Equal("10", Cell(Form.ListISO, 1, 7))
         Assert.Equal("", Cell(Form.ListISO, 0, 7))
