@@ -994,7 +994,7 @@ Public Class Form1
         'This function looks at the referenced SylaDor Feat_Sphere item and extracts the
         ' Stylus tip diameter from this item
         'Returns the stylus tip diameter in whatever units are native to the SylaDor document
-        Const pwi_units_Metric = 0
+        Const pwi_units_Inches = 0
         Dim sProbeDiameter As Object
 
         doc = pi.ActiveDocument ' Refresh the document pointer to avoid a processing delay exporting the output template to the file system
@@ -1013,8 +1013,8 @@ Public Class Form1
 
         sProbeDiameter = sProbeInfo(1)
 
-        ' For metric documents the value is divided by 25.4, e.g. 6.0 becomes about 0.2362.
-        If iUnits = pwi_units_Metric Then sProbeDiameter = sProbeDiameter / 25.4
+        ' For inch documents the value is divided by 25.4, e.g. 6.0 becomes about 0.2362.
+        If iUnits = pwi_units_Inches Then sProbeDiameter = sProbeDiameter / 25.4
 
         oCurrentSphere = Nothing
 

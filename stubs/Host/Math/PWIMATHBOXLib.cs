@@ -8,8 +8,8 @@ using System.Runtime.InteropServices;
 namespace PWIMATHBOXLib
 {
     /// <summary>
-    /// Document units. 0 is inches: 008 and 015 read 0 as inch, and 015 writes 1 for millimetres (012 names
-    /// its 0 "Metric" but converts millimetres to inches there); 013 spells the inch value PWI_UNIT_INCH.
+    /// Document units. 0 is inches: 008, 012 and 015 read 0 as inch, and 015 writes 1 for millimetres; 013
+    /// spells the inch value PWI_UNIT_INCH.
     /// </summary>
     public enum PWI_Units
     {
