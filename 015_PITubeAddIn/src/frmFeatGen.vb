@@ -106,8 +106,8 @@ Public Class frmFeatGen
             End If
 
         Else
-            ' The shared group is made once, named "Generated Features", and reused by every later
-            ' same-group build.
+            ' The features join the group of the last build. Only when there is none yet is a group
+            ' made, named "Generated Features".
             If grp Is Nothing Then
                 grp = PWI.ActiveDocument.SequenceItems.AddGroup(PWI_GroupType.pwi_grp_GeometricGroup)
                 grp.Name = "Generated Features"
