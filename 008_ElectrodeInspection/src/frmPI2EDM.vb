@@ -50,18 +50,11 @@ Public Class frmPI2EDM
         Dim oldImg As Image
         Array.Clear(sImages, 0, sImages.Length)
         Array.Clear(sPWI, 0, sPWI.Length)
-        oldImg = Command1.Image
-        Command1.Image = Nothing
-        If oldImg IsNot Nothing Then oldImg.Dispose()
-        oldImg = Command2.Image
-        Command2.Image = Nothing
-        If oldImg IsNot Nothing Then oldImg.Dispose()
-        oldImg = Command3.Image
-        Command3.Image = Nothing
-        If oldImg IsNot Nothing Then oldImg.Dispose()
-        oldImg = Command4.Image
-        Command4.Image = Nothing
-        If oldImg IsNot Nothing Then oldImg.Dispose()
+        For Each oButton As Button In {Command1, Command2, Command3, Command4}
+            oldImg = oButton.Image
+            oButton.Image = Nothing
+            If oldImg IsNot Nothing Then oldImg.Dispose()
+        Next
         If Directory.Exists(sPath) Then
             sFiles = Directory.GetFiles(sPath.Replace("\", Path.DirectorySeparatorChar))
         Else
