@@ -655,6 +655,8 @@ Public Class Form1
                 Dim sXRe = Replace(FormatNumber(dParameters(2, iTipNumber - 1), 4), ",", ".")
                 Dim sZd As String
                 sZd = Replace(FormatNumber(dParameters(3, iTipNumber - 1), 4), ",", ".")
+                Dim sXEccf = Replace(FormatNumber(dParameters(5, iTipNumber - 1), 4), ",", ".")
+                Dim sYEccf = Replace(FormatNumber(dParameters(6, iTipNumber - 1), 4), ",", ".")
                 ' Multi-tip templates use indexed placeholders such as <Xecc(2)>; single-tip
                 ' templates use the plain form <Xecc>.
                 If iTips > 1 Then
@@ -671,10 +673,10 @@ Public Class Form1
                         lineIn = Replace(lineIn, "<Zd(" & iTipNumber & ")>", sZd)
                     End If
                     If InStr(lineIn, "<Xeccf(" & iTipNumber & ")>") > 0 Then
-                        lineIn = Replace(lineIn, "<Xeccf(" & iTipNumber & ")>", Replace(FormatNumber(dParameters(5, iTipNumber - 1), 4), ",", "."))
+                        lineIn = Replace(lineIn, "<Xeccf(" & iTipNumber & ")>", sXEccf)
                     End If
                     If InStr(lineIn, "<Yeccf(" & iTipNumber & ")>") > 0 Then
-                        lineIn = Replace(lineIn, "<Yeccf(" & iTipNumber & ")>", Replace(FormatNumber(dParameters(6, iTipNumber - 1), 4), ",", "."))
+                        lineIn = Replace(lineIn, "<Yeccf(" & iTipNumber & ")>", sYEccf)
                     End If
                 Else
                     If InStr(lineIn, "<Xecc>") > 0 Then
@@ -690,10 +692,10 @@ Public Class Form1
                         lineIn = Replace(lineIn, "<Zd>", sZd)
                     End If
                     If InStr(lineIn, "<Xeccf>") > 0 Then
-                        lineIn = Replace(lineIn, "<Xeccf>", Replace(FormatNumber(dParameters(5, iTipNumber - 1), 4), ",", "."))
+                        lineIn = Replace(lineIn, "<Xeccf>", sXEccf)
                     End If
                     If InStr(lineIn, "<Yeccf>") > 0 Then
-                        lineIn = Replace(lineIn, "<Yeccf>", Replace(FormatNumber(dParameters(6, iTipNumber - 1), 4), ",", "."))
+                        lineIn = Replace(lineIn, "<Yeccf>", sYEccf)
                     End If
                 End If
 
