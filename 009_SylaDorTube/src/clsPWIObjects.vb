@@ -452,7 +452,7 @@ Public Class clsPWIObjects
     Public Shared Function CreateLaserScannedTorus(oGroup As GeometricGroup, sName As String, oCentrePoint As Point3D, oNormal As UnitVector3D, dblSmallRad As Double, dblBigRad As Double, dblStartAngle As Double, dblEndAngle As Double) As Feat_LaserScannedTorus
         Dim oNewTorus As Feat_LaserScannedTorus = Nothing
 
-        oNewTorus = oGroup.SequenceItems.AddGeometricItem(PWI_GeometricItemType.pwi_ent_Feat_Torus)
+        oNewTorus = oGroup.SequenceItems.AddGeometricItem(PWI_GeometricItemType.pwi_ent_LaserScannedTorus)
         oNewTorus.Name = sName
         ' UseNominals is switched on before the nominal values are assigned.
         oNewTorus.UseNominals = True
