@@ -221,10 +221,12 @@ Public Class CopyItems
             ' Checked before the document is touched, so an older host makes no changes.
             If pi.YearNumber < iMinimumSylaDorVersion Then
                 System.Windows.Forms.MessageBox.Show("This application runs with SylaDor " & iMinimumSylaDorVersion & " or later", "Version Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Me.Show()
                 Return
             End If
             If pi.ActiveDocument Is Nothing Then
                 MessageBox.Show("No document, nothing to copy.")
+                Me.Show()
                 Exit Sub
             End If
             ' 1st = active doc
@@ -232,9 +234,14 @@ Public Class CopyItems
             ' 2nd = active selected entities
             Dim col As New Collection
             Dim oSeqItem As SylaDor.SequenceItem = Nothing
-            ' Each selected name is looked up again in the document's top-level items.
+            ' Each selected name is looked up again where BuildList listed it: in the active group,
+            ' or else in the document's top-level items.
             For Each itmText As String In ListBox1.SelectedItems
-                oSeqItem = doc.SequenceItems.Item(itmText)
+                If doc.ActiveGroup Is Nothing Then
+                    oSeqItem = doc.SequenceItems.Item(itmText)
+                Else
+                    oSeqItem = doc.ActiveGroup.SequenceItems.Item(itmText)
+                End If
                 col.Add(oSeqItem)
             Next
             If Not col.Count = 0 Then
@@ -249,6 +256,7 @@ Public Class CopyItems
                 Catch
                     MessageBox.Show("Type in a valid value.")
                     Text3.Text = "0.0"
+                    Me.Show()
                     Exit Sub
                 End Try
 
@@ -270,8 +278,10 @@ Public Class CopyItems
                         Dim dblDeltaA As Double = i * dblA
                         If dblX <> 0 Or dblY <> 0 Or dblZ <> 0 Then
                             Call oPoint.SetCoordinates(dblX, dblY, dblZ)
+                        Else
+                            Call oPoint.SetCoordinates(0, 0, 0)
                         End If
-                        If oSeqItem Is Nothing Then MessageBox.Show("Select an item or check 'All Items'") : Exit Sub
+                        If oSeqItem Is Nothing Then MessageBox.Show("Select an item or check 'All Items'") : Me.Show() : Exit Sub
                         mat = BuildTransform(oPoint, dblDeltaA, oSeqItem, True)
                         Select Case oSeqItem.ItemType
                             Case SylaDor.PWI_EntityItemType.pwi_ent_IntermediateProbePath_, PWI_EntityItemType.pwi_ent_MultiaxisConfiguration_, PWI_EntityItemType.pwi_ent_CollisionFreeLink_
@@ -361,8 +371,8 @@ Public Class CopyItems
                     Next
                 Next
                 Me.CheckBox1.Checked = False
-                Me.Show()
             End If
+            Me.Show()
 
         End Sub
 

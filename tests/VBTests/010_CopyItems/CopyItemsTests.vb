@@ -80,4 +80,40 @@ Public Class CopyItemsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Copy_WithAGroupActive_CopiesTheListedMemberOfThatGroup()
+        Dim sFolder As String = SmallHost.NewTestFolder()
+        Dim oDoc As SylaDor.Document = SmallHost.OpenDocument(sFolder, "measure ""Measure 1""",
+            "group pwi_grp_GeometricGroup_ ""Group 1""", "item pwi_ent_IntermediateProbePath_ ""Path 2""", "  move 20 0 0", "end")
+        oDoc.ActiveGroup = oDoc.SequenceItems("Group 1")
+        Dim frm As CopyItems.CopyItems = Nothing
+        Assert.Empty(SmallHost.ClosingDialogs(Sub() frm = Copy({"Path 2"}, "Translation", "1", "10", "0")))
+        Try
+            Assert.Equal(30.0, CType(oDoc.SequenceItems("Group 1").SequenceItems("Path 2-1").CNCProbePath, PROBEPATHLIB.ProbePath).Item(1).X, 6)
+        Finally
+            frm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Copy_AgainWithNoOffset_LeavesTheCopyInPlace_AndAFailedCopyShowsTheFormAgain()
+        Dim oDoc As SylaDor.Document = Doc(SmallHost.NewTestFolder())
+        Dim frm As CopyItems.CopyItems = Copy({"Path 1"}, "Translation", "1", "10", "0")
+        Try
+            frm.ListBox1.SelectedItems.Clear()
+            frm.ListBox1.SelectedItems.Add("Head 1")
+            frm.Text1_0.Text = "0"
+            frm.Command1.PerformClick()
+            Assert.Equal(20.0, oDoc.SequenceItems("Head 1-1").ParameterPoint.Point.X, 6)
+            frm.Text3.Text = "x"
+            Assert.Equal({"Type in a valid value."}, SmallHost.ClosingDialogs(Sub() frm.Command1.PerformClick()))
+            Assert.True(frm.Visible)
+            frm.ListBox1.SelectedItems.Clear()
+            frm.Command1.PerformClick()
+            Assert.True(frm.Visible)
+        Finally
+            frm.Dispose()
+        End Try
+    End Sub
+
 End Class
