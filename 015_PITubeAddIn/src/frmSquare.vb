@@ -38,15 +38,15 @@ Public Class frmSquare
         Else
             MeasUnits = PWI_Units.units_INCHES
         End If
-        If txtNoStraights.Text = "" Then
+        If Not IsNumeric(txtNoStraights.Text) Then
             MsgBox("Enter the Number of Staights to Make", MsgBoxStyle.Exclamation)
             Exit Sub
         Else
-            ' The text is converted to Integer implicitly, so non-numeric text raises an
-            ' InvalidCastException here.
+            ' Empty or non-numeric text was turned back above, so the implicit conversion to
+            ' Integer does not throw here.
             NoStraights = txtNoStraights.Text
         End If
-        If txtDim1.Text = "" Then
+        If Not IsNumeric(txtDim1.Text) Then
             MsgBox("Enter the dimensions of the tube", MsgBoxStyle.Exclamation)
             Exit Sub
         Else
@@ -55,7 +55,7 @@ Public Class frmSquare
             ' lands midway across the tube.
             SmDim = -CSng(txtDim1.Text) / 2
         End If
-        If txtDim2.Text = "" Then
+        If Not IsNumeric(txtDim2.Text) Then
             MsgBox("Enter the dimensions of the tube", MsgBoxStyle.Exclamation)
             Exit Sub
         Else

@@ -142,13 +142,23 @@ Public Class PITubeAddInTests
         Dim doc As Document = app.Documents.Add()
         Connected()
 
+        Dim sBox As String = Nothing
         WhileShown(Sub() AddInHost.Press("SquareTube"), Sub(f)
+                                                            If f.GetType().Name = "MessageBoxForm" Then
+                                                                sBox = Message(f)
+                                                                Press(f, "OK")
+                                                                Return
+                                                            End If
                                                             Ctl(Of TextBox)(f, "txtNoStraights").Text = "3"
-                                                            Ctl(Of TextBox)(f, "txtDim1").Text = "30"
+                                                            ' A size that is not a number is turned back with the message, and the form stays.
+                                                            Ctl(Of TextBox)(f, "txtDim1").Text = "3O"
                                                             Ctl(Of TextBox)(f, "txtDim2").Text = "50"
                                                             Ctl(Of RadioButton)(f, "optMetric").Checked = True
                                                             Press(f, "cmdBuildIt")
+                                                            Ctl(Of TextBox)(f, "txtDim1").Text = "30"
+                                                            Press(f, "cmdBuildIt")
                                                         End Sub)
+        Assert.Equal("Enter the dimensions of the tube", sBox)
 
         Dim grp As Object = doc.SequenceItems(1)
         Assert.Equal(-25.0, CDbl(grp.SequenceItems("S1-CL1").ParameterDistance.Value))
