@@ -745,6 +745,8 @@ Public Class frmMain_PWIOnly
         aFiles = Nothing
         Dim sPWIName As String = ""
         Dim sDGKFiles() As String
+        ' A folder that unzip could not fill (a damaged archive) is reported by the Catch below.
+        Try
         sDGKFiles = IO.Directory.GetFiles(sAllFilesInExtractedFolder, "*.DGK", SearchOption.AllDirectories)
 
         Dim sPWIFiles() As String = IO.Directory.GetFiles(sAllFilesInExtractedFolder, "*.pwi", SearchOption.AllDirectories)
@@ -753,7 +755,6 @@ Public Class frmMain_PWIOnly
         Dim s1 As String = ""
         Dim s2 As String = ""
 
-        Try
             Directory.SetCurrentDirectory(sAllFilesInExtractedFolder)
             Dim sr As StreamReader = New StreamReader(sAllFilesInExtractedFolder & "\contents.txt", Me.enc, False, 1024)
 
@@ -1062,7 +1063,7 @@ Public Class frmMain_PWIOnly
                     End If
                 Else
 
-                    MessageBox.Show(Create_Best_Fit, Best_Fit, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                    If MessageBox.Show(Create_Best_Fit, Best_Fit, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then flgReturn = piObject.CreateBestFit(BFItems)
                     If frmElectrodeInspection.CreatePWIandRun = True Then
 
                         If (MessageBox.Show(have_you_run_the_probepaths & "?", "Electrode Wizard - Inspection", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.No) Then
@@ -1685,6 +1686,8 @@ HereWeAre:
                 lblPWIFile.Text = ""
                 lblPWIFile.Visible = True
                 Me.Refresh()
+                ' Clearing the list (page 1 again) raises this with nothing selected.
+                If sender.SelectedItem Is Nothing Then Exit Sub
                 str = sender.SelectedItem.ToString
 
                 If dictPWIFiles.ContainsKey(str) Then

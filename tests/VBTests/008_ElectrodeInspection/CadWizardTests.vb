@@ -131,6 +131,36 @@ Public Class CadWizardTests
     End Sub
 
     <Fact>
+    Public Sub TrodePages_BestFitNotAutomatic_IsCreatedWhenTheUserSaysYes()
+        Dim lines As String() = WizardConfig()
+        lines(Array.FindIndex(lines, Function(l) l.StartsWith("BestFitAuto"))) = "BestFitAuto = 0"
+        WithConfig(lines,
+            Sub()
+                Dim frm As frmMain_PWIOnly = Wizard()
+                Browse(frm, WriteTrode())
+                frm.CheckedListBox1.SelectedIndex = 0
+                frm.btnNext.PerformClick()
+                frm.CheckedListBox1.SelectedIndex = 0
+                frm.btnNext.PerformClick()
+                AddIns.WhileShown(Sub() frm.btnNext.PerformClick(), Sub(f) AddIns.Press(f, "Yes"))
+                Dim doc As SylaDor.Document = New SylaDor.Application().ActiveDocument
+                Assert.True(doc.SequenceItems.Cast(Of SylaDor.SequenceItem).Any(Function(i) i.ItemType = SylaDor.PWI_EntityItemType.pwi_ent_BestFit_))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TrodeList_ADamagedArchiveIsReported()
+        WithConfig(WizardConfig(),
+            Sub()
+                Dim frm As frmMain_PWIOnly = Wizard()
+                Dim sBad As String = Path.Combine(m_Folder, Guid.NewGuid().ToString("N") & ".trode")
+                File.WriteAllText(sBad, "not a zip")
+                Assert.Equal(1, ClosingMessageBoxes(Sub() Browse(frm, sBad)))
+                Assert.Equal(0, frm.CheckedListBox1.Items.Count)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MeasureAndSave_Page5SavesTheMeasuredSessionLimitsAndCad()
         WithConfig(WizardConfig(),
             Sub()
