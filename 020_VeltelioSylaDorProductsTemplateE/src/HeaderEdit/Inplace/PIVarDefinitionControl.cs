@@ -248,6 +248,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                 }
                 if (row_idx == m_report_variables.VarTable.Rows.Count)
                 {
+                    m_uid = null;
+                    displayTimer.Stop();
                     throw new Exception(LS.Lc("Template was not processed properly"));
                 }
                 if (m_goal_to_edit == PIVariable.VariableCaptionType.Value)
