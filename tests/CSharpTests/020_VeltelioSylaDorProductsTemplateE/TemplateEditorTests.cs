@@ -185,6 +185,19 @@ namespace CSharpTests.TemplateEditor
             Assert.Equal(2, merged.rowSpan);
             Assert.Equal("Operator", ((IHTMLElement)merged).innerText);
             Assert.Equal(1, ((IHTMLTableRow)((IHTMLTable)Report(editor).ReportItem("Header")).rows.item(1, 1)).cells.length);
+
+            // In the footer, a merge that empties a row removes that row, and the cell spans one row again.
+            Click(editor, Cell(editor, "Footer", 0, 0));
+            Call(editor, "m_ins_row_below_Click", null, EventArgs.Empty);
+            Click(editor, Cell(editor, "Footer", 0, 0), Cell(editor, "Footer", 1, 1));
+            Answer<ChooseCellForm>(f =>
+            {
+                Get<ListBox>(f, "m_cell_list").SelectedIndex = 1;
+                Call(f, "m_ok_but_Click", null, EventArgs.Empty);
+            });
+            Call(editor, "m_unite_cells_Click", null, EventArgs.Empty);
+            Assert.Equal(1, ((IHTMLTable)Report(editor).ReportItem("Footer")).rows.length);
+            Assert.Equal(1, ((IHTMLTableCell)Cell(editor, "Footer", 0, 0)).rowSpan);
         }
 
         [Fact]

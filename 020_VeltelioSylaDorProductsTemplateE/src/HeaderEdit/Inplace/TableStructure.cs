@@ -518,9 +518,8 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         /// </summary>
         private static void DeleteEmptyLines(ReportObject reportObject, string activeAreaName)
         {
-            // Rows are always taken from the "Header" item, while columns come from
-            // activeAreaName.
-            IHTMLTable l_item = (IHTMLTable)reportObject.ReportItem("Header");
+            // Rows and columns both come from activeAreaName.
+            IHTMLTable l_item = (IHTMLTable)reportObject.ReportItem(activeAreaName);
 
             for (int i = l_item.rows.length - 1; i >= 0; i--)
             {
