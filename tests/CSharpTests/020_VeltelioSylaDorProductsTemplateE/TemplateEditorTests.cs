@@ -171,6 +171,36 @@ namespace CSharpTests.TemplateEditor
         }
 
         [Fact]
+        public void DeleteColumn_BesideARowSpanningCell_AndUnderACellSpanningTwoColumns()
+        {
+            ReportTemplateEditor editor = Open();
+            ReportObject report = Report(editor);
+            IHTMLTableCell[,] matrix;
+            // The logo spans both header rows, so in the second row "Part name" is in the title's column.
+            Click(editor, Cell(editor, "Header", 0, 1));
+            Call(editor, "m_del_col_Click", null, EventArgs.Empty);
+            Assert.Equal(new[] { 25, 75 }, Widths(report, "Header"));
+            Assert.Equal("Operator", Cell(editor, "Header", 1, 0).innerText);
+            Assert.True(report.GetCellsMatrix(out matrix, "Header"));
+
+            Click(editor, Cell(editor, "Footer", 0, 0));
+            Call(editor, "m_ins_col_right_Click", null, EventArgs.Empty);
+            Call(editor, "m_ins_row_below_Click", null, EventArgs.Empty);
+            Click(editor, Cell(editor, "Footer", 1, 0), Cell(editor, "Footer", 1, 1));
+            Answer<ChooseCellForm>(f =>
+            {
+                Get<ListBox>(f, "m_cell_list").SelectedIndex = 0;
+                Call(f, "m_ok_but_Click", null, EventArgs.Empty);
+            });
+            Call(editor, "m_unite_cells_Click", null, EventArgs.Empty);
+            Click(editor, Cell(editor, "Footer", 1, 0));
+            Call(editor, "m_del_col_Click", null, EventArgs.Empty);
+            Assert.Equal(new[] { 100 }, Widths(report, "Footer"));
+            Assert.Equal("Checked by quality control", Cell(editor, "Footer", 0, 0).innerText);
+            Assert.True(report.GetCellsMatrix(out matrix, "Footer"));
+        }
+
+        [Fact]
         public void MergeCells_KeepsTheChosenContentInOneSpanningCell()
         {
             ReportTemplateEditor editor = Open();

@@ -657,9 +657,9 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                             lastClickedElement, a_report_object, activeAreaName))
             {
                 int[] widths;
-                // Returns false when the colgroup has a single column, so a table can never lose
-                // its last column.
-                if (!CalculateColumnDeletion(l_colGroup, out widths, l_first_idx_to_remove))
+                // Returns false when the cell covers every column, so a table can never lose its
+                // last column.
+                if (!CalculateColumnDeletion(l_colGroup, out widths, l_first_idx_to_remove, cellToRemove.colSpan))
                 {
                     MessageBox.Show(LS.Lc("Can't delete column because its the only column of the table."), 
                         LS.error_c, MessageBoxButtons.OK, MessageBoxIcon.Error);
@@ -667,6 +667,9 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
                     return;
                 }
 
+                // The grid before the change tells which slots of a row belong to cells of rows above.
+                IHTMLTableCell[,] l_cells;
+                a_report_object.GetCellsMatrix(out l_cells, activeAreaName);
                 a_report_object.ReplaceColCroup(l_colGroup, widths);
 
                 int l_last_idx_to_remove = l_first_idx_to_remove + cellToRemove.colSpan - 1;
@@ -680,6 +683,7 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
 
                         foreach (IHTMLTableCell l_current_cell in row.cells)
                         {
+                            while (l_cur_pos < l_cells.GetLength(0) && l_cells[l_cur_pos, row.rowIndex] != l_current_cell) l_cur_pos++;
                             int l_next_pos = l_cur_pos + l_current_cell.colSpan;
 
                             if (!l_found_column && l_cur_pos <= col_idx && l_next_pos > col_idx)
@@ -862,13 +866,13 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
         }
 
         /// <summary>
-        /// Builds the widths for the colgroup without one column; the removed percent goes to the
-        /// last column, so the total stays the same. Example: 30,40,30 with column 1 removed gives
-        /// 30,70.
+        /// Builds the widths for the colgroup without deletedColumnCount columns from
+        /// deletedColumnCoord on; the removed percents go to the last column, so the total stays
+        /// the same. Example: 30,40,30 with column 1 removed gives 30,70.
         /// </summary>
-        private static bool CalculateColumnDeletion(IHTMLElement colGroup, out int[] widths, int deletedColumnCoord)
+        private static bool CalculateColumnDeletion(IHTMLElement colGroup, out int[] widths, int deletedColumnCoord, int deletedColumnCount)
         {
-            widths = new int[((IHTMLElementCollection)colGroup.children).length - 1];
+            widths = new int[((IHTMLElementCollection)colGroup.children).length - deletedColumnCount];
 
             if (widths.Length == 0)
             {
@@ -881,10 +885,10 @@ namespace Veltelio.SylaDor.Products.TemplateEditor.HeaderEdit.Inplace
             {
                 int width = WidthToInt(l_column.width);
 
-                if (j == deletedColumnCoord)
+                if (j == deletedColumnCoord && deletedColumnCount > 0)
                 {
                     widths[widths.Length - 1] += width;
-                    deletedColumnCoord = -1;
+                    deletedColumnCount--;
                 }
                 else
                 {
