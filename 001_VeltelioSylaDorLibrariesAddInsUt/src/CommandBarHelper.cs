@@ -68,11 +68,10 @@ using SylaDor.PWICommandBarControls;
 		{
 			m_cmdBarName = cmdBarName;
 			m_dispInterface = dispInterface;
-			// The wrapper takes one count on the shared Application object and gives it back when
-			// the block ends.
-			using (COMObject comObject = new COMObject(m_addinManager.Application))
+			// The Application is the add-in manager's, shared with every other user of it, so it is
+			// not wrapped here: disposing a wrapper would release it for all of them.
 			{
-				global::SylaDor.Application app = (global::SylaDor.Application)comObject.Object;					
+				global::SylaDor.Application app = (global::SylaDor.Application)m_addinManager.Application;					
 
                     // Sends Hinstance, DispInterface and BmpResource for this cookie, so set them
                     // before calling.
