@@ -163,7 +163,7 @@ GetOut:
         End If
 
         'Check for the Bend Radius
-        If txtBendRad.Text = "" Then
+        If Not IsNumeric(txtBendRad.Text) Then
             MsgBox("Input the Bend Radius", , "Bend Radius")
             Exit Sub
         Else

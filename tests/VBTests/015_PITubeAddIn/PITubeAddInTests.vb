@@ -213,6 +213,21 @@ Public Class PITubeAddInTests
                      "100.00000000 0.00000000 0.00000000 50.00000000" & vbCrLf &
                      "100.00000000 150.00000000 0.00000000 0.00000000" & vbCrLf & vbCrLf &
                      "$pvar 4" & vbCrLf & "PRBR 50" & vbCrLf & "TBDI 25.4" & vbCrLf & "AEDI 25.4" & vbCrLf & "BEDI 25.4" & vbCrLf, text)
+
+        ' A bend radius that is not a number is turned back with the message, as an empty one is.
+        Dim sBox As String = Nothing
+        WhileShown(Sub() AddInHost.Press("TubeRoute"), Sub(f)
+                                                           If Not TypeOf f Is PITubeAddIn.frmTubeRoute Then
+                                                               sBox = Message(f)
+                                                               Press(f, "OK")
+                                                               Return
+                                                           End If
+                                                           Ctl(Of TextBox)(f, "txtTubeDia").Text = "25.4"
+                                                           Ctl(Of TextBox)(f, "txtBendRad").Text = "5O"
+                                                           Ctl(Of TextBox)(f, "txtPartName").Text = "TUBE43"
+                                                           Press(f, "OK_Button")
+                                                       End Sub)
+        Assert.Equal("Input the Bend Radius", sBox)
     End Sub
 
     <Fact>
