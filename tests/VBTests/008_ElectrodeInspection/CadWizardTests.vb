@@ -73,14 +73,20 @@ Public Class CadWizardTests
         frm.btnNext.Enabled = True
     End Sub
 
-    ''' <summary>Pages 1 to 4 of the .trode route, as the user clicks them.</summary>
-    Private Function TrodeToPage5() As frmMain_PWIOnly
+    ''' <summary>Pages 1 and 2 of the .trode route, as the user clicks them.</summary>
+    Private Function TrodeToPage3() As frmMain_PWIOnly
         Dim frm As frmMain_PWIOnly = Wizard()
         Browse(frm, WriteTrode())
         frm.CheckedListBox1.SelectedIndex = 0
         frm.btnNext.PerformClick()
         frm.CheckedListBox1.SelectedIndex = 0
         frm.btnNext.PerformClick()
+        Return frm
+    End Function
+
+    ''' <summary>Pages 1 to 4 of the .trode route, as the user clicks them.</summary>
+    Private Function TrodeToPage5() As frmMain_PWIOnly
+        Dim frm As frmMain_PWIOnly = TrodeToPage3()
         Assert.Equal(1, ClosingMessageBoxes(Sub() frm.btnNext.PerformClick()))
         frm.btnNext.PerformClick()
         Return frm
@@ -136,12 +142,7 @@ Public Class CadWizardTests
         lines(Array.FindIndex(lines, Function(l) l.StartsWith("BestFitAuto"))) = "BestFitAuto = 0"
         WithConfig(lines,
             Sub()
-                Dim frm As frmMain_PWIOnly = Wizard()
-                Browse(frm, WriteTrode())
-                frm.CheckedListBox1.SelectedIndex = 0
-                frm.btnNext.PerformClick()
-                frm.CheckedListBox1.SelectedIndex = 0
-                frm.btnNext.PerformClick()
+                Dim frm As frmMain_PWIOnly = TrodeToPage3()
                 AddIns.WhileShown(Sub() frm.btnNext.PerformClick(), Sub(f) AddIns.Press(f, "Yes"))
                 Dim doc As SylaDor.Document = New SylaDor.Application().ActiveDocument
                 Assert.True(doc.SequenceItems.Cast(Of SylaDor.SequenceItem).Any(Function(i) i.ItemType = SylaDor.PWI_EntityItemType.pwi_ent_BestFit_))
