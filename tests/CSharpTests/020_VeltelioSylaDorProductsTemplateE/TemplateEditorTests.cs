@@ -116,6 +116,17 @@ namespace CSharpTests.TemplateEditor
             events.OnMouseUp(new HTMLEventObj { srcElement = up ?? down, button = 1, clientX = r.X + 4, clientY = r.Y + 4, x = r.X + 4 });
         }
 
+        /// <summary>Merges the selected cells, keeping the content of the cell listed at index keep.</summary>
+        private void Unite(ReportTemplateEditor editor, int keep)
+        {
+            Answer<ChooseCellForm>(f =>
+            {
+                Get<ListBox>(f, "m_cell_list").SelectedIndex = keep;
+                Call(f, "m_ok_but_Click", null, EventArgs.Empty);
+            });
+            Call(editor, "m_unite_cells_Click", null, EventArgs.Empty);
+        }
+
         private static int[] Widths(ReportObject report, string area)
         {
             return ((IHTMLElementCollection)report.ColGroup(area).children).Cast<IHTMLTableCol>().Select(c => TableStructure.WidthToInt(c.width)).ToArray();
@@ -187,12 +198,7 @@ namespace CSharpTests.TemplateEditor
             Call(editor, "m_ins_col_right_Click", null, EventArgs.Empty);
             Call(editor, "m_ins_row_below_Click", null, EventArgs.Empty);
             Click(editor, Cell(editor, "Footer", 1, 0), Cell(editor, "Footer", 1, 1));
-            Answer<ChooseCellForm>(f =>
-            {
-                Get<ListBox>(f, "m_cell_list").SelectedIndex = 0;
-                Call(f, "m_ok_but_Click", null, EventArgs.Empty);
-            });
-            Call(editor, "m_unite_cells_Click", null, EventArgs.Empty);
+            Unite(editor, 0);
             Click(editor, Cell(editor, "Footer", 1, 0));
             Call(editor, "m_del_col_Click", null, EventArgs.Empty);
             Assert.Equal(new[] { 100 }, Widths(report, "Footer"));
@@ -205,12 +211,7 @@ namespace CSharpTests.TemplateEditor
         {
             ReportTemplateEditor editor = Open();
             Click(editor, Cell(editor, "Header", 0, 2), Cell(editor, "Header", 1, 1));
-            Answer<ChooseCellForm>(f =>
-            {
-                Get<ListBox>(f, "m_cell_list").SelectedIndex = 1;
-                Call(f, "m_ok_but_Click", null, EventArgs.Empty);
-            });
-            Call(editor, "m_unite_cells_Click", null, EventArgs.Empty);
+            Unite(editor, 1);
             IHTMLTableCell merged = (IHTMLTableCell)Cell(editor, "Header", 0, 2);
             Assert.Equal(2, merged.rowSpan);
             Assert.Equal("Operator", ((IHTMLElement)merged).innerText);
@@ -220,12 +221,7 @@ namespace CSharpTests.TemplateEditor
             Click(editor, Cell(editor, "Footer", 0, 0));
             Call(editor, "m_ins_row_below_Click", null, EventArgs.Empty);
             Click(editor, Cell(editor, "Footer", 0, 0), Cell(editor, "Footer", 1, 1));
-            Answer<ChooseCellForm>(f =>
-            {
-                Get<ListBox>(f, "m_cell_list").SelectedIndex = 1;
-                Call(f, "m_ok_but_Click", null, EventArgs.Empty);
-            });
-            Call(editor, "m_unite_cells_Click", null, EventArgs.Empty);
+            Unite(editor, 1);
             Assert.Equal(1, ((IHTMLTable)Report(editor).ReportItem("Footer")).rows.length);
             Assert.Equal(1, ((IHTMLTableCell)Cell(editor, "Footer", 0, 0)).rowSpan);
         }
